@@ -1,0 +1,113 @@
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Public Class frmDoorSetup
+
+    Dim lstTopBottom As New List(Of TextBox), lstRightLeft As New List(Of TextBox), lstDepth As New List(Of TextBox), lstLayerName As New List(Of TextBox)
+    Private Sub frmDoorSetup_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Dim Files() As String, File As String, Extension As String
+        Files = Directory.GetFiles(SettingsFolder & "\Doors")
+        cboStyleName.Items.Clear()
+        For Each File In Files
+            Console.WriteLine(File)
+            Extension = Path.GetExtension(File)
+            If Extension = ".bin" Then
+                cboStyleName.Items.Add(Path.GetFileNameWithoutExtension(File))
+            End If
+        Next
+        Panel1.Top = Label3.Top + Label3.Height
+        Load_TextBoxes()
+    End Sub
+    Sub Load_TextBoxes()
+        Dim i As Integer, intCount As Integer, Top As Integer = 10, Left As Integer = 5, Left2 As Integer = 1
+        Dim obj As TextBox, obj2 As TextBox, obj3 As TextBox, obj4 As TextBox
+        Panel1.Controls.Clear()
+        lstDepth.Clear()
+        lstRightLeft.Clear()
+        lstTopBottom.Clear()
+        lstLayerName.Clear()
+        If IsNumeric(txtOffsetCount.Text) Then
+            intCount = CInt(txtOffsetCount.Text)
+        Else
+            MessageBox.Show("Offset count needs to be a number")
+        End If
+        For i= 0 to intCount - 1
+            obj = New TextBox
+            obj2 = New TextBox
+            obj3 = New TextBox
+            obj4 = New TextBox
+            Left2 = Left2 + 1
+            obj.Width = 60
+            obj2.Width = 60
+            obj3.Width = 60
+            obj.Location = New Point(10, Top)
+            obj2.Location = New Point(obj.Left + obj.Width + 10, Top)
+            obj3.Location = New Point(obj2.Left + obj2.Width + 10, Top)
+            obj4.Location = New Point(obj3.Left + obj3.Width + 10, Top)
+            Top = obj.Top + obj.Height + 5
+            Panel1.Controls.Add(obj)
+            Panel1.Controls.Add(obj2)
+            Panel1.Controls.Add(obj3)
+            Panel1.Controls.Add(obj4)
+            lstTopBottom.Add(obj)
+            lstRightLeft.Add(obj2)
+            lstDepth.Add(obj3)
+            lstLayerName.Add(obj4)
+            
+        Next
+    End Sub
+
+    Private Sub cboStyleName_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboStyleName.SelectedIndexChanged
+        Dim bFormatter As New BinaryFormatter, dwbStyle As New clsDoorStyle, path As String, filestream As FileStream, i As Integer
+        path = SettingsFolder & "\Doors\" & cboStyleName.Text & ".bin"
+
+        filestream = New FileStream(path, FileMode.Open)
+        dwbStyle = CType(
+                bFormatter.Deserialize(filestream),
+                clsDoorStyle)
+        filestream.Close()
+        txtOffsetCount.Text = dwbStyle.lstDoorOffsets.Count
+        Load_TextBoxes() 
+        For i = 0 to dwbStyle.lstDoorOffsets.Count - 1
+            lstTopBottom(i).Text = dwbStyle.lstDoorOffsets(i).TopBottom
+            lstRightLeft(i).Text = dwbStyle.lstDoorOffsets(i).RightLeft
+            lstDepth(i).Text = dwbStyle.lstDoorOffsets(i).Depth
+            lstLayerName(i).Text = dwbStyle.lstDoorOffsets(i).LayerName
+        Next
+    End Sub
+
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
+        Dim lstDoors As New clsDoorStyle, lstOffset As New DoorOffsets, i As Integer, intCount As Integer,
+                path As String = SettingsFolder & "\Doors\" & cboStyleName.Text & ".bin"
+        If cboStyleName.Text = "" Then
+            MessageBox.Show("Please enter a door style name")
+            Exit Sub
+        End If
+        If IsNumeric(txtOffsetCount.Text) Then
+            intCount = CInt(txtOffsetCount.Text)
+        Else
+            MessageBox.Show("Offset count needs to be a number")
+        End If
+        For i = 0 To intCount - 1
+            lstOffset = New DoorOffsets
+            lstOffset.TopBottom = CDbl(lstTopBottom(i).Text)
+            lstOffset.RightLeft = CDbl(lstRightLeft(i).Text)
+            lstOffset.Depth = CDbl(lstDepth(i).Text)
+            lstOffset.LayerName = lstLayerName(i).Text
+            lstDoors.AddOffset(lstOffset)
+        Next
+        lstDoors.DoorName = cboStyleName.Text
+
+        Dim fileStream As New FileStream(path, FileMode.OpenOrCreate)
+        Dim bFormatter As New BinaryFormatter
+
+        bFormatter.Serialize(fileStream, lstDoors)
+        fileStream.Close()
+        If Not cboStyleName.Items.Contains(cboStyleName.Text) Then
+            cboStyleName.Items.Add(cboStyleName.Text)
+        End If
+    End Sub
+
+    Private Sub txtOffsetCount_TextChanged(sender As Object, e As EventArgs) Handles txtOffsetCount.TextChanged
+        Load_TextBoxes()
+    End Sub
+End Class

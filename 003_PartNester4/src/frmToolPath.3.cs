@@ -1,0 +1,648 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.IO;
+using System.Text;
+using System.Xml;
+using System.Xml.Serialization;
+using MessagingToolkit.Barcode;
+using NetTopologySuite.Geometries;
+
+namespace PartNester4;
+
+public partial class frmToolPath : Form
+{
+    public void calculateToolPaths(string WhatFile, bool CalulateOnly)
+    {
+        modMyini.ErrorSub = "calculateToolPaths";
+        wrkCalulateOnly = CalulateOnly;
+        List<Holes_XYZ> drillBank = new List<Holes_XYZ>();
+        string text = "";
+        bool flag = false;
+        string inputText2 = modMisc.mySettings.ToolPath.RoundCorners;
+        try
+        {
+            modMisc.ShowSplashOnce();
+            modMisc.UpdateSplashText("Saving Toolspaths", "");
+            LoadSettings();
+            PreTool = 0;
+            int num = checked(cboLayers.Items.Count - 1);
+            for (int i = 0; i <= num; i = checked(i + 1))
+            {
+                // Every layer must have a template before anything is written, because LayerTemps
+                // is indexed by layer name below with no further check.
+                if (!LayerTemps.ContainsKey(Conversions.ToString(cboLayers.Items[i])))
+                {
+                    MessageBox.Show(Conversions.ToString(Operators.ConcatenateObject(cboLayers.Items[i], " Does not have a toolpath template setup")));
+                    return;
+                }
+            }
+            int count = PartNester4.My.MyProject.Forms.frmMain.Parts.Count;
+            // Waste pieces are appended to Parts only for the length of this run; count marks
+            // where they start, so both exits below can cut them off again with RemoveRange(count,
+            // ...).
+            PartNester4.My.MyProject.Forms.frmMain.Parts.AddRange(PartNester4.My.MyProject.Forms.frmMain.Waste);
+            // RoundCorners "False" becomes 2 and anything else becomes 1; the number is passed as
+            // the last argument to every offset routine below.
+            inputText2 = ((Operators.CompareString(inputText2, "False", TextCompare: false) == 0) ? Conversions.ToString(2) : Conversions.ToString(1));
+            if (cboLayers.Items.Count == 0)
+            {
+                // There are no layers, so the appended waste is taken off before returning. The
+                // earlier return from the template check happens before the append and needs no
+                // cleanup.
+                PartNester4.My.MyProject.Forms.frmMain.Parts.RemoveRange(count, checked(PartNester4.My.MyProject.Forms.frmMain.Parts.Count - count));
+                return;
+            }
+            // The first layer's post-processor sets the script and label template for the whole
+            // job. Each layer reloads its own post data further down, but the All_File and
+            // DrillBank script calls use whatever post was loaded last.
+            post.LoadPostData(LayerTemps[Conversions.ToString(cboLayers.Items[0])].PostProcessor);
+            ScriptToRun = post.Script;
+            modMisc.CNCScript.lblTemp = post.labelTemplate;
+            removeAllToolPaths();
+            int num2 = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1);
+            for (int j = 0; j <= num2; j = checked(j + 1))
+            {
+                string key = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Keys.ElementAtOrDefault(j);
+                wrkMaterialKey = key;
+                PreTool = 0;
+                // Sheets flagged CollectSaw produce no toolpath files.
+                if (PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.ContainsKey(key) && PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].CollectSaw)
+                {
+                    continue;
+                }
+                int num3 = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1);
+                for (int k = 0; k <= num3; k = checked(k + 1))
+                {
+                    // At program levels 0 and 4 only sheet index 0 is processed, and the loop
+                    // stops at the second sheet.
+                    if ((modMisc.ProgramLevel == 0 || modMisc.ProgramLevel == 4) && k > 0)
+                    {
+                        if (modMisc.ProgramLevel == 4)
+                        {
+                            MessageBox.Show("Vectric version will only safe 1 nested sheet");
+                        }
+                        else
+                        {
+                            MessageBox.Show("Free/demo version will only safe 1 nested sheet");
+                        }
+                        break;
+                    }
+                    PreTool = 0;
+                    modMisc.UpdateSplashText("Saving sheet " + Conversions.ToString(k), "");
+                    NCfile = "";
+                    // Output buffers and the per-tool dictionary are reset for each sheet, so no
+                    // program carries code from another sheet.
+                    NCfileTC.Clear();
+                    Dictionary<int, string> dictionary = new Dictionary<int, string>();
+                    drillBank = new List<Holes_XYZ>();
+                    wrkSheetno = k;
+                    // hasSide2 is true when any part has WasteUseable set. In that case the
+                    // matching waste part is moved to side 2, and drill-bank holes are shifted or
+                    // mirrored per side.
+                    hasSide2 = PartNester4.My.MyProject.Forms.frmMain.Parts.Any((clsParts x) => x.WasteUseable);
+                    int[] array = new int[2] { 1, 2 };
+                    for (int l = 0; l < array.Length; l = checked(l + 1))
+                    {
+                        WhatSide = array[l];
+                        // Only parts with WasteUseable set are cut. Ordering by that same flag
+                        // leaves them in their existing order.
+                        List<clsParts> list = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
+                            where x.WasteUseable
+                            orderby x.WasteUseable
+                            select x).ToList();
+                        if (hasSide2)
+                        {
+                            clsParts clsParts = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
+                                where x.Part_Name == "Waste-" + key && x.Sqin > 5.0 && Operators.CompareString(x.CutPx, "True", TextCompare: false) == 0
+                                select x).FirstOrDefault();
+                            if (clsParts?.Shapes != null)
+                            {
+                                checked
+                                {
+                                    foreach (lstShape shape in clsParts.Shapes)
+                                    {
+                                        if (shape != null)
+                                        {
+                                            shape.Side = 2;
+                                        }
+                                    }
+                                }
+                            }
+                        }
+                        // Side 2 is skipped when there are no usable parts. With the filter above
+                        // this is the only case where list is empty, so side 2 is normally visited
+                        // too.
+                        if (WhatSide == 2 && list.Count == 0)
+                        {
+                            continue;
+                        }
+                        NCfile = Header() + "\r\n";
+                        int num4 = checked(cboLayers.Items.Count - 1);
+                        for (int m = 0; m <= num4; m = checked(m + 1))
+                        {
+                            wrkLayerName = Conversions.ToString(cboLayers.Items[m]);
+                            if (LayerTemps[wrkLayerName].CutLayer == 0)
+                            {
+                                continue;
+                            }
+                            post.LoadPostData(LayerTemps[wrkLayerName].PostProcessor);
+                            int num5 = 0;
+                            wrkIsOnion = false;
+                            // An onion-skin value of -1 or a positive allowance makes the cutting
+                            // loop run twice: pass 0 leaves material behind, and pass 1 makes the
+                            // final cut.
+                            if (LayerTemps[wrkLayerName].OinonSkin == -1.0)
+                            {
+                                num5 = 1;
+                                wrkIsOnion = true;
+                            }
+                            wrkBitAllow = 0.0;
+                            if (LayerTemps[wrkLayerName].Allowance > 0.0)
+                            {
+                                num5 = 1;
+                                wrkIsOnion = true;
+                                wrkBitAllow = LayerTemps[wrkLayerName].Allowance;
+                            }
+                            for (cntOnion = 0; cntOnion <= num5; cntOnion = checked(cntOnion + 1))
+                            {
+                                if (cntOnion > 0)
+                                {
+                                    // The allowance widens the offset only on the first pass. For
+                                    // example, with a 6 mm tool and a 0.5 mm allowance, the offset
+                                    // is 3.5 on pass 0 and 3.0 on pass 1.
+                                    wrkBitAllow = 0.0;
+                                }
+                                if (LayerTemps[wrkLayerName].CutLayer == 0)
+                                {
+                                    continue;
+                                }
+                                ScriptToRun = post.Script;
+                                int num6 = checked(list.Count - 1);
+                                for (int n = 0; n <= num6; n = checked(n + 1))
+                                {
+                                    wrkPart = list[n];
+                                    int num7 = checked(list[n].Shapes.Count - 1);
+                                    for (int num8 = 0; num8 <= num7; num8 = checked(num8 + 1))
+                                    {
+                                        if (list[n].Shapes[num8].Side != WhatSide)
+                                        {
+                                            continue;
+                                        }
+                                        if (!list[n].Shapes[num8].isToolPath && Operators.CompareString(list[n].Shapes[num8].LayerName, wrkLayerName, TextCompare: false) == 0 && list[n].WasteUseable)
+                                        {
+                                            modMisc.UpdateSplashText("Saving sheet: " + Conversions.ToString(k) + " of  Part: " + list[n].Part_Name, "");
+                                            clsLayerTemp.ToolOffsets toolOffset = LayerTemps[wrkLayerName].ToolOffset;
+                                            double num9 = LayerTemps[wrkLayerName].ToolDiameter / 2.0;
+                                            num9 += wrkBitAllow;
+                                            // flag makes sure BeginLayer and the tool change are
+                                            // written only once per layer pass, and EndLayer
+                                            // closes the pass afterwards. Drill-bank layers get no
+                                            // tool change line here.
+                                            if (!flag)
+                                            {
+                                                NCfile = NCfile + BeginLayer() + "\r\n";
+                                                if (toolOffset != clsLayerTemp.ToolOffsets.drillbank)
+                                                {
+                                                    NCfile = NCfile + ToolChange() + "\r\n";
+                                                }
+                                                flag = true;
+                                            }
+                                            switch (toolOffset)
+                                            {
+                                                case clsLayerTemp.ToolOffsets.outside:
+                                                    if (LayerTemps[wrkLayerName].VBit == 0.0)
+                                                    {
+                                                        toTheOutside(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    }
+                                                    break;
+                                                case clsLayerTemp.ToolOffsets.inside:
+                                                    if (LayerTemps[wrkLayerName].VBit == 0.0)
+                                                    {
+                                                        toTheInside(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    }
+                                                    else
+                                                    {
+                                                        totheVbit(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    }
+                                                    break;
+                                                case clsLayerTemp.ToolOffsets.online:
+                                                    toTheOnline(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    break;
+                                                case clsLayerTemp.ToolOffsets.drill:
+                                                    toTheDrill(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    break;
+                                                case clsLayerTemp.ToolOffsets.drillbank:
+                                                    {
+                                                        // Drill-bank shapes are not cut one by one. Each
+                                                        // circle's centre and diameter are collected for one
+                                                        // batch call to the script, and a circle toolpath
+                                                        // copy is added to the part so it still shows.
+                                                        PreTool = 0;
+                                                        Holes_XYZ item = new Holes_XYZ();
+                                                        item = new Holes_XYZ();
+                                                        item.X = list[n].Shapes[num8].Shape[0].CX;
+                                                        item.Y = list[n].Shapes[num8].Shape[0].CY;
+                                                        item.Z = list[n].Shapes[num8].Shape[0].CZ;
+                                                        item.HoleDia = list[n].Shapes[num8].Shape[0].Radius * 2.0;
+                                                        item.LayerName = list[n].Shapes[num8].Shape[0].LayerName;
+                                                        drillBank.Add(item);
+                                                        lstShape lstShape = new lstShape();
+                                                        lstShape.Shape.Add(new clsXYZ());
+                                                        lstShape.isCircle = true;
+                                                        lstShape.isToolPath = true;
+                                                        lstShape.isDrill = 2;
+                                                        lstShape.Shape[0] = list[n].Shapes[num8].Shape[0].Clone();
+                                                        lstShape.Shape[0].Radius = lstShape.Shape[0].Radius;
+                                                        list[n].Shapes.Add(lstShape);
+                                                        break;
+                                                    }
+                                            }
+                                            // With a tool changer, each part's code is moved into
+                                            // a bucket keyed by the rounded tool number. Then
+                                            // NCfile is cleared, so later layers that use the same
+                                            // tool join the same file.
+                                            if (Operators.CompareString(NoToolChanger, "False", TextCompare: false) == 0)
+                                            {
+                                                double num10 = LayerTemps[wrkLayerName].ToolNumber;
+                                                if (dictionary.ContainsKey(checked((int)Math.Round(num10))))
+                                                {
+                                                    NCfile = Conversions.ToString(ReplacePostData(NCfile));
+                                                    checked
+                                                    {
+                                                        dictionary[(int)Math.Round(num10)] += NCfile;
+                                                    }
+                                                }
+                                                else
+                                                {
+                                                    NCfile = Conversions.ToString(ReplacePostData(NCfile));
+                                                    dictionary.Add(checked((int)Math.Round(num10)), NCfile);
+                                                }
+                                                NCfile = "";
+                                            }
+                                        }
+                                    }
+                                }
+                                if (drillBank.Count > 0)
+                                {
+                                    double z = LayerTemps[wrkLayerName].AddToDepth;
+                                    if (hasSide2)
+                                    {
+                                        if (WhatSide == 1)
+                                        {
+                                            // On side 1 holes are shifted by half the edge
+                                            // spacing. On side 2 the shift is zero and the holes
+                                            // are mirrored in Y or X depending on flipOpt.
+                                            TrimAmount = modMisc.mySettings.Nesting.Edge_Spacing / 2.0;
+                                            TransformDrillBankInPlace(drillBank, TrimAmount, TrimAmount, FlipX: false, FlipY: false);
+                                        }
+                                        else
+                                        {
+                                            TrimAmount = 0.0;
+                                            if (flipOpt == 1)
+                                            {
+                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, FlipX: false, FlipY: true);
+                                            }
+                                            else
+                                            {
+                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, FlipX: true, FlipY: false);
+                                            }
+                                        }
+                                    }
+                                    List<Holes_XYZ> list2 = modDrillBank.drillbank(ref drillBank);
+                                    if (list2 != null)
+                                    {
+                                        checked
+                                        {
+                                            int num11 = list2.Count - 1;
+                                            for (int num8 = 0; num8 <= num11; num8++)
+                                            {
+                                                // When Z zero is on the sheet, hole depths are
+                                                // measured from the sheet thickness of the
+                                                // material's first sheet. AddToDepth is then
+                                                // subtracted in both cases.
+                                                if (_ZZero)
+                                                {
+                                                    double num12 = 0.0;
+                                                    double num13 = list2[num8].Z;
+                                                    num12 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
+                                                    num13 += num12;
+                                                    list2[num8].Z = num13 - z;
+                                                }
+                                                else
+                                                {
+                                                    list2[num8].Z -= z;
+                                                }
+                                            }
+                                        }
+                                        HolesListWrapper value = new HolesListWrapper(list2);
+                                        List<object> arguments = new List<object>();
+                                        arguments = new List<object>();
+                                        arguments.Add(k);
+                                        arguments.Add(wrkLayerName);
+                                        arguments.Add(value);
+                                        RunScript("Post\\" + post.Script, "DrillBank", arguments);
+                                        // The bank is cleared after the script runs, so holes are
+                                        // not sent twice on the next layer or pass.
+                                        drillBank.Clear();
+                                    }
+                                }
+                                if (flag)
+                                {
+                                    NCfile = NCfile + EndLayer() + "\r\n";
+                                    flag = false;
+                                }
+                            }
+                        }
+                        string text3 = Footer();
+                        NCfile += text3;
+                        // In calculate-only mode with no file name, nothing is written, and the
+                        // sheet's toolpaths are still left on the parts.
+                        if (CalulateOnly && Operators.CompareString(WhatFile, "", TextCompare: false) == 0)
+                        {
+                            continue;
+                        }
+                        string text4 = Path.GetDirectoryName(WhatFile);
+                        string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(WhatFile);
+                        Directory.CreateDirectory(text4 + "\\" + fileNameWithoutExtension + "_Toolpaths");
+                        text4 = text4 + "\\" + fileNameWithoutExtension + "_Toolpaths";
+                        modMisc.CNCScript.dirName = text4;
+                        if (!CalulateOnly && Operators.CompareString(WhatFile, "", TextCompare: false) > 0)
+                        {
+                            string path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key);
+                            text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                            if (Operators.CompareString(NoToolChanger, "False", TextCompare: false) == 0)
+                            {
+                                int num14 = checked(dictionary.Count - 1);
+                                for (int num15 = 0; num15 <= num14; num15 = checked(num15 + 1))
+                                {
+                                    path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key, dictionary.Keys.ElementAtOrDefault(num15));
+                                    text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                                    // Every tool file after the first gets the beginning commands
+                                    // again, because the header written earlier ends up only in
+                                    // the first bucket.
+                                    if (num15 > 0)
+                                    {
+                                        dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(ReplacePostData(post.BeginningCommands), dictionary[dictionary.Keys.ElementAtOrDefault(num15)]), "\r\n"));
+                                    }
+                                    // Every tool file is closed with the ending commands, and its
+                                    // N numbers are rewritten before it is saved.
+                                    dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = Conversions.ToString(Operators.AddObject(dictionary[dictionary.Keys.ElementAtOrDefault(num15)], ReplacePostData(post.EndingCommands)));
+                                    dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = ReplaceLineCount(dictionary[dictionary.Keys.ElementAtOrDefault(num15)]);
+                                    File.WriteAllText(text, dictionary[dictionary.Keys.ElementAtOrDefault(num15)]);
+                                }
+                            }
+                            else
+                            {
+                                path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key);
+                                text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                                // The path of a single-program sheet is stored on the sheet so
+                                // other code can find its G-code.
+                                PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[wrkSheetno].GcodeFile = text;
+                                Console.WriteLine(NCfileTC);
+                                NCfile = ReplaceLineCount(NCfile);
+                                File.WriteAllText(text, NCfile);
+                                NCfile = "";
+                            }
+                        }
+                    }
+                }
+            }
+            string text5 = "";
+            if (!CalulateOnly)
+            {
+                text5 = Path.GetDirectoryName(WhatFile);
+                string fileNameWithoutExtension2 = Path.GetFileNameWithoutExtension(WhatFile);
+                Directory.CreateDirectory(text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths");
+                text5 = text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths";
+                modMisc.CNCScript.dirName = text5;
+                if (Directory.Exists(modMisc.CNCScript.dirName))
+                {
+                    List<object> arguments2 = new List<object>();
+                    arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
+                    arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.SawCut);
+                    RunScript("Post\\" + post.Script, "All_File", arguments2);
+                }
+                // The job file is saved beside the toolpaths so the output folder can be reopened
+                // as a project.
+                PartNester4.My.MyProject.Forms.frmMain.SaveProjectToXml(text5 + "\\Job.pnl");
+            }
+            // The temporary waste entries are removed before images are saved and the viewer is
+            // redrawn.
+            PartNester4.My.MyProject.Forms.frmMain.Parts.RemoveRange(count, checked(PartNester4.My.MyProject.Forms.frmMain.Parts.Count - count));
+            if (!CalulateOnly && Operators.CompareString(modMisc.mySettings.ToolPath.SheetImages, "True", TextCompare: false) == 0)
+            {
+                modHTML.SaveHTML(text5);
+            }
+            PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1.InvalidateQueued();
+        }
+        finally
+        {
+            modMisc.HideSplash();
+        }
+    }
+
+    /// <summary>
+    /// Each line containing N[LineCount] gets a number that starts at LineCount and grows by
+    /// LineCount each time. With a step of 10, the lines become N10, N20, N30. Lines without the
+    /// marker keep their text, and all line endings become CRLF.
+    /// </summary>
+    public string ReplaceLineCount(string inputText)
+    {
+        if (string.IsNullOrEmpty(inputText))
+        {
+            return inputText;
+        }
+        int lastLine = post.LineCount;
+        StringBuilder stringBuilder = new StringBuilder(inputText.Length);
+        using StringReader stringReader = new StringReader(inputText);
+        for (string text = stringReader.ReadLine(); text != null; text = stringReader.ReadLine())
+        {
+            if (text.Contains("N[LineCount]"))
+            {
+                text = text.Replace("N[LineCount]", "N" + lastLine);
+                lastLine = checked(lastLine + post.LineCount);
+            }
+            stringBuilder.AppendLine(text);
+        }
+        return stringBuilder.ToString();
+    }
+
+    /// <summary>
+    /// Writes the parts and materials in the legacy XML layout. Polyline and circle lists are left
+    /// out, the file is UTF-8 without a BOM, and newlines inside values are written as entities.
+    /// </summary>
+    public void LegacySave(string Saveto)
+    {
+        clsPartsXML value = modLegacyPartsXmlExport.ConvertNewToLegacy(PartNester4.My.MyProject.Forms.frmMain.Parts, PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
+        string path = Saveto;
+        XmlAttributeOverrides xmlAttributeOverrides = new XmlAttributeOverrides();
+        XmlAttributes xmlAttributes = new XmlAttributes();
+        xmlAttributes.XmlIgnore = true;
+        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstPolyLines", xmlAttributes);
+        XmlAttributes xmlAttributes2 = new XmlAttributes();
+        xmlAttributes2.XmlIgnore = true;
+        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstCircles", xmlAttributes2);
+        XmlSerializer serializer = new XmlSerializer(typeof(clsPartsXML), xmlAttributeOverrides);
+        XmlWriterSettings settings = new XmlWriterSettings
+        {
+            Indent = true,
+            Encoding = new UTF8Encoding(encoderShouldEmitUTF8Identifier: false),
+            NewLineHandling = NewLineHandling.Entitize
+        };
+        using FileStream output = new FileStream(path, FileMode.Create, FileAccess.Write, FileShare.None);
+        using XmlWriter writer = XmlWriter.Create(output, settings);
+        serializer.Serialize(writer, value);
+    }
+
+    /// <summary>
+    /// Fills in the file mask. Sheet numbers count from 1, so index 0 becomes "1". If the mask has
+    /// no [sheetNo], the number is put at the front so sheets do not overwrite each other. [ToolNo]
+    /// falls back to the current layer's tool when ToolNumber is 0.
+    /// </summary>
+    private string NewFileName(string SheetNo, string CNCFileN, string cncMaterial, int ToolNumber = 0)
+    {
+        checked
+        {
+            string text = fileMask;
+            double num = LayerTemps[wrkLayerName].ToolNumber;
+            if (ToolNumber > 0)
+            {
+                num = ToolNumber;
+            }
+            if (!fileMask.Contains("[sheetNo]"))
+            {
+                text = Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0) + text;
+            }
+            text = text.Replace("[sheetNo]", Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0));
+            text = text.Replace("[Material]", cncMaterial);
+            text = text.Replace("[FileName]", CNCFileN);
+            text = text.Replace("[ToolNo]", Conversions.ToString(num));
+            text = text.Replace("[Side]", Conversions.ToString(WhatSide));
+            text = text + "." + post.FileExtinsion.Trim();
+            return text;
+        }
+    }
+
+    /// <summary>
+    /// Turns shapes into multi-pass ramped cuts. Closed shapes are rewritten in place and their
+    /// lines are refit as arcs. Open shapes may split into several paths, which are added to the
+    /// end of the list. The loop bound is fixed first, so those added paths are not processed
+    /// again.
+    /// </summary>
+    private List<lstShape> BuildProfile(List<lstShape> shapes, double ZDepth)
+    {
+        modMyini.ErrorSub = "BuildProfile";
+        double addToDepth = LayerTemps[wrkLayerName].AddToDepth;
+        double num = 0.0;
+        double sqin = wrkPart.Sqin;
+        if (wrkIsOnion && cntOnion == 0)
+        {
+            num = OnionThickness;
+        }
+        // On the first onion pass the depth is raised by OnionThickness. For example, with ZDepth
+        // -18, AddToDepth 0.5 and onion 1, the depth becomes -17.5. AddToDepth always deepens the
+        // cut.
+        ZDepth += 0.0 - addToDepth + num;
+        if (LayerTemps[wrkLayerName].Allowance > 0.0)
+        {
+            // When there is an allowance, the area is set to 0 so every part counts as small in
+            // the onion checks below.
+            sqin = 0.0;
+        }
+        checked
+        {
+            int num2 = shapes.Count - 1;
+            for (int i = 0; i <= num2; i++)
+            {
+                double rampDistance = LayerTemps[wrkLayerName].RampDistance;
+                double depthPerPass = LayerTemps[wrkLayerName].DepthPerPass;
+                double num3 = LayerTemps[wrkLayerName].LeadIn;
+                // The number of passes is the depth divided by the depth per pass, rounded up. For
+                // example, 17.5 / 6 gives 3 passes.
+                int num4 = (int)Math.Ceiling(Math.Abs(ZDepth) / depthPerPass);
+                double sheetZ = 0.0;
+                double num5 = ZDepth;
+                if (LayerTemps[wrkLayerName].ToolOffset == clsLayerTemp.ToolOffsets.outside)
+                {
+                    if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Conventional)
+                    {
+                        num3 = Math.Abs(num3);
+                    }
+                    else
+                    {
+                        num3 = -1.0 * Math.Abs(num3);
+                    }
+                }
+                if (LayerTemps[wrkLayerName].ToolOffset == clsLayerTemp.ToolOffsets.inside)
+                {
+                    if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Conventional)
+                    {
+                        num3 = -1.0 * Math.Abs(num3);
+                    }
+                    else
+                    {
+                        num3 = Math.Abs(num3);
+                    }
+                    // Inside profiles always end with no lead-in, whatever the direction chosen
+                    // above.
+                    num3 = 0.0;
+                }
+                // On the final onion pass, parts below OnionSquare are cut in one pass because
+                // only the skin is left.
+                if (wrkIsOnion && cntOnion == 1 && sqin < OnionSquare)
+                {
+                    num4 = 1;
+                }
+                if (_ZZero)
+                {
+                    sheetZ = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
+                    num5 = sheetZ + num5;
+                }
+                if (shapes[i].isclosed)
+                {
+                    shapes[i].Shape = modRampProfileHelper.GenerateRampProfile(shapes[i].Shape, sheetZ, num5, num4, rampDistance, num3);
+                    clsLinesToArc clsLinesToArc = new clsLinesToArc();
+                    shapes[i].Shape = clsLinesToArc.ReplaceArcs(shapes[i].Shape);
+                }
+                else
+                {
+                    List<List<clsXYZ>> list = modRampProfileHelper.GenerateRampProfileOpen(shapes[i].Shape, sheetZ, num5, num4, rampDistance);
+                    int num6 = list.Count - 1;
+                    for (int j = 0; j <= num6; j++)
+                    {
+                        lstShape lstShape = new lstShape();
+                        lstShape = shapes[i].Clone();
+                        lstShape.Shape = list[j];
+                        if (j == 0)
+                        {
+                            shapes[i] = lstShape;
+                        }
+                        else
+                        {
+                            shapes.Add(lstShape);
+                        }
+                    }
+                }
+            }
+            // What is returned follows the onion state. On the first onion pass only parts below
+            // OnionSquare return shapes, the final onion pass always returns them, and non-onion
+            // cuts return them. Larger parts on the first onion pass return null.
+            if (wrkIsOnion && cntOnion == 0 && sqin < OnionSquare)
+            {
+                return shapes;
+            }
+            if (wrkIsOnion && cntOnion == 1)
+            {
+                return shapes;
+            }
+            if (!wrkIsOnion)
+            {
+                return shapes;
+            }
+            return null;
+        }
+    }
+}

@@ -1,0 +1,227 @@
+using Microsoft.VisualBasic.CompilerServices;
+using PartNester4.WorkListTypes;
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
+namespace PartNester4
+{
+    [StandardModule]
+    public sealed class modBounds
+    {
+        /// <summary>
+        /// This flag is shared by every thread, while the depth counter is kept per thread.
+        /// </summary>
+        private static bool _inBoundsCalc;
+
+        [ThreadStatic]
+        private static int _boundsDepth;
+
+        public static Bounds2D GetCombinedBounds(List<lstShape> shapes)
+        {
+            if (shapes == null || shapes.Count == 0)
+                return Bounds2D.Empty;
+
+            var b = Bounds2D.Empty;
+
+            foreach (lstShape s in shapes)
+            {
+                if (s == null || s.Shape == null || s.Shape.Count == 0) continue;
+
+                // Circles keep centre and radius on Shape[0]
+                if (s.isCircle)
+                {
+                    var seg0 = s.Shape[0];
+                    // A circle with no positive radius falls through to the segment endpoint loop
+                    // below.
+                    double r = seg0.Radius;
+                    if (r > 0)
+                    {
+                        b.Include(seg0.CX - r, seg0.CY - r);
+                        b.Include(seg0.CX + r, seg0.CY + r);
+                        continue;
+                    }
+                }
+
+                foreach (var segment in s.Shape)
+                {
+                    // Endpoints
+                    b.Include(segment.X1, segment.Y1);
+                    b.Include(segment.X2, segment.Y2);
+
+                    // Include arc vertex
+                    if (segment.isArc != 0)
+                        b.Include(segment.Vx, segment.Vy);
+                }
+            }
+
+            return b;
+        }
+
+        /// <summary>
+        /// Unlike GetCombinedBounds, circles are not handled as circles; only their segment
+        /// endpoints and vertices are used.
+        /// </summary>
+        public static Bounds2D GetCombinedBounds3(List<lstShape> shapes)
+        {
+            if (shapes == null || shapes.Count == 0) return Bounds2D.Empty;
+
+            var b = Bounds2D.Empty;
+
+            foreach (lstShape s in shapes)
+            {
+                if (s == null || s.Shape == null) continue;
+
+                foreach (var segment in s.Shape)
+                {
+                    b.Include(segment.X1, segment.Y1);
+                    b.Include(segment.X2, segment.Y2);
+                    if (segment.isArc != 0)
+                        b.Include(segment.Vx, segment.Vy);
+                }
+            }
+
+
+
+            return b;
+        }
+
+
+        public static Bounds2D GetCombinedBounds2(List<lstShape> shapes)
+        {
+            // The depth is raised before any check, and the finally block lowers it again on every
+            // exit, including the throws.
+            _boundsDepth++;
+
+            // This throw happens before the try, so the flag and the depth stay as the other call
+            // left them and the depth raised above is not lowered.
+            if (_inBoundsCalc)
+                throw new InvalidOperationException("RE-ENTERED GetCombinedBounds");
+            _inBoundsCalc = true;
+
+            var b = new Bounds2D();
+            b.MinX = double.MaxValue;
+            b.MinY = double.MaxValue;
+            b.MaxX = double.MinValue;
+            b.MaxY = double.MinValue;
+
+            try
+            {
+                if (_boundsDepth > 1)
+                    throw new InvalidOperationException("RE-ENTERED GetCombinedBounds (depth=" + _boundsDepth + ")");
+
+                if (shapes == null || shapes.Count == 0)
+                    return Bounds2D.Empty;
+
+
+
+                foreach (var s in shapes)
+                {
+                    if (s is null) continue;
+
+                    if (s.Shape == null || s.Shape.Count == 0)
+                        continue;
+
+                    // An all-zero bounding box is taken to mean it has not been computed yet, so a
+                    // shape whose real box is all zero gets recomputed each time.
+                    if (s.BoundingMinX == 0 &&
+                        s.BoundingMaxX == 0 &&
+                        s.BoundingMinY == 0 &&
+                        s.BoundingMaxY == 0)
+                    {
+                        s.CalculateBoundingBox();
+                    }
+
+                    b.MinX = Math.Min(b.MinX, s.BoundingMinX);
+                    b.MinY = Math.Min(b.MinY, s.BoundingMinY);
+                    b.MaxX = Math.Max(b.MaxX, s.BoundingMaxX);
+                    b.MaxY = Math.Max(b.MaxY, s.BoundingMaxY);
+                }
+
+                // If nothing valid was included, reset to empty to prevent huge geometry
+                if (b.MinX == double.MaxValue)
+                    return Bounds2D.Empty;
+
+                b.HasValue = true;
+                return b;
+            }
+            finally
+            {
+                _inBoundsCalc = false;
+                _boundsDepth--;
+            }
+        }
+
+
+        public struct Bounds2D
+        {
+            public double MinX, MinY, MaxX, MaxY;
+            public bool HasValue;
+
+            /// <summary>
+            /// Empty has HasValue false, so the first Include sets all four edges from that point.
+            /// </summary>
+            public static Bounds2D Empty => new Bounds2D { HasValue = false };
+
+            public void Reset()
+            {
+                HasValue = false;
+                MinX = MinY = MaxX = MaxY = 0.0;
+            }
+
+            public void Include(double x, double y)
+            {
+                if (!HasValue)
+                {
+                    MinX = MaxX = x;
+                    MinY = MaxY = y;
+                    HasValue = true;
+                }
+                else
+                {
+                    if (x < MinX) MinX = x;
+                    if (x > MaxX) MaxX = x;
+                    if (y < MinY) MinY = y;
+                    if (y > MaxY) MaxY = y;
+                }
+            }
+
+            /// <summary>
+            /// Width and Height return 0 when there is no value, when the result is infinite or
+            /// NaN, or when it is negative.
+            /// </summary>
+            public double Width
+            {
+                get
+                {
+                    if (!HasValue) return 0.0;
+                    double w = MaxX - MinX;
+                    if (double.IsInfinity(w) || double.IsNaN(w) || w < 0) return 0.0;
+                    return w;
+                }
+            }
+
+            public double Height
+            {
+                get
+                {
+                    if (!HasValue) return 0.0;
+                    double h = MaxY - MinY;
+                    if (double.IsInfinity(h) || double.IsNaN(h) || h < 0) return 0.0;
+                    return h;
+                }
+            }
+
+            public double Area
+            {
+                get
+                {
+                    if (!HasValue) return 0.0;
+                    double a = Width * Height;
+                    if (double.IsInfinity(a) || double.IsNaN(a)) return 0.0;
+                    return a;
+                }
+            }
+        }
+    }
+}
