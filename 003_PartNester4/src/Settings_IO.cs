@@ -892,6 +892,19 @@ namespace PartNester4
     }
 
     /// <summary>
+    /// The whole machine settings file (SettingsFolder\Machine\&lt;machine&gt;.xml). The root element
+    /// is the product name, as modMyini.XMLWriteSettings expects; its Nesting, ToolPath and CAD
+    /// sections are the classes above. Other sections (Placments, ...) are skipped on load.
+    /// </summary>
+    [XmlRoot("PartNester4")]
+    public class clsAllSettings
+    {
+        public NestingSettings Nesting = new NestingSettings();
+        public ToolPathSettings ToolPath = new ToolPathSettings();
+        public CadSettings CAD = new CadSettings();
+    }
+
+    /// <summary>
     /// StandardModule gives this class Visual Basic module semantics, so its static members can be
     /// called from VB code without qualifying them with the class name.
     /// </summary>

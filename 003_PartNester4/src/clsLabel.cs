@@ -112,7 +112,7 @@ namespace PartNester4
 
             var g = Graphics.FromImage(i);
 
-            for (j = 0; j <= frmMain.Parts.Count - 1; j++)
+            for (j = 0; j <= My.MyProject.Forms.frmMain.Parts.Count - 1; j++)
             {
                 // Clearing happens before the waste checks, so a skipped part still wipes the
                 // canvas; the next real part always starts on white.
@@ -120,19 +120,19 @@ namespace PartNester4
 
                 // A part is skipped either by its flag or by the literal name "Waste"; both checks
                 // are needed to leave it out.
-                if (frmMain.Parts[j].isWaste)
+                if (My.MyProject.Forms.frmMain.Parts[j].isWaste)
                     continue;
-                if (frmMain.Parts[j].Part_Name == "Waste")
+                if (My.MyProject.Forms.frmMain.Parts[j].Part_Name == "Waste")
                     continue;
 
-                modMisc.UpdateSplashText("Making Label " + frmMain.Parts[j].Part_Name, "");
+                modMisc.UpdateSplashText("Making Label " + My.MyProject.Forms.frmMain.Parts[j].Part_Name, "");
 
                 for (k = 0; k <= lbl.lstLabelPos.Count - 1; k++)
                 {
                     switch (lbl.lstLabelPos[k]._info)
                     {
                         case "Part_Name":
-                            g.DrawString(frmMain.Parts[j].Part_Name,
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Part_Name,
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -140,7 +140,7 @@ namespace PartNester4
                             break;
 
                         case "SheetNumber":
-                            g.DrawString(frmMain.Parts[j].SheetNumber.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].SheetNumber.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -148,7 +148,7 @@ namespace PartNester4
                             break;
 
                         case "PartRefEdge":
-                            g.DrawString(frmMain.Parts[j].PartRefEdge,
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].PartRefEdge,
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -159,7 +159,7 @@ namespace PartNester4
                             break;
 
                         case "Start_X":
-                            g.DrawString(frmMain.Parts[j].Start_X.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Start_X.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -167,7 +167,7 @@ namespace PartNester4
                             break;
 
                         case "Start_Y":
-                            g.DrawString(frmMain.Parts[j].Start_Y.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Start_Y.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -175,7 +175,7 @@ namespace PartNester4
                             break;
 
                         case "Quantity":
-                            g.DrawString(frmMain.Parts[j].Quantity.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Quantity.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -183,7 +183,7 @@ namespace PartNester4
                             break;
 
                         case "Unit_Number":
-                            g.DrawString(frmMain.Parts[j].Unit_Number.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Unit_Number.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -191,7 +191,7 @@ namespace PartNester4
                             break;
 
                         case "Material_Type":
-                            g.DrawString(frmMain.Parts[j].Material_Type,
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Material_Type,
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -199,7 +199,7 @@ namespace PartNester4
                             break;
 
                         case "Depth":
-                            g.DrawString(frmMain.Parts[j].Depth.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Depth.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -207,7 +207,7 @@ namespace PartNester4
                             break;
 
                         case "Length":
-                            g.DrawString(frmMain.Parts[j].Length.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Length.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -215,7 +215,7 @@ namespace PartNester4
                             break;
 
                         case "Width":
-                            g.DrawString(frmMain.Parts[j].Width.ToString(),
+                            g.DrawString(My.MyProject.Forms.frmMain.Parts[j].Width.ToString(),
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -225,7 +225,7 @@ namespace PartNester4
                         case "File_Name":
                             // Only the bare file name is printed; the barcode substitution below
                             // uses the full File_Name with path and extension.
-                            string s_FN = System.IO.Path.GetFileNameWithoutExtension(frmMain.Parts[j].File_Name);
+                            string s_FN = System.IO.Path.GetFileNameWithoutExtension(My.MyProject.Forms.frmMain.Parts[j].File_Name);
                             g.DrawString(s_FN,
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
@@ -242,7 +242,7 @@ namespace PartNester4
                             break;
 
                         case "AddPart":
-                            DrawPart(g, frmMain.Parts[j], lbl.lstLabelPos[k]);
+                            DrawPart(g, My.MyProject.Forms.frmMain.Parts[j], lbl.lstLabelPos[k]);
                             break;
 
                         case "AddSheet":
@@ -258,17 +258,17 @@ namespace PartNester4
                                 // (for example a part named "Depth") gets that token replaced too.
                                 // The tokens "Length" and "PartID" are not substituted here, so
                                 // they stay as literal text in the barcode.
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Part_Name", frmMain.Parts[j].Part_Name);
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("SheetNumber", frmMain.Parts[j].SheetNumber.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("PartRefEdge", frmMain.Parts[j].PartRefEdge);
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Start_X", frmMain.Parts[j].Start_X.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Start_Y", frmMain.Parts[j].Start_Y.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Quantity", frmMain.Parts[j].Quantity.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Unit_Number", frmMain.Parts[j].Unit_Number.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Material_Type", frmMain.Parts[j].Material_Type);
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Depth", frmMain.Parts[j].Depth.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Width", frmMain.Parts[j].Width.ToString());
-                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("File_Name", frmMain.Parts[j].File_Name);
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Part_Name", My.MyProject.Forms.frmMain.Parts[j].Part_Name);
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("SheetNumber", My.MyProject.Forms.frmMain.Parts[j].SheetNumber.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("PartRefEdge", My.MyProject.Forms.frmMain.Parts[j].PartRefEdge);
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Start_X", My.MyProject.Forms.frmMain.Parts[j].Start_X.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Start_Y", My.MyProject.Forms.frmMain.Parts[j].Start_Y.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Quantity", My.MyProject.Forms.frmMain.Parts[j].Quantity.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Unit_Number", My.MyProject.Forms.frmMain.Parts[j].Unit_Number.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Material_Type", My.MyProject.Forms.frmMain.Parts[j].Material_Type);
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Depth", My.MyProject.Forms.frmMain.Parts[j].Depth.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("Width", My.MyProject.Forms.frmMain.Parts[j].Width.ToString());
+                                lbl.lstLabelPos[k]._Discription = lbl.lstLabelPos[k]._Discription.Replace("File_Name", My.MyProject.Forms.frmMain.Parts[j].File_Name);
 
                                 // Always encodes as Data Matrix; the label position's _XL/_YL box
                                 // sets the drawn size, whatever pixel size getBarcode rendered at.
@@ -297,7 +297,7 @@ namespace PartNester4
                             // Draws the same value once for every JobInfo entry at the same
                             // position, so with several entries only the last one is left visible,
                             // drawn over the earlier ones.
-                            foreach (var kvp in frmMain.Parts[j].JobInfo)
+                            foreach (var kvp in My.MyProject.Forms.frmMain.Parts[j].JobInfo)
                             {
                                 switch (lbl.lstLabelPos[k]._Discription)
                                 {
@@ -322,13 +322,13 @@ namespace PartNester4
                     Console.WriteLine("The directory was created successfully.");
                 }
 
-                // Files are named by the part's index in frmMain.Parts, not by a running label
+                // Files are named by the part's index in My.MyProject.Forms.frmMain.Parts, not by a running label
                 // count, so skipped waste parts leave gaps in the numbering (for example 0.bmp,
                 // 2.bmp). A file with the same index is overwritten.
                 i.Save(WhatFile + @"\" + j.ToString() + ".bmp", System.Drawing.Imaging.ImageFormat.Bmp);
                 // One bitmap and one Graphics are reused for every part, so each stored label must
                 // be a separate copy taken before the next pass clears and redraws the canvas.
-                frmMain.Parts[j].lblImage = (Image)i.Clone(); // clone so drawing the next label doesn't change this one
+                My.MyProject.Forms.frmMain.Parts[j].lblImage = (Image)i.Clone(); // clone so drawing the next label doesn't change this one
             }
         }
 

@@ -1,4 +1,3 @@
-using MessagingToolkit.Barcode;
 using System;
 using System.Windows.Forms;
 

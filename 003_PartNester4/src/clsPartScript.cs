@@ -2,7 +2,6 @@ using System.Collections.Generic;
 using System;
 using System.Windows.Forms;
 using System.Diagnostics;
-using System.Diagnostics.Eventing.Reader;
 using PartNester4.My;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;

@@ -40,6 +40,8 @@ public class clsParts
     public bool WasteUseable;
     public bool Warning;
     public List<PartJobInfo> JobInfo;
+    public bool selected;                           // Part picked on the sheet (read by the part menu)
+    public string CutPx;                            // "True" when a waste piece is to be cut
 
     private Image _lblImage;  // Holds a built preview label image
 

@@ -2,11 +2,9 @@ using System;
 using System.Linq;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using MessagingToolkit.Barcode.Oned;
 using System.Drawing.Imaging;
 using System.Dynamic;
 using PartNester4;
-using WorkListSystem;
 using NetTopologySuite.Geometries;
 using NetTopologySuite;
 

@@ -363,7 +363,7 @@ public partial class frmMain : global::System.Windows.Forms.Form
         [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
         set
         {
-            global::System.EventHandler value_Click = new global::System.EventHandler(df);
+            global::System.EventHandler value_Click = (sender, e) => tsbArc_Click(sender, e);
             if (_tsbArc is not null)
             {
                 _tsbArc.Click -= value_Click;

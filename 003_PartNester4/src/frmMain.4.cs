@@ -467,7 +467,7 @@ namespace PartNester4
         }
         private bool IsKeyDown(System.Windows.Forms.Keys key)
         {
-            bool keyPressed = (GetAsyncKeyState(key) & 0x8000) != 0;
+            bool keyPressed = keysHeld.Contains(key);
             return keyPressed;
         }
 

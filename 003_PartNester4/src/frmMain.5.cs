@@ -219,29 +219,6 @@ namespace PartNester4
             }
         }
 
-
-        private async void DownloadAndRunInstaller(string fileUrl)
-        {
-            try
-            {
-                var httpClient = new HttpClient();
-                httpClient.Timeout = TimeSpan.FromMinutes(2);
-                var installerBytes = await httpClient.GetByteArrayAsync(fileUrl);
-                string tempPath = Path.Combine(Path.GetTempPath(), "PartNester_Update.exe");
-                File.WriteAllBytes(tempPath, installerBytes);
-
-                Process.Start(new ProcessStartInfo
-                {
-                    FileName = tempPath,
-                    UseShellExecute = true
-                });
-            }
-            catch (Exception ex)
-            {
-                MessageBox.Show("Failed to download update: " + ex.Message);
-            }
-        }
-
         private async Task IndividualPartEdit(object sender, EventArgs e)
         {
             List<clsParts> R = modExplodeGroupedParts.ExplodeGroupedPart(Parts, ClickedPartID, 20, 0.01);

@@ -199,7 +199,7 @@ public partial class frmMain : Form
 						break;
 					}
 				}
-				Parts[iPart].Shapes = RotateGeometry.RotatePart(Parts[iPart].Shapes, 90.0);
+				Parts[iPart].Shapes = RotateGeometry.RotatePart(Parts[iPart].Shapes, 90.0, 0.0, 0.0);
 				// The shift after rotation uses the bounding-box height of the shape found at the
 				// origin, or the last shape's minimum Y if none sits there.
 				Parts[iPart].Shapes = trig.movePart(Parts[iPart].Shapes, yMin, 0.0);

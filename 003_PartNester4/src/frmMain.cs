@@ -14,14 +14,10 @@ using System.Threading.Tasks;
 using System.Timers;
 using System.Windows.Forms;
 using IOPath = System.IO.Path;
-using DWf = PartNester4.DWG;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using optimal2dx_Lib;
-using PartNester4.Material;
 using PartNester4.My;
-using PartNester4.SawToolPath;
-using PartNester4.Vectric;
 
 namespace PartNester4
 {
@@ -199,14 +195,30 @@ namespace PartNester4
         [field: AccessedThroughProperty("tsUpdate")]
         private ToolStripMenuItem _tsUpdate;
 
-        [DllImport("user32.dll", EntryPoint = "GetAsyncKeyState")]
-        private static extern short GetAsyncKeyState(Keys vKey);
-
         private Cut2DX Optimization2DX1
         {
             get
             {
                 return _Optimization2DX1;
+            }
+
+            [MethodImpl(MethodImplOptions.Synchronized)]
+            set
+            {
+                if (_Optimization2DX1 is not null)
+                {
+                    _Optimization2DX1.OnFinish -= Optimization2DX1_OnFinish;
+                    _Optimization2DX1.OnProgress -= Optimization2DX1_OnProgress;
+                    _Optimization2DX1.OnAfterManualArrange -= Optimization2DX1_OnAfterManualArrange;
+                }
+
+                _Optimization2DX1 = value;
+                if (_Optimization2DX1 is not null)
+                {
+                    _Optimization2DX1.OnFinish += Optimization2DX1_OnFinish;
+                    _Optimization2DX1.OnProgress += Optimization2DX1_OnProgress;
+                    _Optimization2DX1.OnAfterManualArrange += Optimization2DX1_OnAfterManualArrange;
+                }
             }
         }
 
@@ -381,41 +393,6 @@ namespace PartNester4
             }
             catch
             {
-            }
-        }
-
-        private async Task tsUpdate_ClickAsync(object sender, EventArgs e)
-        {
-            try
-            {
-                using HttpClient client = new HttpClient();
-                client.DefaultRequestHeaders.UserAgent.ParseAdd("PINester4Updater/1.0 (+https://github.com/example-owner/nesting-app)");
-
-                var manualCheckUrl = "https://api.github.com/repos/example-owner/nesting-app/releases/latest";
-                var checkResponse = await client.GetStringAsync(manualCheckUrl);
-
-                var checkJson = JsonDocument.Parse(checkResponse);
-                var checkRoot = checkJson.RootElement;
-                string checkVersion = checkRoot.GetProperty("tag_name").GetString().TrimStart('v', 'V');
-
-                Version currentCheck = new Version("1.14.240.71");
-                Version checkLatest = new Version(checkVersion);
-
-                if (checkLatest > currentCheck)
-                {
-                    MessageBox.Show($"A new version ({checkVersion}) is available!\nPlease restart the app to install.",
-                        "Update Available", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                }
-                else
-                {
-                    MessageBox.Show($"You are already using the latest version ({currentCheck}).",
-                        "Up to Date", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                }
-            }
-            catch (Exception ex)
-            {
-                MessageBox.Show("Manual update check failed:\n" + ex.Message, "Error",
-                    MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 

@@ -93,9 +93,6 @@ namespace PartNester4
 			InitializeComponent();
 		}
 
-        [DllImport("user32.dll")]
-        private static extern short GetAsyncKeyState(Keys vKey);
-
         //Form overrides dispose to clean up the component list.
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing)
@@ -2109,9 +2106,8 @@ namespace PartNester4
 
 		private bool IsKeyDown(Keys key)
 		{
-			// The high bit 0x8000 of GetAsyncKeyState is set while the key is held down at the
-			// moment of the call.
-			bool result = (GetAsyncKeyState(key) & 0x8000) != 0;
+			// The main window, which holds this pane, keeps the keys held down at the moment of the call.
+			bool result = PartNester4.My.MyProject.Forms.frmMain.keysHeld.Contains(key);
 			return result;
 		}
 

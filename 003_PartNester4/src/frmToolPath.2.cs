@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using PartNester4.My;
-using WorkListSystem;
 
 
 namespace PartNester4
@@ -589,7 +588,7 @@ namespace PartNester4
             // Distinct keeps each layer name once, in the order it is first found across parts.
             var lyrs = MyProject.Forms.frmMain.Parts
                         .SelectMany(p => p.Shapes)
-                        .Select(s => s.layer)
+                        .Select(s => s.LayerName)
                         .Where(layer => layer != "Profile" && layer != "ToolPath" && layer != "unknown")
                         .Distinct()
                         .ToList();
@@ -608,7 +607,7 @@ namespace PartNester4
                     lo = new layerorder();
                     lo.LayerName = lyrs[i];
                     lo.cutOrder = LayerTemps[lyrs[i]].CutOrder;
-                    lo.IsChecked = LayerTemps[lyrs[i]].CutLayer != System.Windows.Forms.CheckState.Unchecked;
+                    lo.IsChecked = (System.Windows.Forms.CheckState)LayerTemps[lyrs[i]].CutLayer != System.Windows.Forms.CheckState.Unchecked;
                     order.Add(lo);
                 }
 

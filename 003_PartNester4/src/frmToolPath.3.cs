@@ -7,14 +7,13 @@ using System.IO;
 using System.Text;
 using System.Xml;
 using System.Xml.Serialization;
-using MessagingToolkit.Barcode;
 using NetTopologySuite.Geometries;
 
 namespace PartNester4;
 
 public partial class frmToolPath : Form
 {
-    public void calculateToolPaths(string WhatFile, bool CalulateOnly)
+    public void calculateToolPaths(string WhatFile, bool CalulateOnly = false)
     {
         modMyini.ErrorSub = "calculateToolPaths";
         wrkCalulateOnly = CalulateOnly;
@@ -296,18 +295,18 @@ public partial class frmToolPath : Form
                                             // spacing. On side 2 the shift is zero and the holes
                                             // are mirrored in Y or X depending on flipOpt.
                                             TrimAmount = modMisc.mySettings.Nesting.Edge_Spacing / 2.0;
-                                            TransformDrillBankInPlace(drillBank, TrimAmount, TrimAmount, FlipX: false, FlipY: false);
+                                            TransformDrillBankInPlace(drillBank, TrimAmount, TrimAmount, mirrorX: false, mirrorY: false);
                                         }
                                         else
                                         {
                                             TrimAmount = 0.0;
                                             if (flipOpt == 1)
                                             {
-                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, FlipX: false, FlipY: true);
+                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, mirrorX: false, mirrorY: true);
                                             }
                                             else
                                             {
-                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, FlipX: true, FlipY: false);
+                                                TransformDrillBankInPlace(drillBank, 0.0 - TrimAmount, 0.0 - TrimAmount, mirrorX: true, mirrorY: false);
                                             }
                                         }
                                     }

@@ -126,7 +126,7 @@ namespace PartNester4
                     }
                 }
 
-                if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.ClimbCut)
+                if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Climb)
                 {
                     if (pd == 1)
                     {
@@ -205,7 +205,7 @@ namespace PartNester4
                 {
                     l[k].Shape = trig.Changedirection(l[k].Shape);
                 }
-                if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.ClimbCut & pd == 1)
+                if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Climb & pd == 1)
                 {
                     l[k].Shape = trig.Changedirection(l[k].Shape);
                 }

@@ -2,7 +2,6 @@ using Microsoft.VisualBasic.CompilerServices;
 using NetTopologySuite.Geometries;
 using NetTopologySuite.Operation.OverlayNG;
 using NetTopologySuite.Precision;
-using PartNester4.WorkListTypes;
 using System;
 using System.Collections.Generic;
 using System.Linq;

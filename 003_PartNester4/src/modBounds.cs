@@ -1,5 +1,4 @@
 using Microsoft.VisualBasic.CompilerServices;
-using PartNester4.WorkListTypes;
 using System;
 using System.Collections.Generic;
 using System.Linq;
