@@ -1,0 +1,40 @@
+using System;
+using System.IO;
+using System.Windows.Forms;
+
+namespace PartNester4.Tests
+{
+    /// <summary>
+    /// Seeds the program's settings folder (Application.CommonAppDataPath) from 003_PartNester4/settings
+    /// as start.sh does: every file the folder lacks is copied, files already there are kept.
+    /// </summary>
+    internal static class SettingsSeed
+    {
+        private static readonly object Gate = new object();
+        private static bool done;
+
+        public static string Folder => Application.CommonAppDataPath;
+
+        public static void Ensure()
+        {
+            lock (Gate)
+            {
+                if (done)
+                    return;
+                string dir = AppDomain.CurrentDomain.BaseDirectory;
+                while (!File.Exists(Path.Combine(dir, "settings", "Machine.xml")))
+                    dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar)) ?? throw new DirectoryNotFoundException("003_PartNester4/settings");
+                string source = Path.Combine(dir, "settings");
+                foreach (string file in Directory.GetFiles(source, "*", SearchOption.AllDirectories))
+                {
+                    string target = Path.Combine(Folder, file.Substring(source.Length + 1));
+                    Directory.CreateDirectory(Path.GetDirectoryName(target));
+                    if (!File.Exists(target))
+                        File.Copy(file, target);
+                }
+                Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Downloads"));
+                done = true;
+            }
+        }
+    }
+}
