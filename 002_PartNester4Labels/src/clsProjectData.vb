@@ -15,7 +15,7 @@ End Class
 Public Class MaterialOfType
     Public PartSpacing As Double
     Public CanRotate As Boolean
-    Public k As New List(Of clsSheet)
+    <XmlArray("cv")> Public k As New List(Of clsSheet)
     Public CollectSaw As Boolean = False
     Public orign As Integer = 1
     Public OffsetX As Double = 0.0

@@ -246,6 +246,7 @@ Public Class clsXYZ
         new_XYZ.ArcLength = Me.ArcLength
         new_XYZ.isArc = Me.isArc  ' 0=no arc, 1=circle, 2=true arc segment
         new_XYZ.ArcDir = Me.ArcDir     ' 1=CCW, -1=CW
+        new_XYZ.LayerName = Me.LayerName
 
         new_XYZ.Length = Me.Length
 

@@ -19,6 +19,7 @@ Public Class lstShape
     Public LayerName As String
     Public isToolPath As Boolean
     Public ID As System.Guid = System.Guid.NewGuid()
+    Public Side As Integer = 1
 
     Public Property IsPerimeter As Boolean = False
 
@@ -172,6 +173,8 @@ Public Class lstShape
         Dim new_lstshape As New lstShape
         new_lstshape.isclosed = Me.isclosed
         new_lstshape.isCircle = Me.isCircle
+        new_lstshape.isDrill = Me.isDrill
+        new_lstshape.Side = Me.Side
         new_lstshape.PolyDir = Me.PolyDir
         new_lstshape.LayerName = Me.LayerName
         new_lstshape.isToolPath = Me.isToolPath
