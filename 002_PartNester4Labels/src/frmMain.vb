@@ -18,7 +18,7 @@ Public Class frmMain
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         MyResize()
-        PrintDocument1.PrinterSettings.PrinterName = PrinterName
+        If PrinterSettings.InstalledPrinters.Cast(Of String).Contains(PrinterName) Then PrintDocument1.PrinterSettings.PrinterName = PrinterName
 
         Dim args As String() = Environment.GetCommandLineArgs()
         ' args(0) is the program path; a first argument is taken as a project file to open on
@@ -114,6 +114,7 @@ Public Class frmMain
         Me.usedMaterials = projData.Materials
         usedMaterials.RebuildDictionary()
         Me.Waste = projData.Waste
+        SelectedPart = Nothing
 
 
         cboMaterial.Items.Clear()
@@ -296,8 +297,8 @@ Public Class frmMain
                                     segTrans.CX = center.X
                                     segTrans.CY = center.Y
 
-                                    ' choose pen (warning or normal)
-                                    Dim pn As Pen = If(p.Warning, warningPen, pen)
+                                    ' choose pen (printed or normal)
+                                    Dim pn As Pen = If(p.Printed, warningPen, pen)
                                     ' draw arc
                                     DrawArcAsSegments(g, pn, segTrans, SheetY, Scale, margin, 20)
                                 Else
@@ -474,7 +475,7 @@ Public Class frmMain
         ' Parts are tested in list order and the first rectangle holding the point wins, so
         ' overlapping rectangles resolve to the earlier part.
         For Each p In Me.Parts
-            If p.SheetNumber <> sheetNo Then Continue For
+            If p.SheetNumber <> sheetNo OrElse p.Part_Name = "Waste" Then Continue For
             If IsHoveringPart(mouseMachine, p) Then
                 ' matched => maybe do something on click
 
@@ -501,7 +502,7 @@ Public Class frmMain
         Dim mouseMachine As PointF = SheetToMachine(p2.X, p2.Y, SheetX, SheetY, orign, offsetX, offsetY)
         Dim sheetNo As Integer = upSheetcnt.Value
         For Each p In Me.Parts
-            If p.SheetNumber <> sheetNo Then Continue For
+            If p.SheetNumber <> sheetNo OrElse p.Part_Name = "Waste" Then Continue For
             If IsHoveringPart(mouseMachine, p) Then
                 ' matched => maybe do something on click
 
@@ -613,8 +614,8 @@ Public Class frmMain
     Private Sub MyPrint()
 
         If SelectedPart Is Nothing Then Exit Sub
-        Dim sheetNo As Integer = upSheetcnt.Value
-        Dim matName As String = cboMaterial.Text
+        Dim sheetNo As Integer = SelectedPart.SheetNumber
+        Dim matName As String = SelectedPart.Material_Type
         ' The next number is one more than the highest already given on this sheet and material,
         ' so reprinting a part gives it a new number.
         Dim numIdx As Integer = Me.Parts.
@@ -627,6 +628,8 @@ Public Class frmMain
         ' throws.
         SelectedPart.Printed = True
         SelectedPart.PrintNumber = numIdx + 1
+        PrintNumber = SelectedPart.PrintNumber
+        picLabel.Image = SelectedPart.lblImage
         DrawParts(upSheetcnt.Value)
         Try
             PrintDocument1.Print()
@@ -654,13 +657,15 @@ Public Class frmMain
 
         ' Prints whatever picLabel holds at this moment, so the label must be placed there before
         ' Print is called.
-        Dim labilb2 As Image = picLabel.Image
+        Dim labilb2 As Image = CType(picLabel.Image.Clone(), Image)
+        labilb2.RotateFlip([Enum].Parse(GetType(RotateFlipType), modMyini.XMLReadSetting("Layout", "Rotation", "RotateNoneFlipNone", "")))
         Dim LdpiX As Integer = modMyini.XMLReadSetting("Layout", "DPIx", "300", "")
         Dim LdpiY As Integer = modMyini.XMLReadSetting("Layout", "DPIy", "150", "")
 
         ' The two settings are used as width and height in page units. At the default unit of
         ' hundredths of an inch, 300 by 150 is 3 by 1.5 inches.
         e.Graphics.DrawImage(labilb2, 0, 0, LdpiX, LdpiY)
+        If CBool(modMyini.XMLReadSetting("Print", "PrinterOrder", "1", "")) Then e.Graphics.DrawString(CStr(PrintNumber), New Font("Arial", 14, FontStyle.Bold), Brushes.Black, LdpiX, 0, New StringFormat With {.Alignment = StringAlignment.Far})
 
     End Sub
 
@@ -668,7 +673,7 @@ Public Class frmMain
         frmSettings.ShowDialog()
         ' Re-read after the dialog closes, so a printer chosen there is used for the next print.
         PrinterName = modMyini.XMLReadSetting("Print", "Printer", "None", "")
-        PrintDocument1.PrinterSettings.PrinterName = PrinterName
+        If PrinterSettings.InstalledPrinters.Cast(Of String).Contains(PrinterName) Then PrintDocument1.PrinterSettings.PrinterName = PrinterName
     End Sub
 
     Private Sub cboMaterial_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMaterial.SelectedIndexChanged
@@ -693,15 +698,20 @@ Public Class frmMain
         ' Numbers restart at 1 in list order and overwrite any earlier numbers on this sheet. Each
         ' label is put in picLabel before its own Print call, and afterwards picLabel shows the
         ' last part's label.
-        For Each p In sheetParts
-            numIdx += 1
+        Try
+            For Each p In sheetParts
+                numIdx += 1
 
-            picLabel.Image = p.lblImage
-            p.Printed = True
-            p.PrintNumber = numIdx
-            PrintDocument1.Print()
+                picLabel.Image = p.lblImage
+                p.Printed = True
+                p.PrintNumber = numIdx
+                PrintNumber = numIdx
+                PrintDocument1.Print()
 
-        Next
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
 
         DrawParts(upSheetcnt.Value)
     End Sub
