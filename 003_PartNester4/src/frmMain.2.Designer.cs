@@ -537,19 +537,9 @@ namespace PartNester4
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler handler = this.SplitContainer1_DpiChangedBeforeParent;
-                var withEventsField = _SplitContainer1;
-                if (withEventsField != null)
-                {
-                    withEventsField.DpiChangedBeforeParent -= handler;
-                }
-
+                // DpiChangedBeforeParent (its handler SplitContainer1_DpiChangedBeforeParent is empty) is not
+                // hooked: Mono's Windows Forms has no such event, and the call fails when the setter runs.
                 _SplitContainer1 = value;
-                withEventsField = _SplitContainer1;
-                if (withEventsField != null)
-                {
-                    withEventsField.DpiChangedBeforeParent += handler;
-                }
             }
         }
 

@@ -31,7 +31,8 @@ namespace PartNester4
 
         /// <summary>
         /// Lays out the sheet view and, right of it, the tool-path and part-info panes that their
-        /// check boxes show. With both hidden the sheet view takes the whole width.
+        /// check boxes show. With both hidden the sheet view takes the whole width. The sheet is
+        /// then fitted to the view's new size.
         /// </summary>
         private void myResize()
         {
@@ -50,6 +51,7 @@ namespace PartNester4
             SplitContainer1.Panel2Collapsed = paneWidth == 0;
             if (paneWidth > 0)
                 SplitContainer1.SplitterDistance = Math.Max(SplitContainer1.Panel1MinSize, SplitContainer1.Width - paneWidth - SplitContainer1.SplitterWidth - 2);
+            SheetViewerControl1.FitToScreen(20);
         }
 
         /// <summary>
