@@ -62,6 +62,7 @@ namespace PartNester4
         private bool _panning;
         private bool _invalidatePending;
         private PointF? _measureP1, _measureP2;
+        private int _fitMargin = -1;           // the margin of the last FitToScreen, kept while the user neither zooms nor pans
         private const int PickPixels = 6;
 
         public SheetViewerControl()
@@ -148,6 +149,7 @@ namespace PartNester4
             _scale = Math.Min(cw / w, ch / h);
             _originX = minX - (ClientSize.Width / _scale - w) / 2.0;
             _originY = minY - (ClientSize.Height / _scale - h) / 2.0;
+            _fitMargin = marginPx;
             InvalidateQueued();
         }
 
@@ -165,6 +167,7 @@ namespace PartNester4
         {
             var w = ScreenToWorld(screen);
             _scale = Math.Max(1e-4, Math.Min(_scale * factor, 1e5));
+            _fitMargin = -1;
             _originX = w.X - screen.X / _scale;
             _originY = w.Y - (ClientSize.Height - screen.Y) / _scale;
             InvalidateQueued();
@@ -465,10 +468,49 @@ namespace PartNester4
 
         private void DrawRubberBand(Graphics g, Font font)
         {
-            if (_measureP1.HasValue && _measureP2.HasValue && _drawMode == DrawMode.Measure)
+            if (_drawMode == DrawMode.Measure && _clicks.Count == 0 && _measureP1.HasValue)
             {
-                var p1 = _measureP1.Value; var p2 = _measureP2.Value;
-                g.DrawLine(Pens.DarkCyan, WorldToScreen(p1.X, p1.Y), WorldToScreen(p2.X, p2.Y));
+                var m1 = _measureP1.Value; var m2 = _measureP2.Value;
+                g.DrawLine(Pens.DarkCyan, WorldToScreen(m1.X, m1.Y), WorldToScreen(m2.X, m2.Y));
+                var t = WorldToScreen((m1.X + m2.X) / 2, (m1.Y + m2.Y) / 2);
+                g.DrawString(Math.Round(Dist(m1, m2), 4).ToString(), font, Brushes.DarkCyan, t);
+            }
+            if (_clicks.Count == 0) return;
+            var cur = OrthoMode ? Ortho(_clicks[_clicks.Count - 1], _mouseWorld) : _mouseWorld;
+            var pts = _clicks.Concat(new[] { cur }).Select(p => WorldToScreen(p.X, p.Y)).ToArray();
+            using (var pen = new Pen(Color.DarkCyan) { DashStyle = DashStyle.Dash })
+            {
+                switch (_drawMode)
+                {
+                    case DrawMode.Rectangle:
+                        g.DrawRectangle(pen, Math.Min(pts[0].X, pts[1].X), Math.Min(pts[0].Y, pts[1].Y), Math.Abs(pts[1].X - pts[0].X), Math.Abs(pts[1].Y - pts[0].Y));
+                        break;
+                    case DrawMode.Circle:
+                        float r = (float)Math.Sqrt((pts[1].X - pts[0].X) * (pts[1].X - pts[0].X) + (pts[1].Y - pts[0].Y) * (pts[1].Y - pts[0].Y));
+                        g.DrawEllipse(pen, pts[0].X - r, pts[0].Y - r, 2 * r, 2 * r);
+                        break;
+                    case DrawMode.Arc:
+                        if (_clicks.Count == 2 && ArcThrough(_clicks[0], cur, _clicks[1]) is clsXYZ arc)
+                            DrawSegment(g, new lstShape(), arc, pen);
+                        else
+                            g.DrawLines(pen, pts);
+                        break;
+                    case DrawMode.Move:
+                    case DrawMode.Copy:
+                        g.DrawLine(pen, pts[0], pts[1]);
+                        double dx = cur.X - _clicks[0].X, dy = cur.Y - _clicks[0].Y;
+                        foreach (var s in _selectedShapes)
+                            foreach (var seg in s.Shape)
+                            {
+                                var c = seg.Clone();
+                                c.X1 += dx; c.X2 += dx; c.Y1 += dy; c.Y2 += dy; c.CX += dx; c.CY += dy;
+                                DrawSegment(g, s, c, pen);
+                            }
+                        break;
+                    default:
+                        g.DrawLines(pen, pts);
+                        break;
+                }
             }
         }
         #endregion
@@ -477,6 +519,18 @@ namespace PartNester4
         protected override bool IsInputKey(Keys keyData)
         {
             return true;
+        }
+
+        protected override void OnResize(EventArgs e)
+        {
+            base.OnResize(e);
+            if (_fitMargin >= 0) FitToScreen(_fitMargin);
+        }
+
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Enter) FinishPolyline();
+            base.OnKeyDown(e);
         }
 
         protected override void OnMouseWheel(MouseEventArgs e)
@@ -492,6 +546,11 @@ namespace PartNester4
             {
                 _panning = true;
                 _panStart = e.Location;
+            }
+            else if (e.Button == MouseButtons.Right && _drawMode == DrawMode.Polyline)
+            {
+                FinishPolyline();
+                InvalidateQueued();
             }
             else if (e.Button == MouseButtons.Left)
             {
@@ -514,6 +573,7 @@ namespace PartNester4
                 _originX -= (e.X - _panStart.X) / _scale;
                 _originY += (e.Y - _panStart.Y) / _scale;
                 _panStart = e.Location;
+                _fitMargin = -1;
                 InvalidateQueued();
             }
             var w = ScreenToWorld(e.Location);
@@ -541,23 +601,138 @@ namespace PartNester4
 
         private void DrawClick(PointF p)
         {
+            if (OrthoMode && _clicks.Count > 0) p = Ortho(_clicks[_clicks.Count - 1], p);
             _clicks.Add(p);
-            if (_drawMode == DrawMode.Measure && _clicks.Count == 2)
+            switch (_drawMode)
             {
-                var p1 = _clicks[0]; var p2 = _clicks[1];
-                _measureP1 = p1; _measureP2 = p2;
-                _clicks.Clear();
-                double dx = p2.X - p1.X, dy = p2.Y - p1.Y;
-                MeasureCompleted?.Invoke(Math.Sqrt(dx * dx + dy * dy), dx, dy, p1, p2);
+                case DrawMode.Measure:
+                    if (_clicks.Count < 2) return;
+                    var p1 = _clicks[0]; var p2 = _clicks[1];
+                    _measureP1 = p1; _measureP2 = p2;
+                    _clicks.Clear();
+                    double mx = p2.X - p1.X, my = p2.Y - p1.Y;
+                    MeasureCompleted?.Invoke(Math.Sqrt(mx * mx + my * my), mx, my, p1, p2);
+                    return;
+                case DrawMode.Move:
+                case DrawMode.Copy:
+                    if (_clicks.Count < 2) return;
+                    double dx = _clicks[1].X - _clicks[0].X, dy = _clicks[1].Y - _clicks[0].Y;
+                    bool copy = _drawMode == DrawMode.Copy;
+                    _clicks.Clear();
+                    _drawMode = DrawMode.None;
+                    MoveCompleted?.Invoke(dx, dy, copy);
+                    return;
+                case DrawMode.Line:
+                case DrawMode.Rectangle:
+                case DrawMode.Circle:
+                    if (_clicks.Count == 2) FinishShape(false);
+                    return;
+                case DrawMode.Arc:
+                    if (_clicks.Count == 3) FinishShape(false);
+                    return;
+                case DrawMode.Polyline:
+                    // A click on the first point closes the outline.
+                    if (_clicks.Count > 3 && Dist(_clicks[0], p) <= PickPixels / _scale)
+                    {
+                        _clicks.RemoveAt(_clicks.Count - 1);
+                        FinishShape(true);
+                    }
+                    return;
             }
-            else if ((_drawMode == DrawMode.Move || _drawMode == DrawMode.Copy) && _clicks.Count == 2)
+        }
+
+        private static double Dist(PointF a, PointF b)
+        {
+            return Math.Sqrt((a.X - b.X) * (a.X - b.X) + (a.Y - b.Y) * (a.Y - b.Y));
+        }
+
+        private static PointF Ortho(PointF from, PointF to)
+        {
+            return Math.Abs(to.X - from.X) >= Math.Abs(to.Y - from.Y) ? new PointF(to.X, from.Y) : new PointF(from.X, to.Y);
+        }
+
+        /// <summary>Ends a polyline (Enter or right click); other modes finish by themselves.</summary>
+        public void FinishPolyline()
+        {
+            if (_drawMode == DrawMode.Polyline && _clicks.Count >= 2) FinishShape(false);
+        }
+
+        /// <summary>Turns the clicked points into a lstShape on the part under the first click.</summary>
+        private void FinishShape(bool closed)
+        {
+            var pts = _clicks.ToList();
+            _clicks.Clear();
+            var part = PartAt(pts[0].X, pts[0].Y);
+            if (part == null) return;
+            var shape = new lstShape { LayerName = string.IsNullOrEmpty(CurrentLayer) ? "Draw" : CurrentLayer, isclosed = closed };
+            switch (_drawMode)
             {
-                double dx = _clicks[1].X - _clicks[0].X, dy = _clicks[1].Y - _clicks[0].Y;
-                bool copy = _drawMode == DrawMode.Copy;
-                _clicks.Clear();
-                _drawMode = DrawMode.None;
-                MoveCompleted?.Invoke(dx, dy, copy);
+                case DrawMode.Rectangle:
+                    var c = new[] { pts[0], new PointF(pts[1].X, pts[0].Y), pts[1], new PointF(pts[0].X, pts[1].Y) };
+                    if (c[0].X == c[2].X || c[0].Y == c[2].Y) return;
+                    for (int i = 0; i < 4; i++) shape.Shape.Add(Line(c[i], c[(i + 1) % 4], shape.LayerName));
+                    shape.isclosed = true;
+                    break;
+                case DrawMode.Circle:
+                    double r = Dist(pts[0], pts[1]);
+                    if (r <= 0) return;
+                    shape.Shape.Add(new clsXYZ { X1 = pts[0].X + r, Y1 = pts[0].Y, X2 = pts[0].X - r, Y2 = pts[0].Y, CX = pts[0].X, CY = pts[0].Y, Radius = r, StartAngle = 0, EndAngle = 360, ArcLength = 2 * Math.PI * r, LayerName = shape.LayerName });
+                    shape.isCircle = true;
+                    shape.isclosed = true;
+                    break;
+                case DrawMode.Arc:
+                    var arc = ArcThrough(pts[0], pts[2], pts[1]);
+                    if (arc == null) return;
+                    arc.LayerName = shape.LayerName;
+                    shape.Shape.Add(arc);
+                    break;
+                default: // Line, Polyline
+                    for (int i = 0; i + 1 < pts.Count; i++) shape.Shape.Add(Line(pts[i], pts[i + 1], shape.LayerName));
+                    if (closed) shape.Shape.Add(Line(pts[pts.Count - 1], pts[0], shape.LayerName));
+                    if (shape.Shape.Count == 0) return;
+                    break;
             }
+            shape.setBounding_box();
+            BeforeEdit();
+            part.Shapes.Add(shape);
+            _selectedShapes.Clear();
+            _selectedSegments.Clear();
+            _selectedShapes.Add(shape);
+            InvalidateQueued();
+        }
+
+        private static clsXYZ Line(PointF a, PointF b, string layer)
+        {
+            return new clsXYZ { X1 = a.X, Y1 = a.Y, X2 = b.X, Y2 = b.Y, LayerName = layer };
+        }
+
+        /// <summary>The arc from a to b through m (null when the three points lie on a line).</summary>
+        public static clsXYZ ArcThrough(PointF a, PointF m, PointF b)
+        {
+            double d = 2 * (a.X * (m.Y - b.Y) + m.X * (b.Y - a.Y) + b.X * (a.Y - m.Y));
+            if (Math.Abs(d) < 1e-12) return null;
+            double a2 = a.X * a.X + a.Y * a.Y, m2 = m.X * m.X + m.Y * m.Y, b2 = b.X * b.X + b.Y * b.Y;
+            double cx = (a2 * (m.Y - b.Y) + m2 * (b.Y - a.Y) + b2 * (a.Y - m.Y)) / d;
+            double cy = (a2 * (b.X - m.X) + m2 * (a.X - b.X) + b2 * (m.X - a.X)) / d;
+            double r = Math.Sqrt((a.X - cx) * (a.X - cx) + (a.Y - cy) * (a.Y - cy));
+            // The turn a -> m -> b is left (counter-clockwise) when the cross product is positive.
+            int dir = (m.X - a.X) * (b.Y - a.Y) - (m.Y - a.Y) * (b.X - a.X) > 0 ? 1 : -1;
+            var seg = new clsXYZ
+            {
+                X1 = a.X, Y1 = a.Y, X2 = b.X, Y2 = b.Y, CX = cx, CY = cy, Radius = r, isArc = 1, ArcDir = dir,
+                StartAngle = Math.Atan2(a.Y - cy, a.X - cx) * 180 / Math.PI,
+                EndAngle = Math.Atan2(b.Y - cy, b.X - cx) * 180 / Math.PI,
+                Vx = m.X, Vy = m.Y
+            };
+            seg.ArcLength = Math.Abs(Sweep(seg)) * Math.PI / 180 * r;
+            return seg;
+        }
+
+        /// <summary>Lets the main form keep its undo snapshot before the viewer changes a part.</summary>
+        private void BeforeEdit()
+        {
+            var main = My.MyProject.Forms.m_frmMain;
+            if (main != null && ReferenceEquals(main.SheetViewerControl1, this)) main.SaveUndoSnapshot();
         }
         #endregion
     }
