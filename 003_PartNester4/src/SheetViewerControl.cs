@@ -197,9 +197,16 @@ namespace PartNester4
         {
             _selectedShapes.Clear();
             _selectedSegments.Clear();
+            MarkSelected(part);
             if (part != null)
                 _selectedShapes.AddRange(part.Shapes.Where(s => !s.isToolPath));
             InvalidateQueued();
+        }
+
+        /// <summary>clsParts.selected names the part the part menu acts on.</summary>
+        private void MarkSelected(clsParts part)
+        {
+            foreach (var p in _parts) p.selected = ReferenceEquals(p, part);
         }
 
         /// <summary>Selects every shape of the sheet on the given layer.</summary>
@@ -323,7 +330,7 @@ namespace PartNester4
         public SnapResult Snap(double x, double y)
         {
             var res = new SnapResult { WorldPosition = new PointF((float)x, (float)y) };
-            double tol = 2 * PickPixels / _scale, best = tol;
+            double tol = 1.5 * PickPixels / _scale, best = tol;
             foreach (var p in PartsOnSheet())
                 foreach (var s in p.Shapes)
                 {
@@ -552,10 +559,12 @@ namespace PartNester4
                 FinishPolyline();
                 InvalidateQueued();
             }
-            else if (e.Button == MouseButtons.Left)
+            else if (e.Button == MouseButtons.Left || (e.Button == MouseButtons.Right && _drawMode == DrawMode.None))
             {
+                // A right click picks too, so the part menu acts on the part under the cursor.
                 var w = ScreenToWorld(e.Location);
-                ClickWorld(w.X, w.Y, (ModifierKeys & (Keys.Control | Keys.Shift)) != 0);
+                if (e.Button == MouseButtons.Left || !_selectedShapes.Any(s => PartAt(w.X, w.Y)?.Shapes.Contains(s) == true))
+                    ClickWorld(w.X, w.Y, e.Button == MouseButtons.Left && (ModifierKeys & (Keys.Control | Keys.Shift)) != 0);
             }
             base.OnMouseDown(e);
         }
@@ -592,7 +601,10 @@ namespace PartNester4
             var snap = Snap(x, y);
             var part = PartAt(x, y);
             if (_drawMode == DrawMode.None)
+            {
                 PickAt(x, y, add);
+                MarkSelected(part);
+            }
             else
                 DrawClick(snap.WorldPosition);
             InvalidateQueued();
@@ -664,7 +676,7 @@ namespace PartNester4
             _clicks.Clear();
             var part = PartAt(pts[0].X, pts[0].Y);
             if (part == null) return;
-            var shape = new lstShape { LayerName = string.IsNullOrEmpty(CurrentLayer) ? "Draw" : CurrentLayer, isclosed = closed };
+            var shape = new lstShape { LayerName = string.IsNullOrEmpty(CurrentLayer) ? "Draw" : CurrentLayer, isclosed = closed, Side = 1 };
             switch (_drawMode)
             {
                 case DrawMode.Rectangle:

@@ -127,11 +127,12 @@ namespace PartNester4
             if (UndoHistory.Count == 0) return;
             var state = UndoHistory[UndoHistory.Count - 1];
             UndoHistory.RemoveAt(UndoHistory.Count - 1);
+            int clicked = Parts.IndexOf(ClickPart);
             Parts.Clear();
             Parts.AddRange((List<clsParts>)state.Parts);
             Waste.Clear();
             Waste.AddRange((List<clsParts>)state.Waste);
-            ClickPart = null;
+            ClickPart = clicked >= 0 && clicked < Parts.Count ? Parts[clicked] : null;
             SheetViewerControl1.CurrentDrawMode = SheetViewerControl.DrawMode.None;
             SheetViewerControl1.ClearSelection();
             MyProject.Forms.frmPartInfo.refreasPartList();

@@ -2534,10 +2534,10 @@ namespace PartNester4
 			var originalPart = PartNester4.My.MyProject.Forms.frmMain.Parts.FirstOrDefault(x => x.PartID == listOfValidParts[RightClickIndex].PartID);
 			// The exploded parts are added before the original is removed, and the list is rebuilt
 			// at the end so its rows line up with Parts again.
+			PartNester4.My.MyProject.Forms.frmMain.SaveUndoSnapshot();
 			PartNester4.My.MyProject.Forms.frmMain.Parts.AddRange(newParts);
 			if (originalPart != null)
 			{
-				PartNester4.My.MyProject.Forms.frmMain.SaveUndoSnapshot();
 				PartNester4.My.MyProject.Forms.frmMain.Parts.Remove(originalPart);
 			}
 			
