@@ -608,7 +608,9 @@ namespace PartNester4
             else
                 DrawClick(snap.WorldPosition);
             InvalidateQueued();
-            MouseWorldPositionClicked?.Invoke(x, y, part?.PartID ?? Guid.Empty, snap);
+            // A click that feeds a draw mode is no pick, so the part info stays on the part being edited.
+            if (_drawMode == DrawMode.None && _clicks.Count == 0)
+                MouseWorldPositionClicked?.Invoke(x, y, part?.PartID ?? Guid.Empty, snap);
         }
 
         private void DrawClick(PointF p)

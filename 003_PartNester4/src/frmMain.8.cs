@@ -42,7 +42,8 @@ namespace PartNester4
                     seg.X1 += dx; seg.X2 += dx; seg.Y1 += dy; seg.Y2 += dy;
                     if (seg.isArc != 0) { seg.CX += dx; seg.CY += dy; seg.Vx += dx; seg.Vy += dy; }
                 }
-                foreach (var p in Parts.Where(p => p.Shapes.Any(s => s.IsPerimeter && shapes.Contains(s))))
+                var moved = Parts.Where(p => p.Shapes.Any(s => s.IsPerimeter && shapes.Contains(s))).ToList();
+                foreach (var p in moved)
                 {
                     trig.LowerLeft(p);
                     if (ReferenceEquals(p, ClickPart))
@@ -51,8 +52,24 @@ namespace PartNester4
                         MyProject.Forms.frmPartInfo.txtStartY.Text = Math.Round(p.Start_Y, 3).ToString();
                     }
                 }
+                if (moved.Count > 0) RebuildWaste();
             }
             SheetViewerControl1.InvalidateQueued();
+        }
+
+        // The waste of every sheet, found again after parts moved (as a part delete does).
+        private void RebuildWaste()
+        {
+            Waste.Clear();
+            foreach (var key in usedMaterials.Sheets.Keys.ToList())
+            {
+                NestingMaterialKey = key;
+                for (int i = 0; i < usedMaterials.Sheets[key].cv.Count; i++)
+                {
+                    var sheet = usedMaterials.Sheets[key].cv[i];
+                    SetWaste(i + 1, key, sheet.SheetX, sheet.SheetY, sheet.SheetZ);
+                }
+            }
         }
 
         private void SheetViewerControl1_KeyDown(object sender, KeyEventArgs e)
