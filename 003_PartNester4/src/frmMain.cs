@@ -342,7 +342,8 @@ namespace PartNester4
                 using HttpClient client = new HttpClient();
                 client.DefaultRequestHeaders.UserAgent.ParseAdd("PINester4Updater/1.0 (+https://github.com/example-owner/nesting-app)");
 
-                var apiUrl = "https://api.github.com/repos/example-owner/nesting-app/releases/latest";
+                // The release feed comes from the settings (Update/ReleaseUrl) when they name one.
+                var apiUrl = modMyini.XMLReadSetting("Update", "ReleaseUrl", "https://api.github.com/repos/example-owner/nesting-app/releases/latest");
                 var response = await client.GetStringAsync(apiUrl);
 
                 var json = JsonDocument.Parse(response);
