@@ -2,9 +2,7 @@ Public Class frmGlobalSettings
 
 
     Private Sub frmGlobalSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' A missing key shows .1875, not the designer's .125, because loading always overwrites
-        ' the box.
-        txtBitAllowance.Text = XMLReadSetting("GlobalSettings", "BitAllowance", ".1875", "")
+        txtBitAllowance.Text = XMLReadSetting("GlobalSettings", "BitAllowance", ".125", "")
         txtPerimeterLayer.Text = XMLReadSetting("GlobalSettings", "PerimeterLayer", "Cut", "")
         chkAutoSave.Checked = XMLReadSetting("GlobalSettings", "AutoSave", False, "")
         chkLongerY.Checked = XMLReadSetting("GlobalSettings", "LongerY", False, "")

@@ -103,9 +103,6 @@ Public Class frmMaterial
         Else
             Cab.Load_Features
         End If
-        If My.Forms.frmSettings.Editing Then
-            My.Forms.frmMain.ChangedSettings.Parts.Clear
-        End If
         ' Writes the same values under every cabinet type in the settings combo, whether or not
         ' settings are being edited.
         For x = 0 To My.Forms.frmSettings.cboCabinetType.Items.Count - 1

@@ -181,7 +181,7 @@ Partial Module ModCabinetSizing
             pt.Z = d
             pt.Radius = Cam.CamHoleDiameter / 2.0
             DXF.WriteCircle(pt, Cam.LayerName, "T")
-            If Cam.Spacing > cb.Parts.Item("Right Side").Y Then
+            If Cam.Spacing < cb.Parts.Item("Right Side").Y Then
                 For j = 0 To StCount - 1
                     pt.Y = s
                     pt.Z = d
@@ -215,7 +215,7 @@ Partial Module ModCabinetSizing
             pt.Z = d
             pt.Radius = Cam.CamHoleDiameter / 2.0
             DXF.WriteCircle(pt, Cam.LayerName, "T")
-            If Cam.Spacing > cb.Parts.Item("Right Side").Y Then
+            If Cam.Spacing < cb.Parts.Item("Right Side").Y Then
                 For j = 0 To StCount - 1
                     pt.Y = s
                     pt.Z = d
@@ -287,7 +287,7 @@ Partial Module ModCabinetSizing
             pt.Z = d
             pt.Radius = Cam.PegHoleDiameter / 2.0
             DXF.WriteCircle(pt, Cam.LayerNamePeg, "T")
-            If Cam.Spacing > cb.Parts.Item("Right Side").Y Then
+            If Cam.Spacing < cb.Parts.Item("Right Side").Y Then
                 For j = 0 To StCount - 1
                     pt.Y = s
                     pt.Z = d
@@ -320,7 +320,7 @@ Partial Module ModCabinetSizing
                 pt.Radius = Cam.PegHoleDiameter / 2.0
                 DXF.WriteCircle(pt, Cam.LayerNamePeg, "T")
 
-                If Cam.Spacing > cb.Parts.Item("Right Side").Y Then
+                If Cam.Spacing < cb.Parts.Item("Right Side").Y Then
                     For j = 0 To StCount - 1
                         pt.Y = s
                         pt.Z = d

@@ -213,7 +213,7 @@ Partial Module ModCabinetSizing
             Part = "Metal Bottom"
             DXF.WriteDXF(SettingsFolder & "\DXF\" & Part & "_" & Number & ".dxf")
             ' The bottom quantity is the part Qty times the cabinet Qty.
-            csv = csv & Part & "_" & Number & ".dxf," & Part & "," & .Parts(Part).Y & "," & .Parts(Part).X & "," & .Parts(Part).MaterialThickness & "," & .Parts(Part).MaterialThickness & " " & .Parts(Part).MaterialName & ",2," & .Parts(Part).Qty * .Qty & ", 0, 0, F" & vbNewLine
+            csv = csv & Part & "_" & Number & ".dxf," & Part & "," & .Parts(Part).Y & "," & .Parts(Part).X & "," & .Parts(Part).MaterialThickness & "," & .Parts(Part).MaterialThickness & " " & .Parts(Part).MaterialName & "," & Number & "," & .Parts(Part).Qty * .Qty & ", 0, 0, F" & vbNewLine
             '-----------------------------------------------------------------------------
             Part = "Metal Back"
             ' Loops once per drawer box. A DrawerCount of 0 skips the loop, so no back files are
@@ -259,7 +259,7 @@ Partial Module ModCabinetSizing
                     DXF.WriteCircle(p1, MB.LayerName, "T")
                 End If
                 DXF.WriteDXF(SettingsFolder & "\DXF\" & Part & I & "_" & Number & ".dxf")
-                csv = csv & Part & I & "_" & Number & ".dxf," & Part & "," & .Parts(Part).Y & "," & .Parts(Part).X & "," & .Parts(Part).MaterialThickness & "," & .Parts(Part).MaterialThickness & " " & .Parts(Part).MaterialName & ",2," & .Parts(Part).Qty & ", 0, 0, F" & vbNewLine
+                csv = csv & Part & I & "_" & Number & ".dxf," & Part & "," & .Parts(Part).Y & "," & .Parts(Part).X & "," & .Parts(Part).MaterialThickness & "," & .Parts(Part).MaterialThickness & " " & .Parts(Part).MaterialName & "," & Number & "," & .Parts(Part).Qty * .Qty & ", 0, 0, F" & vbNewLine
             Next
         End With
     End Sub

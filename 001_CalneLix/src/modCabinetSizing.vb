@@ -14,6 +14,7 @@ Partial Module ModCabinetSizing
         PartName = ""
         Face = False
         ErrorMessage = ""
+        CutLayer = XMLReadSetting("GlobalSettings", "PerimeterLayer", "Cut")
         If cb.lstCabinetTypes(cb.CabinetType) <> "Extra_part" Then
             ' Each sizing call returns the cabinet and it is assigned back before the next call.
             cb = ToeKickSize(cb)
@@ -72,7 +73,7 @@ Partial Module ModCabinetSizing
 
             PartName = "Fixed Shelves"
             DXF.WriteDXF(SettingsFolder & "\DXF\" & PartName & "_" & Number & ".dxf")
-            csv &= PartName & "_" & Number & ".dxf" & "," & PartName & "," & cb.Parts(PartName).Y & "," & cb.Parts(PartName).X & "," & cb.Parts(PartName).MaterialThickness & "," & cb.Parts(PartName).MaterialThickness & " " & cb.Parts(PartName).MaterialName & "," & Number & "," & cb.Parts(PartName).Qty & ", 0, 0, F," & cb.Parts(PartName).EdgeBanding & vbCrLf
+            csv &= PartName & "_" & Number & ".dxf" & "," & PartName & "," & cb.Parts(PartName).Y & "," & cb.Parts(PartName).X & "," & cb.Parts(PartName).MaterialThickness & "," & cb.Parts(PartName).MaterialThickness & " " & cb.Parts(PartName).MaterialName & "," & Number & "," & cb.Parts(PartName).Qty * cb.Qty & ", 0, 0, F," & cb.Parts(PartName).EdgeBanding & vbCrLf
 
         End If
         'Back
@@ -214,7 +215,7 @@ Partial Module ModCabinetSizing
             csv &= PartName & "_" & Number & ".dxf" & "," & PartName & "," & cb.Parts(PartName).Y & "," & cb.Parts(PartName).X & "," & cb.Parts(PartName).MaterialThickness & "," & cb.Parts(PartName).MaterialThickness & " " & cb.Parts(PartName).MaterialName & "," & Number & "," & cb.Parts(PartName).Qty * cb.Qty & ", 0, 0, F," & cb.Parts(PartName).EdgeBanding & vbCrLf
         End If
         'Door
-        If cb.Parts("Doors").Y And cb.Parts("Doors").X > 0 Then
+        If cb.Parts("Doors").Y > 0 And cb.Parts("Doors").X > 0 Then
             If (cb.Parts("Doors").Y > 0) Then
                 PartName = "Doors"
                 DoorsDXF(cb)

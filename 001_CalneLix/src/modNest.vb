@@ -28,7 +28,7 @@ Module modNest
         If WhatFile = "" Then
 
             With ofile
-                .Filter = "comma separated values (*.csv & *.txt)|.csv; *.txt"
+                .Filter = "comma separated values (*.csv & *.txt)|*.csv; *.txt"
                 .Multiselect = True
                 .ShowDialog()
 
