@@ -14,6 +14,7 @@ Partial Module ModCabinetSizing
         PartName = ""
         Face = False
         ErrorMessage = ""
+        DXF = New clsDXF
         CutLayer = XMLReadSetting("GlobalSettings", "PerimeterLayer", "Cut")
         If cb.lstCabinetTypes(cb.CabinetType) <> "Extra_part" Then
             ' Each sizing call returns the cabinet and it is assigned back before the next call.
