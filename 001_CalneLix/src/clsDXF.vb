@@ -46,8 +46,8 @@ Public Class clsDXF
 
     ''' <summary>
     ''' A list that ends on its first point is written as a closed polyline. Each point's Radius
-    ''' is the bulge of the segment from it to the next point. The elevation is the first point's
-    ''' Z; points at different depths make a 3D polyline (a pocket hole ramp).
+    ''' is the bulge of the segment from it to the next point. Points at different depths make a
+    ''' 3D polyline (a pocket hole ramp); the elevation is then the deepest Z, else the points' Z.
     ''' </summary>
     Public Sub WritePolyLine(pts As List(Of XYZ), LayerName As String)
         If pts Is Nothing OrElse pts.Count < 2 Then Exit Sub
@@ -55,8 +55,10 @@ Public Class clsDXF
         Dim closed As Boolean = n > 2 AndAlso pts(0).X = pts(n - 1).X AndAlso pts(0).Y = pts(n - 1).Y AndAlso pts(0).Z = pts(n - 1).Z
         If closed Then n -= 1
         Dim is3D As Boolean = False
+        Dim elevation As Double = pts(0).Z
         For i = 1 To n - 1
             If pts(i).Z <> pts(0).Z Then is3D = True
+            elevation = Math.Min(elevation, pts(i).Z)
         Next
         AddLayer(LayerName)
         Pair(0, "POLYLINE")
@@ -64,7 +66,7 @@ Public Class clsDXF
         Pair(66, 1)
         Pair(10, 0.0R)
         Pair(20, 0.0R)
-        Pair(30, pts(0).Z)
+        Pair(30, elevation)
         Pair(70, If(closed, 1, 0) Or If(is3D, 8, 0))
         For i = 0 To n - 1
             Pair(0, "VERTEX")

@@ -1,0 +1,128 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' The cabinet model against a settings folder of its own, seeded from 001_CalneLix/settings as the
+''' start script seeds the program's folder.
+''' </summary>
+Public Class CabinetModelTests
+    Implements IDisposable
+
+    Private ReadOnly oldFolder As Object = modMyini.SettingsFolder
+    Private ReadOnly oldXml As String = modMyini.xmlFile
+    Private ReadOnly oldCab As String = modMyini.xmlCabSettingsFile
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "CalneLixModel" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Dim shipped As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(shipped, "settings", "Drawers"))
+            shipped = Path.GetDirectoryName(shipped.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(shipped, "settings"), folder)
+        modMyini.SettingsFolder = folder
+        modMyini.xmlFile = folder & "\CPP.xml"
+        modMyini.xmlCabSettingsFile = folder & "\Cabinets.xml"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        modMyini.SettingsFolder = oldFolder
+        modMyini.xmlFile = oldXml
+        modMyini.xmlCabSettingsFile = oldCab
+        Directory.Delete(folder, True)
+    End Sub
+
+    ''' <summary>A cabinet made the way frmMain.Cabinet_Add makes one.</summary>
+    Private Function NewCabinet(cabType As String, w As Double, h As Double, d As Double) As clsCabinet
+        Dim c As New clsCabinet
+        c.CabinetType = c.lstCabinetTypes.IndexOf(cabType)
+        c.Width = w : c.Height = h : c.Depth = d : c.Qty = 1
+        c.Load_Features()
+        c.LoadSettings(cabType)
+        For Each f In c.FetureList.Values
+            f.getSettings(cabType)
+        Next
+        c.DrawerStyle = getDrawerStyleControl("Standard")
+        c.DrawerStyle.DrawerCount = 1
+        c.DrawerBrand = getDrawerBrandControl(c.DrawerStyle.GlideName)
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub CabinetSettingsComeBackThroughLoadSettingsForTheirTypeOnly()
+        Dim c As New clsCabinet
+        c.Load_Features()
+        c.constructionType = 3
+        c.MDFDoor = "Shaker"
+        c.SavesUB("Wall")
+        ' frmMaterial saves a part's material under the part name without spaces.
+        c.Parts("Left Side").MaterialThickness = 0.625
+        c.Parts("Left Side").MaterialName = "Birch"
+        c.Parts("Left Side").SavesUB("Wall", "LeftSide")
+
+        Dim back As New clsCabinet
+        back.Load_Features()
+        back.LoadSettings("Wall")
+        Assert.Equal(3, back.constructionType)
+        Assert.Equal("Shaker", back.MDFDoor)
+        Assert.Equal("", back.MDFDrawer)
+        Assert.Equal(0.625, back.Parts("Left Side").MaterialThickness)
+        Assert.Equal("Birch", back.Parts("Left Side").MaterialName)
+        Assert.Equal(0.75, back.Parts("Right Side").MaterialThickness)
+
+        Dim other As New clsCabinet
+        other.Load_Features()
+        other.LoadSettings("Base")
+        Assert.Equal(0, other.constructionType)
+        Assert.Equal("", other.MDFDoor)
+        Assert.Equal(0.75, other.Parts("Left Side").MaterialThickness)
+    End Sub
+
+    <Fact>
+    Public Sub MakeDXFWritesOnePartOutlinePerFileOfThePartsSize()
+        Dim cb = NewCabinet("Base", 30, 34.5, 24)
+        Dim bd As BackDado = cb.FetureList("BackDado")
+        Dim csv As String = makeDXF(cb, 7)
+
+        Dim rows = csv.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(r) r.Split(","c)).ToList()
+        Dim names = rows.Select(Function(r) r(1)).ToList()
+        For Each p In {"Top", "Bottom", "Left Side", "Right Side", "Back"}
+            Assert.Contains(p, names)
+        Next
+        For Each r In rows
+            Assert.Equal(r(1) & "_7.dxf", r(0))
+            Dim outlines = ReadOutlines(folder & "\DXF\" & r(0), "Cut0_75")
+            ' One outline per file: the drawing is cleared after each part is written.
+            Assert.Single(outlines)
+            Assert.Equal(CDbl(r(3)), outlines(0)(0), 6)
+            Assert.Equal(CDbl(r(2)), outlines(0)(1), 6)
+        Next
+        Dim row = Function(p As String) rows.First(Function(r) r(1) = p)
+        Assert.Equal({"34.5", "24"}, {row("Left Side")(3), row("Left Side")(2)})
+        Assert.Equal("24", row("Top")(2))
+        ' The back fits between the sides and into a dado in each.
+        Assert.Equal(30 - 2 * 0.75 + 2 * bd.Depth, CDbl(row("Back")(2)), 6)
+    End Sub
+
+    ''' <summary>Width and height of each POLYLINE on a layer, read from the DXF's group code pairs.</summary>
+    Private Function ReadOutlines(file As String, layer As String) As List(Of Double())
+        Dim l = System.IO.File.ReadAllLines(file)
+        Dim found As New List(Of Double())
+        Dim xs As List(Of Double) = Nothing, ys As List(Of Double) = Nothing
+        Dim onLayer As Boolean, inVertex As Boolean
+        For i = 0 To l.Length - 2 Step 2
+            Dim code As String = l(i).Trim(), value As String = l(i + 1)
+            If code = "0" Then
+                If value = "POLYLINE" Then xs = New List(Of Double) : ys = New List(Of Double) : onLayer = False
+                If value = "SEQEND" And onLayer Then found.Add({xs.Max - xs.Min, ys.Max - ys.Min})
+                inVertex = value = "VERTEX"
+            ElseIf code = "8" And value = layer And xs IsNot Nothing And Not inVertex Then
+                onLayer = True
+            ElseIf code = "10" And inVertex Then
+                xs.Add(Val(value))
+            ElseIf code = "20" And inVertex Then
+                ys.Add(Val(value))
+            End If
+        Next
+        Return found
+    End Function
+End Class
