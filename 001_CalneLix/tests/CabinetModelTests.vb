@@ -103,6 +103,33 @@ Public Class CabinetModelTests
         Assert.Equal(30 - 2 * 0.75 + 2 * bd.Depth, CDbl(row("Back")(2)), 6)
     End Sub
 
+    <Fact>
+    Public Sub DrawerStyleSavedByDrawerSetupLoadsBack()
+        Using f As New frmDrawerSetup
+            f.Show()
+            ' A name that is not listed makes a new one-drawer style with the chosen brand.
+            f.cboStyles.Text = "Shop"
+            f.cboBrands.SelectedIndex = f.cboBrands.Items.IndexOf("Standard")
+            f.btnSaveToStyle.PerformClick()
+        End Using
+        Using f As New frmDrawerSetup
+            f.Show()
+            f.cboStyles.SelectedIndex = f.cboStyles.Items.IndexOf("Shop")
+            ' Add Type adds the two-drawer layout; its rows are front, hole and box height.
+            f.btnAddType.PerformClick()
+            f.GroupBox3.Controls(3).Text = "9.5"
+            f.btnSaveToStyle.PerformClick()
+        End Using
+
+        Dim ds As clsDrawerStyle = getDrawerStyleControl("Shop")
+        Assert.Equal("Standard", ds.GlideName)
+        Assert.Equal(2, ds.lstDrawerTypes.Count)
+        Assert.Equal(6.1875, ds.lstDrawerTypes(0).lstDrawerType(0).FrontHeight)
+        Assert.Equal(2, ds.lstDrawerTypes(1).lstDrawerType.Count)
+        Assert.Equal(9.5, ds.lstDrawerTypes(1).lstDrawerType(1).FrontHeight)
+        Assert.Equal(4, ds.lstDrawerTypes(1).lstDrawerType(1).BoxHeight)
+    End Sub
+
     ''' <summary>Width and height of each POLYLINE on a layer, read from the DXF's group code pairs.</summary>
     Private Function ReadOutlines(file As String, layer As String) As List(Of Double())
         Dim l = System.IO.File.ReadAllLines(file)
