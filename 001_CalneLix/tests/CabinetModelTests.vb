@@ -130,6 +130,29 @@ Public Class CabinetModelTests
         Assert.Equal(4, ds.lstDrawerTypes(1).lstDrawerType(1).BoxHeight)
     End Sub
 
+    <Fact>
+    Public Sub DoorStyleSavedByDoorSetupIsCutOnTheDoor()
+        Using f As New frmDoorSetup
+            f.Show()
+            f.cboStyleName.Text = "Shaker"
+            f.txtOffsetCount.Text = "1"
+            ' One row: top/bottom inset, right/left inset, depth, layer.
+            Dim row = f.Panel1.Controls.OfType(Of TextBox).ToList()
+            row(0).Text = "2" : row(1).Text = "2.5" : row(2).Text = "0.25" : row(3).Text = "Profile"
+            f.btnSave.PerformClick()
+        End Using
+        Dim cb = NewCabinet("Base", 18, 30, 12)
+        cb.FetureList("Doors").Cut = True
+        cb.MDFDoor = "Shaker"
+        makeDXF(cb, 3)
+
+        Dim door = cb.Parts("Doors")
+        Dim profile = ReadOutlines(folder & "\DXF\Doors_3.dxf", "Profile")
+        Assert.Single(profile)
+        Assert.Equal(door.X - 4, profile(0)(0), 6)
+        Assert.Equal(door.Y - 5, profile(0)(1), 6)
+    End Sub
+
     ''' <summary>Width and height of each POLYLINE on a layer, read from the DXF's group code pairs.</summary>
     Private Function ReadOutlines(file As String, layer As String) As List(Of Double())
         Dim l = System.IO.File.ReadAllLines(file)
