@@ -5,7 +5,7 @@
 ''' materials from xmlCabSettingsFile, and SavesUB stores the first two under the section cabinet
 ''' type plus "Cabinet" (for example "BaseCabinet").
 ''' </summary>
-<Serializable> Public Class clsCabinet
+Public Class clsCabinet
     Private SettingName As String = "Cabinet"
     ''' <summary>
     ''' Cabinet type names; CabinetType is an index into this list. The sizing code finds
