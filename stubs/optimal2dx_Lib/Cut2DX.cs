@@ -6,7 +6,8 @@
 // cut; StartMultiStages packs in strips (3 stages: strip, column, trim; FirstDirectionMultiStages 0 = the first cuts run
 // along X, 1 = along Y). A piece that fits no sheet is left unplaced. OnProgress is raised per piece, OnFinish before the
 // Start call returns. (ulX, ulY) is a piece's corner nearest the sheet origin, (lrX, lrY) its far corner; a cut is the
-// blade's centre line. An index with nothing behind it gives zeros.
+// line the blade leaves on the side nearer the origin (the edge of the piece or trim it frees). An index with nothing
+// behind it gives zeros.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -107,7 +108,7 @@ namespace optimal2dx_Lib
             sh.Free.Add(new R(0, 0, sh.BW, sh.BH));
             if (style > 0) // trim cuts: the two across the whole sheet first, then the two across what is left
             {
-                int l = Math.Max(0, s.TL - K / 2), r = Math.Min(s.X, s.X - s.TR + K / 2), b = Math.Max(0, s.TB - K / 2), t = Math.Min(s.Y, s.Y - s.TT + K / 2);
+                int l = s.TL, r = s.X - s.TR, b = s.TB, t = s.Y - s.TT;
                 if (s.TL > 0) sh.Cuts.Add(new Cut { X1 = l, Y1 = 0, X2 = l, Y2 = s.Y, MatX = s.X, MatY = s.Y });
                 if (s.TR > 0) sh.Cuts.Add(new Cut { X1 = r, Y1 = 0, X2 = r, Y2 = s.Y, MatX = r - l, MatY = s.Y });
                 if (s.TB > 0) sh.Cuts.Add(new Cut { X1 = l, Y1 = b, X2 = r, Y2 = b, MatX = r - l, MatY = s.Y });
@@ -132,7 +133,7 @@ namespace optimal2dx_Lib
         // A cut in the frame: along frame X (horizontal) at the boundary `at` (the blade lies just below it) from a to b.
         private void AddCut(Sheet sh, bool alongX, int at, int a, int b, int matW, int matH, int stage)
         {
-            int c = at - K / 2, e = b - K;
+            int c = at - K, e = b - K;
             int x1 = alongX ? a : c, y1 = alongX ? c : a, x2 = alongX ? e : c, y2 = alongX ? c : e;
             if (transposed) { (x1, y1) = (y1, x1); (x2, y2) = (y2, x2); (matW, matH) = (matH, matW); }
             sh.Cuts.Add(new Cut { X1 = sh.S.TL + x1, Y1 = sh.S.TB + y1, X2 = sh.S.TL + x2, Y2 = sh.S.TB + y2, MatX = matW, MatY = matH, Stage = stage });
