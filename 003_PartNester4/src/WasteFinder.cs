@@ -506,7 +506,7 @@ namespace PartNester4
         // clsParts 轉矩形
         static RectD PartToRect(clsParts p)
         {
-            RectD result = new RectD(p.Start_X, p.Start_Y, p.Width, p.Length);
+            RectD result = p.Is_rotated == 1 ? new RectD(p.Start_X, p.Start_Y, p.Length, p.Width) : new RectD(p.Start_X, p.Start_Y, p.Width, p.Length);
 
             return result;
         }

@@ -65,17 +65,16 @@ namespace PartNester4
                 {
                     if (usedMaterials.Sheets.ContainsKey(NestingMaterialKey))
                     {
-                        // The same clsSheet instance goes into usedMaterials and tmpMaterial.
-                        // Setting Covrage on tmpMaterial later also updates the entry stored in
-                        // usedMaterials.
-                        usedMaterials.Sheets[NestingMaterialKey].cv.Add(Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1]);
-                        tmpMaterial = Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1];
+                        // A copy of the stock sheet goes into usedMaterials and tmpMaterial, so
+                        // each used sheet keeps its own Covrage.
+                        tmpMaterial = modDeepClone.DeepClone(Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1]);
+                        usedMaterials.Sheets[NestingMaterialKey].cv.Add(tmpMaterial);
                     }
                     else
                     {
                         usedMaterials.Sheets.Add(NestingMaterialKey, new MaterialOfType());
-                        usedMaterials.Sheets[NestingMaterialKey].cv.Add(Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1]);
-                        tmpMaterial = Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1];
+                        tmpMaterial = modDeepClone.DeepClone(Materials.Sheets[NestingMaterialKey].cv[TheRepositoryPieceKey1]);
+                        usedMaterials.Sheets[NestingMaterialKey].cv.Add(tmpMaterial);
                     }
 
                     // A listed material's own saw, offset and origin values replace the settings
