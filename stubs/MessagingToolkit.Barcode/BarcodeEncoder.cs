@@ -26,12 +26,19 @@ namespace MessagingToolkit.Barcode
         public Color BackColor { get; set; } = Color.White;
         /// <summary>Blank margin around the symbol, in modules.</summary>
         public int QuietZone { get; set; } = 4;
-        public int Width { get; set; } = 200;
-        public int Height { get; set; } = 200;
+        /// <summary>Image size in pixels; 0 or less takes DefaultSize.</summary>
+        public int Width { get; set; } = DefaultSize;
+        public int Height { get; set; } = DefaultSize;
+        public const int DefaultSize = 200;
 
         public Image Encode(BarcodeFormat format, string content)
         {
-            var options = new EncodingOptions { Width = Width, Height = Height, Margin = QuietZone };
+            var options = new EncodingOptions
+            {
+                Width = Width > 0 ? Width : DefaultSize,
+                Height = Height > 0 ? Height : DefaultSize,
+                Margin = QuietZone
+            };
             if (!string.IsNullOrEmpty(CharacterSet))
                 options.Hints[EncodeHintType.CHARACTER_SET] = CharacterSet;
             if (format == BarcodeFormat.QRCode)
