@@ -325,7 +325,9 @@ namespace PartNester4
                 // Files are named by the part's index in My.MyProject.Forms.frmMain.Parts, not by a running label
                 // count, so skipped waste parts leave gaps in the numbering (for example 0.bmp,
                 // 2.bmp). A file with the same index is overwritten.
-                i.Save(WhatFile + @"\" + j.ToString() + ".bmp", System.Drawing.Imaging.ImageFormat.Bmp);
+                // Written through a FileStream: a path handed to GDI+ directly is not mapped by Mono.
+                using (var fs = new System.IO.FileStream(WhatFile + @"\" + j.ToString() + ".bmp", System.IO.FileMode.Create))
+                    i.Save(fs, System.Drawing.Imaging.ImageFormat.Bmp);
                 // One bitmap and one Graphics are reused for every part, so each stored label must
                 // be a separate copy taken before the next pass clears and redraws the canvas.
                 My.MyProject.Forms.frmMain.Parts[j].lblImage = (Image)i.Clone(); // clone so drawing the next label doesn't change this one

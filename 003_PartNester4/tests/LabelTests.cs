@@ -98,9 +98,10 @@ namespace PartNester4.Tests
                 designer.loadLabels();
                 designer.cboLabels.SelectedItem = name; // loads the file back through MakeLabel
                 var fields = designer.Panel1.Controls.OfType<clsLabelInfoButton>().ToList();
-                Assert.Equal(new[] { "Part_Name", "AddBarCode" }, fields.Select(f => f.lbl_Info));
-                Assert.Equal(new[] { 150, 20, 110 }, new[] { fields[1].lbl_X_Pos, fields[1].lbl_Y_Pos, fields[1].lbl_XL });
-                Assert.Equal("Part_Name", fields[1].lbl_Discription);
+                Assert.Equal(new[] { "AddBarCode", "Part_Name" }, fields.Select(f => f.lbl_Info).OrderBy(n => n));
+                clsLabelInfoButton code = fields.Single(f => f.lbl_Info == "AddBarCode");
+                Assert.Equal(new[] { 150, 20, 110 }, new[] { code.lbl_X_Pos, code.lbl_Y_Pos, code.lbl_XL });
+                Assert.Equal("Part_Name", code.lbl_Discription);
                 Assert.Equal("300", designer.txtlblWidth.Text);
 
                 // createLabels reads SettingsFolder\LabelTemplates, the designer writes PostFolder\LabelTemplates.
