@@ -12,7 +12,7 @@ using PartNester4;
 namespace PartNester4;
 
 /// <summary>
-/// Dialog that backs up the program's fixed data folder to a .pal archive, restores from one, and
+/// Dialog that backs up the program's settings folder to a .pal archive, restores from one, and
 /// keeps the tool-path folder cleanup choice in the XML settings.
 /// </summary>
 [DesignerGenerated]
@@ -242,7 +242,7 @@ public class frmBackupRestore : Form
 			Console.WriteLine("User clicked Yes.");
 			// This is the same folder that Button1 backs up, so a restore lands where the backup
 			// came from.
-			string startPath = "C:\\ProgramData\\PartNester4\\PartNester4\\1.0.0.0";
+			string startPath = modMyini.SettingsFolder;
 			string zipPath = saveFileDialog.FileName;
 			// Only reached after OK. Cancelling the dialog leaves the data folder untouched.
 			myRestore.Restore(zipPath, startPath);
@@ -263,7 +263,7 @@ public class frmBackupRestore : Form
 		{
 			string selectedPath = saveFileDialog.FileName;
 			string SelectedPath = folderDialog.SelectedPath;
-			string sourceFolderPath = "C:\\ProgramData\\PartNester4\\PartNester4\\1.0.0.0";
+			string sourceFolderPath = modMyini.SettingsFolder;
 			string destinationZipPath = selectedPath;
 			// The archive is written to the file name chosen in the save dialog.
 			myRestore.BackUp(sourceFolderPath, destinationZipPath);

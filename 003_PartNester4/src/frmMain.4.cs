@@ -324,7 +324,7 @@ namespace PartNester4
                 if (dialogResult == System.Windows.Forms.DialogResult.Yes)
                 {
                     System.Console.WriteLine("User clicked Yes.");
-                    string RestoreToFolder = "C:\\ProgramData\\PartNester4\\PartNester4\\1.0.0.0";
+                    string RestoreToFolder = modMyini.SettingsFolder;
                     var loopTo = checked(PalsInFolder.Length - 1);
                     for (int i = 0; i <= loopTo; i = checked(i + 1))
                     {

@@ -176,7 +176,8 @@ namespace PartNester4
         private async Task tsUpdate_ClickAsync(object sender, EventArgs e)
         {
             string currentVersion = PartNester4.My.MyProject.Application.Info.Version.ToString();
-            string configUrl = "https://updates.example/Downloads/PartNesterUpdate.json";
+            // The update feed comes from the settings (Update/ConfigUrl) when they name one.
+            string configUrl = modMyini.XMLReadSetting("Update", "ConfigUrl", "https://updates.example/Downloads/PartNesterUpdate.json");
 
             var result = await UpdateChecker.CheckForUpdateAsync(currentVersion, configUrl);
             DateTime date = DateTime.Today;

@@ -408,7 +408,7 @@ namespace PartNester4
             chkAutoSave.Checked = Conversions.ToBoolean(modMyini.XMLReadSetting("ToolPath", "AutoSave", "False"));
             txtAutoSave.Text = modMyini.XMLReadSetting("ToolPath", "AutoSaveFolder", "None");
             
-            this.cboMachine.Text = modMyini.XMLReadSetting("ToolPath", "Machine", "Defalut", modMyini.SettingsFolder + "\\Machine.xml");
+            this.cboMachine.Text = modMyini.XMLReadSetting("ToolPath", "Machine", "Default", modMyini.SettingsFolder + "\\Machine.xml");
 
             // Values other than 1 or 2 leave both flip options unchecked.
             int flipSelect = Conversions.ToInteger(modMyini.XMLReadSetting("ToolPath", "FlipOption", Conversions.ToString(2)));
@@ -451,7 +451,7 @@ namespace PartNester4
                 this.cboMachine.Items.Add(name);
             }
             
-            string machinename = modMyini.XMLReadSetting("ToolPath", "Machine", "Defalut", modMyini.SettingsFolder + "\\Machine.xml");
+            string machinename = modMyini.XMLReadSetting("ToolPath", "Machine", "Default", modMyini.SettingsFolder + "\\Machine.xml");
             if (this.cboMachine.Items.Contains(machinename))
                 this.cboMachine.SelectedItem = machinename;
 
@@ -462,8 +462,8 @@ namespace PartNester4
 
         /// <summary>
         /// The two registry values are read after the restore dialog closes and written back after
-        /// the reload, so they end as they stood then; a missing value comes back as "Free". With
-        /// the current settings file deleted, load_Settings reads with no file present.
+        /// the reload, so they end as they stood then; a missing value comes back as "Free". The
+        /// fields are then reloaded from the current settings file, as a restore may have replaced it.
         /// </summary>
         private void btnRestore_Click(object sender, System.EventArgs e)
         {
@@ -471,7 +471,6 @@ namespace PartNester4
             string username = Conversions.ToString(PartNester4.My.MyProject.Computer.Registry.GetValue("HKEY_CURRENT_USER\\Software\\PN", "User_Name", "Free"));
             string key = Conversions.ToString(PartNester4.My.MyProject.Computer.Registry.GetValue("HKEY_CURRENT_USER\\Software\\PN", "User_Key", "Free"));
 
-            System.IO.File.Delete(modMyini.xmlFile);
             load_Settings();
             PartNester4.My.MyProject.Computer.Registry.SetValue("HKEY_CURRENT_USER\\Software\\PN", "User_Name", username);
             PartNester4.My.MyProject.Computer.Registry.SetValue("HKEY_CURRENT_USER\\Software\\PN", "User_Key", key);
@@ -695,7 +694,7 @@ namespace PartNester4
             string currentMachine = modMyini.XMLReadSetting(
                 "ToolPath",
                 "Machine",
-                "Defalut",
+                "Default",
                 modMyini.SettingsFolder + "\\Machine.xml");
 
             string newMachine = this.cboMachine.Text.Trim();

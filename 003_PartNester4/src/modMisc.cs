@@ -43,7 +43,7 @@ namespace PartNester4
             }
 
             // Load machine name
-            MachineName = modMyini.XMLReadSetting("ToolPath", "Machine", "Defalut", modMyini.SettingsFolder + @"\Machine.xml");
+            MachineName = modMyini.XMLReadSetting("ToolPath", "Machine", "Default", modMyini.SettingsFolder + @"\Machine.xml");
         }
 
         /// <summary>

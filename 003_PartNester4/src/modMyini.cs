@@ -165,9 +165,9 @@ namespace PartNester4
         /// <summary>
         /// Field initializers run in textual order. defaultMachine is declared before xmlFile, so
         /// the machine name is read from Machine.xml first; with myFile given, this read does not
-        /// touch xmlFile. A missing Machine.xml is created with "Defalut".
+        /// touch xmlFile. A missing Machine.xml is created with "Default".
         /// </summary>
-        private static string defaultMachine = XMLReadSetting("ToolPath", "Machine", "Defalut", SettingsFolder + @"\Machine.xml");
+        private static string defaultMachine = XMLReadSetting("ToolPath", "Machine", "Default", SettingsFolder + @"\Machine.xml");
         /// <summary>
         /// For a machine named M, this is "&lt;SettingsFolder&gt;\Machine\M.xml". The Machine
         /// subfolder is not created here.
