@@ -208,8 +208,9 @@ namespace PartNester4
             NumericUpDown1.Maximum = 1000000;
             // Fits the form to the bottom of the cut order group plus 100. At design size that is
             // 935 + 225 + 100 = 1260, which leaves Panel1 1160 high after Load, and the rest of
-            // the panel scrolls.
-            this.Height = gbCutOrder.Top + gbCutOrder.Height + 100;
+            // the panel scrolls. The scroll offset is added back, so a reload while the panel is
+            // scrolled (machine switch, restore) does not shrink the form.
+            this.Height = gbCutOrder.Top - Panel1.AutoScrollPosition.Y + gbCutOrder.Height + 100;
             //
             // Material
             //
