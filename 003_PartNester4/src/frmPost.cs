@@ -896,6 +896,9 @@ public partial class frmPost : Form
 		foreach (Control control in Panel1.Controls)
 		{
 			control.ContextMenuStrip = ContextMenuStrip1;
+			// Mono's TextBox keeps its own edit menu ahead of ContextMenuStrip; clearing it lets
+			// the placeholder menu show there too.
+			control.ContextMenu = null;
 			if (control.GetType() == typeof(TextBox))
 			{
 				control.MouseDown += txtMouseClick;

@@ -57,6 +57,8 @@ namespace PartNester4
             }
 
             ContextMenuStrip1.MouseClick += txtMouseClick;
+            // Mono's TextBox keeps its own edit menu ahead of ContextMenuStrip (see frmPost_Load).
+            synEdit.ContextMenu = null;
             synEdit.Text = MyProject.Forms.frmPost.TB.Text;
         }
 
