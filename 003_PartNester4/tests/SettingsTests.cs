@@ -2,7 +2,11 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Reflection;
+using System.Text;
+using System.Threading.Tasks;
 using System.Windows.Forms;
 using PartNester4.My;
 using Xunit;
@@ -186,6 +190,50 @@ namespace PartNester4.Tests
             {
                 File.Delete(changed);
                 File.Delete(pal);
+            }
+        }
+        [Fact]
+        public void UpdateMenuAsksTheFeedNamedInTheSettings()
+        {
+            SettingsSeed.Ensure();
+            frmMain main = MyProject.Forms.frmMain;
+            main.Show();
+            var l = new TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            string prefix = "http://127.0.0.1:" + ((IPEndPoint)l.LocalEndpoint).Port + "/";
+            l.Stop();
+            string file = modMyini.xmlFile, before = File.ReadAllText(file);
+            using (var listener = new HttpListener())
+            using (var answers = new DialogAnswers(DialogResult.No))
+            {
+                listener.Prefixes.Add(prefix);
+                listener.Start();
+                Task serve = Task.Run(() =>
+                {
+                    HttpListenerContext ctx = listener.GetContext();
+                    byte[] body = Encoding.UTF8.GetBytes("{\"version\":\"9.0.0.0\",\"downloadUrl\":\"" + prefix + "setup.exe\",\"notes\":[\"Faster nesting\"]}");
+                    ctx.Response.OutputStream.Write(body, 0, body.Length);
+                    ctx.Response.Close();
+                });
+                try
+                {
+                    modMyini.XMLWriteSettings("Update", "ConfigUrl", prefix + "PartNesterUpdate.json");
+                    main.tsUpdate.PerformClick();
+                    for (int i = 0; i < 200 && answers.Messages.Count == 0; i++)
+                    {
+                        Application.DoEvents();
+                        System.Threading.Thread.Sleep(50);
+                    }
+                    Assert.True(serve.Wait(1000));
+                    Assert.Contains("Update Available: 9.0.0.0", answers.Messages.Single());
+                    Assert.Contains("Faster nesting", answers.Messages.Single());
+                    Assert.Equal("Update Available: 9.0.0.0", main.tsUpdate.Text);
+                }
+                finally
+                {
+                    File.WriteAllText(file, before);
+                    main.tsUpdate.Text = "Update";
+                }
             }
         }
     }
