@@ -107,18 +107,18 @@ namespace PartNester4
                     var sl = Parts.Where(n => n.Material_Type == key && n.DidFit && n.SheetNumber == sn + 1).ToList();
                     switch (modMisc.mySettings.Nesting.Cut_Order)
                     {
+                        // Square foot (smallest area first)
                         case 0:
-                            sl = sl.OrderBy(n => n.Start_X).ToList();
+                            sl = sl.OrderBy(n => n.Sqin).ToList();
                             break;
                         // Left to Right
                         case 1:
-                            sl = sl.OrderBy(n => n.Start_Y).ToList();
+                            sl = sl.OrderBy(n => n.Start_X).ToList();
                             break;
                         // Bottom to Top
                         case 2:
-                            sl = sl.OrderBy(n => n.Unit_Number).ToList();
+                            sl = sl.OrderBy(n => n.Start_Y).ToList();
                             break;
-        // Unit Number (lowest first)
     }
 
                     var count = sl.Count;
@@ -146,7 +146,7 @@ namespace PartNester4
 
                 case 2:
                     {
-                        startPoint = 0;
+                        startPoint = 1;
                         break;
                     }
 

@@ -682,7 +682,7 @@ namespace PartNester4
                     temlstshape.Side = 1;
                     tempWaste[ind].Shapes.Add(temlstshape);
                     tempWaste[ind].SheetNumber = SheetNo;
-                    tempWaste[ind].Material_Type = NestingMaterialKey;
+                    tempWaste[ind].Material_Type = MaterialKey;
                     tempWaste[ind].Part_Name = "Waste";
                     if (temlstshape.BoundingArea > scrapArea)
                     {
@@ -709,7 +709,7 @@ namespace PartNester4
                 temlstshape.Side = 1;
                 toptp.Shapes.Add(temlstshape);
                 toptp.SheetNumber = SheetNo;
-                toptp.Material_Type = NestingMaterialKey;
+                toptp.Material_Type = MaterialKey;
                 toptp.Part_Name = "SheetTrim";
                 toptp.WasteUseable = true;
                 Waste.Add(toptp);

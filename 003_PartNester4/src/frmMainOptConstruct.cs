@@ -331,8 +331,9 @@ namespace PartNester4
                 i = i + 1;
             }
 
-            // Waste is computed per used material after all sheets are placed. Sheet numbers
-            // restart at 1 within each material.
+            // Waste is computed afresh for every used material after all sheets are placed. Sheet
+            // numbers restart at 1 within each material.
+            Waste.Clear();
             Item_label = usedMaterials.Sheets.Count - 1;
             TheRepositoryPieceKey1 = 0;
             for (; TheRepositoryPieceKey1 <= Item_label; TheRepositoryPieceKey1++)

@@ -111,5 +111,40 @@ namespace PartNester4.Tests
             Assert.All(new[] { big, upright }, p => Assert.False(p.DidFit || p.SheetNumber != 0));
             Assert.Single(main.usedMaterials.Sheets["Plywood"].cv);
         }
+
+        [Fact]
+        public void CutOrderLeftToRightAndLowerLeftPlungePointFollowTheirLabels()
+        {
+            // Placed at A (0.25, 0.25), D (60.75, 0.25), B (0.25, 30.75): by X A, B, D; by Y A, D, B.
+            clsParts a = Part("A", 60, 30), d = Part("D", 30, 40), b = Part("B", 30, 15);
+            int cutOrder = modMisc.mySettings.Nesting.Cut_Order, plunge = modMisc.mySettings.ToolPath.Plunge_Point;
+            modMisc.mySettings.Nesting.Cut_Order = 1;       // "Left to Right"
+            modMisc.mySettings.ToolPath.Plunge_Point = 2;   // "Lower " (left)
+            try
+            {
+                NestParts(0, a, d, b);
+            }
+            finally
+            {
+                modMisc.mySettings.Nesting.Cut_Order = cutOrder;
+                modMisc.mySettings.ToolPath.Plunge_Point = plunge;
+            }
+
+            Assert.Equal(new[] { 1, 2, 3 }, new[] { a.CutOrder, b.CutOrder, d.CutOrder });
+            Assert.All(new[] { a, d, b }, p => Assert.Equal((p.Start_X, p.Start_Y), (p.Shapes[0].Shape[0].X1, p.Shapes[0].Shape[0].Y1)));
+        }
+
+        [Fact]
+        public void WasteOfTwoMaterialsIsFoundOnceAndKeepsTheMaterialAskedFor()
+        {
+            frmMain main = NestParts(0, Part("Ply", 60, 30), Part("Board", 60, 30, 0, "MDF"));
+
+            Assert.Equal(main.Waste.Count, main.Waste.Select(w => (w.Material_Type, w.SheetNumber, w.Start_X, w.Start_Y)).Distinct().Count());
+            Assert.Contains(main.Waste, w => w.Material_Type == "Plywood");
+            main.Waste.Clear();
+            main.SetWaste(1, "Plywood", 96, 48, 0.75);   // as frmPartInfo calls it after a part is deleted
+            Assert.NotEmpty(main.Waste);
+            Assert.All(main.Waste, w => Assert.Equal("Plywood", w.Material_Type));
+        }
     }
 }
