@@ -352,17 +352,18 @@ namespace optimal2dx_Lib
 
         public void ManualArrangeSetWaste(int index, int x1, int y1, int x2, int y2) => mWastes[index] = new R(x1, y1, x2 - x1, y2 - y1);
 
-        public void ManualArrangeGetDemandPiece(int index, out int x, out int y, out int xSize, out int ySize, out int sheet, out int key)
+        // The Get members give corners, as the Set members take them.
+        public void ManualArrangeGetDemandPiece(int index, out int x1, out int y1, out int x2, out int y2, out int sheet, out int key)
         {
             var p = index >= 0 && index < mPieces.Length ? mPieces[index] : null;
-            x = p?[0] ?? 0; y = p?[1] ?? 0; xSize = p == null ? 0 : p[2] - p[0]; ySize = p == null ? 0 : p[3] - p[1];
+            x1 = p?[0] ?? 0; y1 = p?[1] ?? 0; x2 = p?[2] ?? 0; y2 = p?[3] ?? 0;
             sheet = mStock?.Key1 ?? 0; key = p?[5] ?? 0;
         }
 
-        public void ManualArrangeGetWaste(int index, out int x, out int y, out int xSize, out int ySize)
+        public void ManualArrangeGetWaste(int index, out int x1, out int y1, out int x2, out int y2)
         {
             var w = index >= 0 && index < mWastes.Count ? mWastes[index] : default;
-            x = w.X; y = w.Y; xSize = w.W; ySize = w.H;
+            x1 = w.X; y1 = w.Y; x2 = w.X + w.W; y2 = w.Y + w.H;
         }
 
         // Moves the piece to the lowest, then leftmost spot inside (x1, y1)-(x2, y2) where it stays on the sheet less trims
