@@ -45,7 +45,7 @@ Public Class frmFeatureSettings
         ' Partlist must not be empty, or this throws.
         cboPartName.SelectedIndex = 0
         Dim H = Me.Width
-        Dim w = Me.DeviceDpi
+        Dim w = CInt(Me.CreateGraphics.DpiX)
 
         makePart(cboPartName.Text)
 
@@ -333,7 +333,7 @@ Public Class frmFeatureSettings
         Dim lindbergoakmat As devDept.Eyeshot.Material
         Dim plasticmat As devDept.Eyeshot.Material
         ' GDI+ keeps the image file open while the Bitmap exists. A missing file throws here.
-        Dim woodbmap = New Bitmap(modMyini.SettingsFolder.ToString & "\Images\Lindberg oak.jpg")
+        Dim woodbmap = New Bitmap(File.OpenRead(modMyini.SettingsFolder.ToString & "\Images\Lindberg oak.jpg"))
 
         lindbergoakmat = ImageMat(Layers.LindbergWoodLayer, woodbmap)
 

@@ -112,7 +112,7 @@ Public Class frmSettings
         Dim image As String = SettingsFolder & "\Images\" & f.Images
         If f.Images <> "" AndAlso File.Exists(image) Then
             frm.PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
-            frm.PictureBox1.Image = Drawing.Image.FromFile(image)
+            frm.PictureBox1.Image = Drawing.Image.FromStream(File.OpenRead(image))
         End If
         Return frm
     End Function
