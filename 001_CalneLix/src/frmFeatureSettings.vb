@@ -144,7 +144,7 @@ Public Class frmFeatureSettings
     End Sub
 
     ''' <summary>
-    ''' Same copy as btnSave_Click, but only Double values are checked for numbers, and Boolean
+    ''' Same copy as btnSave_Click, but only number values are checked for numbers, and Boolean
     ''' properties keep their current value.
     ''' </summary>
     Private Sub btnSaveAll_Click(sender As Object, e As EventArgs) Handles btnSaveAll.Click
@@ -161,10 +161,10 @@ Public Class frmFeatureSettings
                         If txtBox(n).Tag = p.Name Then
                             Dim c = p.GetType
 
-                            If p.PropertyType.Name = "Double" Then
+                            If p.PropertyType.Name = "Double" Or p.PropertyType.Name = "Int32" Then
                                 If IsNumeric(txtBox(n).Text) Then
 
-                                    p.SetValue(Featrue, CDbl(txtBox(n).Text))
+                                    p.SetValue(Featrue, Convert.ChangeType(CDbl(txtBox(n).Text), p.PropertyType))
                                     If frmSettings.Editing Then
                                     End If
                                 Else

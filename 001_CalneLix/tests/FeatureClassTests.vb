@@ -66,6 +66,29 @@ Public Class FeatureClassTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub SaveToAllStoresAWholeNumberSettingUnderEveryCabinetType()
+        Seed()
+        MainForm()
+        Dim settings = CalneLix.My.MyProject.Forms.frmSettings
+        settings.Editing = False
+        settings.Show()
+        Using frm = settings.FeatureForm("BackNailer")
+            frm.Show()
+            frm.txtBox.First(Function(c) CStr(c.Tag) = "qty").Text = "2"
+            frm.txtBox.First(Function(c) CStr(c.Tag) = "height").Text = "4.25"
+            frm.btnSaveAll.PerformClick()
+        End Using
+        settings.Hide()
+
+        For Each cabType In {"Base", "Wall", "Closet"}
+            Dim saved As New BackNailer
+            saved.getSettings(cabType)
+            Assert.Equal(2, saved.qty)
+            Assert.Equal(4.25, saved.height)
+        Next
+    End Sub
+
     ''' <summary>Circles on layer ShelfPins as {X, Y, Z, radius}; polylines on BackGroove as {Z, min Y, max Y}.</summary>
     Private Sub ReadDXF(file As String, circles As List(Of Double()), grooves As List(Of Double()))
         Dim l = System.IO.File.ReadAllLines(file)
