@@ -45,7 +45,7 @@ Public Class frmFeatureSettings
         ' Partlist must not be empty, or this throws.
         cboPartName.SelectedIndex = 0
         Dim H = Me.Width
-        Dim w = Me.DeviceDpi
+        Dim w = CInt(Me.CreateGraphics.DpiX)
 
         makePart(cboPartName.Text)
 
@@ -144,7 +144,7 @@ Public Class frmFeatureSettings
     End Sub
 
     ''' <summary>
-    ''' Same copy as btnSave_Click, but only Double values are checked for numbers, and Boolean
+    ''' Same copy as btnSave_Click, but only number values are checked for numbers, and Boolean
     ''' properties keep their current value.
     ''' </summary>
     Private Sub btnSaveAll_Click(sender As Object, e As EventArgs) Handles btnSaveAll.Click
@@ -161,10 +161,10 @@ Public Class frmFeatureSettings
                         If txtBox(n).Tag = p.Name Then
                             Dim c = p.GetType
 
-                            If p.PropertyType.Name = "Double" Then
+                            If p.PropertyType.Name = "Double" Or p.PropertyType.Name = "Int32" Then
                                 If IsNumeric(txtBox(n).Text) Then
 
-                                    p.SetValue(Featrue, CDbl(txtBox(n).Text))
+                                    p.SetValue(Featrue, Convert.ChangeType(CDbl(txtBox(n).Text), p.PropertyType))
                                     If frmSettings.Editing Then
                                     End If
                                 Else
@@ -333,7 +333,7 @@ Public Class frmFeatureSettings
         Dim lindbergoakmat As devDept.Eyeshot.Material
         Dim plasticmat As devDept.Eyeshot.Material
         ' GDI+ keeps the image file open while the Bitmap exists. A missing file throws here.
-        Dim woodbmap = New Bitmap(modMyini.SettingsFolder.ToString & "\Images\Lindberg oak.jpg")
+        Dim woodbmap = New Bitmap(File.OpenRead(modMyini.SettingsFolder.ToString & "\Images\Lindberg oak.jpg"))
 
         lindbergoakmat = ImageMat(Layers.LindbergWoodLayer, woodbmap)
 
