@@ -43,4 +43,21 @@ Public Class SetupFormTests
             Assert.Equal("0.125", d.Panel1.Controls(6).Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MaterialUseForAllWhileEditingAJobCabinetKeepsItsParts()
+        Dim f = MainForm()
+        AddCabinet(f, "Base", 24, 30, 24, 1)
+        f.ChangedSettings = f.Cabinets(0)
+        Dim partCount = f.ChangedSettings.Parts.Count
+        CalneLix.My.MyProject.Forms.frmSettings.Editing = True
+        Using m As New CalneLix.frmMaterial
+            m.Show()
+            m.btnSaveAll.PerformClick()
+        End Using
+        CalneLix.My.MyProject.Forms.frmSettings.Editing = False
+
+        Assert.Equal(partCount, f.Cabinets(0).Parts.Count)
+        Assert.Contains("Left Side", CalneLix.ModCabinetSizing.makeDXF(f.Cabinets(0), 11))
+    End Sub
 End Class
