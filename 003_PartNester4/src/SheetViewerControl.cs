@@ -600,7 +600,8 @@ namespace PartNester4
         {
             var snap = Snap(x, y);
             var part = PartAt(x, y);
-            if (_drawMode == DrawMode.None)
+            bool picking = _drawMode == DrawMode.None;
+            if (picking)
             {
                 PickAt(x, y, add);
                 MarkSelected(part);
@@ -609,7 +610,7 @@ namespace PartNester4
                 DrawClick(snap.WorldPosition);
             InvalidateQueued();
             // A click that feeds a draw mode is no pick, so the part info stays on the part being edited.
-            if (_drawMode == DrawMode.None && _clicks.Count == 0)
+            if (picking)
                 MouseWorldPositionClicked?.Invoke(x, y, part?.PartID ?? Guid.Empty, snap);
         }
 

@@ -94,7 +94,7 @@ namespace PartNester4
                 case Keys.F8: svc.OrthoMode = !svc.OrthoMode; break;
                 case Keys.C: svc.showCutOrder = !svc.showCutOrder; break;
                 case Keys.F: svc.FitToScreen(20); break;
-                case Keys.P: svc.SelectPartAt(at.X, at.Y); GetShapeDepths(); break;
+                case Keys.P: ClickPart = svc.PartAt(at.X, at.Y) ?? ClickPart; svc.SelectPartAt(at.X, at.Y); GetShapeDepths(); break;
                 case Keys.S: svc.SelectSegmentAt(at.X, at.Y, e.Shift); break;
                 case Keys.M: tsbMove_Click(svc, EventArgs.Empty); break;
                 case Keys.Escape: svc.CurrentDrawMode = SheetViewerControl.DrawMode.None; break;
