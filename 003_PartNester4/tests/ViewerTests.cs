@@ -152,5 +152,19 @@ namespace PartNester4.Tests
             Assert.Equal(12.0, line.Shape[0].Y2, 6);
             Assert.Equal(12.0, line.Shape[0].Y1, 6);
         }
+        [Fact]
+        public void CtrlZAfterExplodeGivesBackTheGroupedPartAlone()
+        {
+            var (main, part) = MainWithPart();
+            part.Shapes.Add(Rect(40, 10, 60, 20, true));
+            var info = MyProject.Forms.frmPartInfo;
+            typeof(frmPartInfo).GetField("RightClickIndex", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(info, 0);
+            typeof(frmPartInfo).GetMethod("ExplodeToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(info, new object[] { null, EventArgs.Empty });
+            Assert.Equal(2, main.Parts.Count);
+
+            Key(main.SheetViewerControl1, Keys.Control | Keys.Z);
+            Assert.Single(main.Parts);
+            Assert.Equal(2, main.Parts[0].Shapes.Count);
+        }
     }
 }
