@@ -417,14 +417,21 @@ namespace PartNester4
             using (var toolPen = new Pen(Color.Green) { DashStyle = DashStyle.Dot })
             using (var selPen = new Pen(Color.Red, 2f))
             using (var segPen = new Pen(Color.Magenta, 3f))
+            using (var side2Pen = new Pen(Color.Purple) { DashStyle = DashStyle.DashDot })
             using (var font = new Font(Font.FontFamily, 9f))
             {
                 foreach (var p in PartsOnSheet())
                 {
                     foreach (var s in p.Shapes)
                     {
-                        var pen = _selectedShapes.Contains(s) ? selPen : s.isToolPath ? toolPen : s.IsPerimeter ? perimPen : shapePen;
+                        var pen = _selectedShapes.Contains(s) ? selPen : s.isToolPath ? toolPen : s.IsPerimeter ? perimPen : s.Side == 2 ? side2Pen : shapePen;
                         DrawShape(g, s, pen);
+                        // The perimeter's first segment starts at the plunge point.
+                        if (s.IsPerimeter && !s.isCircle && s.Shape.Count > 0)
+                        {
+                            var st = WorldToScreen(s.Shape[0].X1, s.Shape[0].Y1);
+                            g.FillEllipse(Brushes.Green, st.X - 3, st.Y - 3, 6, 6);
+                        }
                         foreach (var seg in s.Shape)
                             if (_selectedSegments.Contains(seg)) DrawSegment(g, s, seg, segPen);
                     }
@@ -526,6 +533,22 @@ namespace PartNester4
         protected override bool IsInputKey(Keys keyData)
         {
             return true;
+        }
+
+        // The part menu's commands change parts: redraw when it closes.
+        protected override void OnContextMenuStripChanged(EventArgs e)
+        {
+            base.OnContextMenuStripChanged(e);
+            if (ContextMenuStrip != null)
+            {
+                ContextMenuStrip.Closed -= ContextMenuClosed;
+                ContextMenuStrip.Closed += ContextMenuClosed;
+            }
+        }
+
+        private void ContextMenuClosed(object sender, ToolStripDropDownClosedEventArgs e)
+        {
+            InvalidateQueued();
         }
 
         protected override void OnResize(EventArgs e)
