@@ -15,15 +15,11 @@ namespace PartNester4
     {
         public enum DrawMode { None = 0, Line, Polyline, Rectangle, Circle, Arc, Move, Copy, Measure }
 
-        public enum SelectMode { Shape, Part, Segment }
-
         /// <summary>Where a click landed after snapping to the nearest end point or centre.</summary>
         public class SnapResult
         {
             public PointF WorldPosition;
             public bool Snapped;
-            public lstShape Shape;
-            public clsXYZ Segment;
         }
 
         public delegate void MouseWorldPositionClickedEventHandler(double worldX, double worldY, Guid PartID, SnapResult snap);
@@ -44,7 +40,6 @@ namespace PartNester4
         public int Machine_Origin = 1;
         public bool showCutOrder;
         public bool OrthoMode;
-        public SelectMode CurrentSelectMode = SelectMode.Shape;
         public string CurrentLayer = "";
 
         private List<clsParts> _parts = new List<clsParts>();
@@ -301,29 +296,15 @@ namespace PartNester4
             InvalidateQueued();
         }
 
-        /// <summary>A click in the normal mode: picks the shape (or segment, or part) under the point.</summary>
+        /// <summary>A click in the normal mode: picks the shape under the point (Ctrl or Shift adds) and its segment.</summary>
         private void PickAt(double x, double y, bool add)
         {
             var seg = SegmentAt(x, y, PickPixels / _scale, out var owner);
-            if (CurrentSelectMode == SelectMode.Part)
-            {
-                if (!add) SelectPart(PartAt(x, y));
-                else if (PartAt(x, y) is clsParts p)
-                    _selectedShapes.AddRange(p.Shapes.Where(s => !s.isToolPath && !_selectedShapes.Contains(s)));
-                return;
-            }
-            if (!add) { _selectedShapes.Clear(); _selectedSegments.Clear(); }
+            if (!add) _selectedShapes.Clear();
+            _selectedSegments.Clear();
             if (seg == null) return;
-            if (CurrentSelectMode == SelectMode.Segment)
-            {
-                if (_selectedSegments.Contains(seg)) _selectedSegments.Remove(seg); else _selectedSegments.Add(seg);
-            }
-            else
-            {
-                if (_selectedShapes.Contains(owner)) _selectedShapes.Remove(owner); else _selectedShapes.Add(owner);
-                _selectedSegments.Clear();
-                _selectedSegments.Add(seg);
-            }
+            if (_selectedShapes.Contains(owner)) _selectedShapes.Remove(owner); else _selectedShapes.Add(owner);
+            _selectedSegments.Add(seg);
         }
 
         /// <summary>Snaps to the nearest end point, arc centre or circle centre within the pick distance.</summary>
@@ -344,7 +325,7 @@ namespace PartNester4
                         foreach (var pt in pts)
                         {
                             double d = Math.Sqrt((pt.X - x) * (pt.X - x) + (pt.Y - y) * (pt.Y - y));
-                            if (d <= best) { best = d; res.WorldPosition = pt; res.Snapped = true; res.Shape = s; res.Segment = seg; }
+                            if (d <= best) { best = d; res.WorldPosition = pt; res.Snapped = true; }
                         }
                     }
                 }

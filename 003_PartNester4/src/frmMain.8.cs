@@ -170,7 +170,6 @@ namespace PartNester4
             info.txtShapeX.Text = Conversions.ToString(Math.Round(b.MaxX - b.MinX, 4));
             info.txtShapeY.Text = Conversions.ToString(Math.Round(b.MaxY - b.MinY, 4));
             info.chkIsPerimeter.Checked = sel.Any(s => s.IsPerimeter);
-            SafeGetDepth = true;
         }
     }
 }
