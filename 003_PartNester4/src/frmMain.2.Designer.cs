@@ -290,6 +290,8 @@ namespace PartNester4
             // 
             this.ToolStripMenuItem1.Name = "ToolStripMenuItem1";
             this.ToolStripMenuItem1.Size = new System.Drawing.Size(232, 44);
+            this.ToolStripMenuItem1.Text = "Keyboard Shortcuts";
+            this.ToolStripMenuItem1.Click += (s, e) => My.MyProject.Forms.frmShortcuts.Show(this);
             // 
             // AboutToolStripMenuItem
             // 
