@@ -511,9 +511,10 @@ namespace PartNester4
         #endregion
 
         #region "Mouse and keys"
+        // Every key but Tab reaches KeyDown (the shortcuts include Esc, Enter and the arrows).
         protected override bool IsInputKey(Keys keyData)
         {
-            return true;
+            return (keyData & Keys.KeyCode) != Keys.Tab || base.IsInputKey(keyData);
         }
 
         // The part menu's commands change parts: redraw when it closes.
