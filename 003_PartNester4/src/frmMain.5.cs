@@ -149,7 +149,7 @@ namespace PartNester4
         private async void CheckForUpdateAsync()
         {
             string currentVersion = PartNester4.My.MyProject.Application.Info.Version.ToString();
-            string configUrl = "https://updates.example/Downloads/PartNesterUpdate.json";
+            string configUrl = modMyini.XMLReadSetting("Update", "ConfigUrl", "https://updates.example/Downloads/PartNesterUpdate.json");
 
             var result = await UpdateChecker.CheckForUpdateAsync(currentVersion, configUrl);
 
@@ -176,7 +176,7 @@ namespace PartNester4
         private async Task tsUpdate_ClickAsync(object sender, EventArgs e)
         {
             string currentVersion = PartNester4.My.MyProject.Application.Info.Version.ToString();
-            string configUrl = "https://updates.example/Downloads/PartNesterUpdate.json";
+            string configUrl = modMyini.XMLReadSetting("Update", "ConfigUrl", "https://updates.example/Downloads/PartNesterUpdate.json");
 
             var result = await UpdateChecker.CheckForUpdateAsync(currentVersion, configUrl);
             DateTime date = DateTime.Today;
