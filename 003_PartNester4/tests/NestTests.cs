@@ -117,6 +117,8 @@ namespace PartNester4.Tests
         {
             // Placed at A (0.25, 0.25), D (60.75, 0.25), B (0.25, 30.75): by X A, B, D; by Y A, D, B.
             clsParts a = Part("A", 60, 30), d = Part("D", 30, 40), b = Part("B", 30, 15);
+            SettingsSeed.Ensure();
+            MyProject.Forms.frmMain.Show();   // its Load reads the settings this test changes
             int cutOrder = modMisc.mySettings.Nesting.Cut_Order, plunge = modMisc.mySettings.ToolPath.Plunge_Point;
             modMisc.mySettings.Nesting.Cut_Order = 1;       // "Left to Right"
             modMisc.mySettings.ToolPath.Plunge_Point = 2;   // "Lower " (left)
