@@ -236,5 +236,228 @@ namespace PartNester4.Tests
                 }
             }
         }
+        // A control of the form, found by type and content (for the forms that keep theirs private).
+        private static T Find<T>(Control root, Func<T, bool> match) where T : Control =>
+            root.Controls.Cast<Control>().Select(c => c is T t && match(t) ? t : Find(c, match)).FirstOrDefault(c => c != null);
+
+        // Keeps a settings file as it was before the test and puts it back after.
+        private static void Keeping(string file, Action test)
+        {
+            string before = File.Exists(file) ? File.ReadAllText(file) : null;
+            try { test(); }
+            finally
+            {
+                if (before is null) File.Delete(file); else File.WriteAllText(file, before);
+            }
+        }
+
+        [Fact]
+        public void WasteSetUpFromTheSettingsIsOfferedAsAToolPathLayer()
+        {
+            frmMainSettings form = OpenSettings();
+            Keeping(modMyini.xmlFile, () =>
+            {
+                Action<Form> setUp = f =>
+                {
+                    Find<CheckBox>(f, c => c.Text == "Draw Scrap").Checked = true;
+                    Find<TextBox>(f, t => t.Text == "600").Text = "400";
+                    Find<Button>(f, b => b.Text == "Save").PerformClick();
+                };
+                using (new DialogAnswers(setUp))
+                    form.btnWaste.PerformClick();
+                form.Close();
+
+                Assert.Equal(new object[] { "True", 400.0 }, new object[] { modMisc.mySettings.Nesting.Draw_Scrap, modMisc.mySettings.Nesting.Scrap_SqIn });
+                Assert.Contains("Waste", MyProject.Forms.frmToolPath.cboLayers.Items.Cast<object>());
+            });
+            modMisc.SetGlobal();
+            MyProject.Forms.frmToolPath.LoadLayers();
+        }
+
+        [Fact]
+        public void PostSetUpWithPlaceholdersAndTheSeparateEditorIsSavedAsPos()
+        {
+            SettingsSeed.Ensure();
+            MyProject.Forms.frmMain.Show();
+            Directory.CreateDirectory(Path.Combine(SettingsSeed.Folder, "post"));
+            string pos = Path.Combine(SettingsSeed.Folder, "post", "SettingsTest.pos");
+            frmPost post = MyProject.Forms.frmPost;
+            post.Show();
+            Application.DoEvents();
+            try
+            {
+                post.cboPostName.Text = "SettingsTest";
+                post.txtHeader.Text = "G20 G90";
+                post.txtMoveAfter.Text = "G0 Z";
+                post.txtMoveAfter.SelectionStart = 4;
+                // A press on the box makes it the one the placeholder menu writes into.
+                typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(post.txtMoveAfter, new object[] { new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0) });
+                ToolStripItem Item(string text) => post.ContextMenuStrip1.Items.Cast<ToolStripItem>().First(i => i.Text == text);
+                Item("[safeZ]").PerformClick();
+                Assert.Equal("G0 Z[safeZ]", post.txtMoveAfter.Text);
+
+                Action<Form> edit = f =>
+                {
+                    var editor = (frmPostEdit)f;
+                    Assert.Equal("G0 Z[safeZ]", editor.synEdit.Text);
+                    editor.synEdit.Text += "\r\nG0 X[homeX]";
+                    f.Close();
+                };
+                using (new DialogAnswers(edit))
+                    Item("open Separately").PerformClick();
+                Assert.Equal("G0 Z[safeZ]\r\nG0 X[homeX]", post.txtMoveAfter.Text);
+
+                post.btnSave.PerformClick();
+                var saved = new clsPost();
+                saved.LoadPostData("SettingsTest");
+                Assert.Equal(new[] { "G20 G90", "G0 Z[safeZ]\r\nG0 X[homeX]" }, new[] { saved.BeginningCommands, saved.MoveAfterCut });
+            }
+            finally
+            {
+                post.Close();
+                File.Delete(pos);
+            }
+        }
+
+        [Fact]
+        public void DrillBankMadeWithNewIsSavedByUpdateAndDrawn()
+        {
+            SettingsSeed.Ensure();
+            MyProject.Forms.frmMain.Show();
+            Directory.CreateDirectory(Path.Combine(SettingsSeed.Folder, "post"));
+            string xml = Path.Combine(SettingsSeed.Folder, "post", "SettingsTestBank.xml");
+            frmPost post = MyProject.Forms.frmPost;
+            post.Show();
+            int green = 0;
+            Action<Form> setUp = f =>
+            {
+                var d = (frmDrillBankSetup)f;
+                d.cboDrillBanks.Text = "SettingsTestBank";
+                d.txtnoXDrills.Text = "3";
+                d.txtnoYDrills.Text = "2";
+                d.txtDrillSpacingX.Text = "1.25";
+                d.txtDrillSpacingY.Text = "1";
+                d.btnNew.PerformClick();
+                d.btnUpdate.PerformClick();
+                using (var bmp = new System.Drawing.Bitmap(d.picDrillBank.Width, d.picDrillBank.Height))
+                {
+                    d.picDrillBank.DrawToBitmap(bmp, new System.Drawing.Rectangle(0, 0, bmp.Width, bmp.Height));
+                    for (int x = 0; x < bmp.Width; x++)
+                        for (int y = 0; y < bmp.Height; y++)
+                            green += bmp.GetPixel(x, y) is var c && c.G > 100 && c.R < 60 && c.B < 60 ? 1 : 0;
+                }
+                f.Close();
+            };
+            try
+            {
+                using (new DialogAnswers(setUp))
+                    post.btnDrillBank.PerformClick();
+
+                clsDrillBank bank;
+                using (var fs = File.OpenRead(xml))
+                    bank = (clsDrillBank)new System.Xml.Serialization.XmlSerializer(typeof(clsDrillBank)).Deserialize(fs);
+                Assert.Equal(new[] { 1, 2, 4, 8, 16 }, bank.Drills_X.Concat(bank.drills_Y).Select(b => b.Binary));
+                Assert.Equal(new[] { 0, 1.25, 2.5 }, bank.Drills_X.Select(b => b.X));
+                Assert.Equal(new[] { 0, 1.0 }, bank.drills_Y.Select(b => b.Y));
+                Assert.True(green > 0, "the drill head is drawn");
+            }
+            finally
+            {
+                post.Close();
+                File.Delete(xml);
+            }
+        }
+
+        [Fact]
+        public void ScriptSettingsRewriteTheVariablesOfMainAndItsLoadedScript()
+        {
+            SettingsSeed.Ensure();
+            string dir = Path.Combine(SettingsSeed.Folder, "Part_Scripts");
+            Directory.CreateDirectory(dir);
+            string main = Path.Combine(dir, "Main.csx"), shelf = Path.Combine(dir, "SettingsTestShelf.csx");
+            Keeping(main, () =>
+            {
+                File.WriteAllText(main, "#load \"SettingsTestShelf.csx\"\n//****************************\n// Outline layer\nstring OutlineLayer = \"Outline\";\n//****************************\nvoid Main(string PartName, object[] Args) { }\n");
+                File.WriteAllText(shelf, "//****************************\n// Pin hole depth\ndouble PinDepth = 0.5; // inch\n//****************************\n");
+                try
+                {
+                    var form = new frmScriptSettings();
+                    form.Show();
+                    Application.DoEvents();
+                    Assert.Equal(new[] { "Outline", "0.5" }, form.txtVariable.Where(t => t.Visible).Select(t => t.Text));
+                    form.txtVariable.First(t => t.Text == "Outline").Text = "Cut";
+                    form.txtVariable.First(t => t.Text == "0.5").Text = "0.625";
+                    Find<Button>(form, b => b.Text == "Save").PerformClick();
+
+                    Assert.Contains("string OutlineLayer = \"Cut\";", File.ReadAllLines(main));
+                    Assert.Contains("double PinDepth = 0.625; // inch", File.ReadAllLines(shelf));
+                }
+                finally
+                {
+                    File.Delete(shelf);
+                }
+            });
+        }
+
+        [Fact]
+        public void LayerDepthEditedInFrmImportLayersIsSaved()
+        {
+            SettingsSeed.Ensure();
+            string file = Path.Combine(SettingsSeed.Folder, "importDXFLayers.xml");
+            var serializer = new System.Xml.Serialization.XmlSerializer(typeof(clsLayerImport));
+            Keeping(file, () =>
+            {
+                var layers = new clsLayerImport();
+                layers.lstlayers.Add(new clsimplayer { LayerName = "Outline", Depth = -0.75, isPerm = true });
+                layers.lstlayers.Add(new clsimplayer { LayerName = "Hinge", Depth = -0.25 });
+                using (var fs = File.Create(file))
+                    serializer.Serialize(fs, layers);
+
+                var form = new frmImportLayers();
+                form.Show();
+                Application.DoEvents();
+                Find<TextBox>(form, t => t.Text == "-0.25").Text = "-0.3";
+                Find<Button>(form, b => b.Text == "Save").PerformClick();
+                form.Close();
+
+                using (var fs = File.OpenRead(file))
+                    layers = (clsLayerImport)serializer.Deserialize(fs);
+                Assert.Equal(new[] { "Outline -0.75 True", "Hinge -0.3 False" }, layers.lstlayers.Select(l => l.LayerName + " " + l.Depth + " " + l.isPerm));
+            });
+        }
+
+        [Fact]
+        public void NewCsvMapIsSavedAndBecomesTheMapTheImportReads()
+        {
+            SettingsSeed.Ensure();
+            string json = Path.Combine(SettingsSeed.Folder, "CSVImport", "SettingsTest.json");
+            Keeping(modMyini.xmlFile, () =>
+            {
+                var form = new frmCSVimport();
+                form.Show();
+                Application.DoEvents();
+                Find<Button>(form, b => b.Text == "New").PerformClick();
+                Find<ComboBox>(form, c => true).Text = "SettingsTest";
+                var boxes = (System.Collections.Generic.Dictionary<string, TextBox>)typeof(frmCSVimport)
+                    .GetField("fieldTextBoxes", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+                boxes["Quantity"].Text = "9";
+                using (var answers = new DialogAnswers(DialogResult.OK))
+                {
+                    Find<Button>(form, b => b.Text == "Save").PerformClick();
+                    Assert.Equal("Saved successfully.", answers.Messages.Single());
+                }
+                form.Close();
+                try
+                {
+                    Assert.Contains("\"Quantity\": 9", File.ReadAllText(json));
+                    Assert.Equal("SettingsTest.json", modMyini.XMLReadSetting("ToolPath", "CSVmap", ""));
+                }
+                finally
+                {
+                    File.Delete(json);
+                }
+            });
+        }
     }
 }
