@@ -113,6 +113,7 @@ namespace PartNester4.Tests
         {
             SettingsSeed.Ensure();
             string machineXml = Path.Combine(SettingsSeed.Folder, "Machine.xml"), before = File.ReadAllText(machineXml);
+            string defaultBefore = File.ReadAllText(MachineXml("Default"));
             // A settings folder whose Machine.xml is missing (first start): the default profile is the shipped one.
             File.Delete(machineXml);
             try
@@ -149,6 +150,7 @@ namespace PartNester4.Tests
             finally
             {
                 File.WriteAllText(machineXml, before);
+                File.WriteAllText(MachineXml("Default"), defaultBefore);
                 foreach (string f in Directory.GetFiles(Path.Combine(SettingsSeed.Folder, "Machine"), "Router 2.*"))
                     File.Delete(f);
                 modMyini.xmlFile = modMyini.SettingsFolder + @"\Machine\Default.xml";
@@ -317,6 +319,7 @@ namespace PartNester4.Tests
             {
                 post.Close();
                 File.Delete(pos);
+                File.Delete(Path.Combine(SettingsSeed.Folder, "Transfer.txt"));
             }
         }
 
