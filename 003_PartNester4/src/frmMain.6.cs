@@ -162,7 +162,7 @@ public partial class frmMain : Form
 						{
 							Parts[PNumber].Part_Name,
 							bayPosition
-						}, "Part_Scripts", objScript);
+						}, Parts[PNumber].Part_Name, objScript);
 						// Only the stored name is shortened; the name checks above already ran on
 						// the full name.
 						Parts[PNumber].Part_Name = Parts[PNumber].Part_Name.Replace("Closet ", "");
@@ -346,7 +346,7 @@ public partial class frmMain : Form
 					await modScriptingVBnet.RunMainScriptAsync("Part_Scripts\\Main", "Main", new List<object>
 					{
 						Parts[partIndex].Part_Name
-					}, "Part_Scripts", objScript);
+					}, Parts[partIndex].Part_Name, objScript);
 					break;
 				}
 				// sheetNumber is incremented for each copy built.
