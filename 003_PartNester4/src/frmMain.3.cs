@@ -36,7 +36,7 @@ namespace PartNester4
 		/// <summary>
 		/// The handler is chosen by the extension of the first selected file. The switch compares
 		/// extensions exactly, so the case must match. Every selected file is loaded for .dxf, but
-		/// only the first file for .pad and .xml, and .csv loads nothing.
+		/// only the first file for .pad, .csv and .xml.
 		/// </summary>
 		private void Open()
 		{
@@ -74,6 +74,7 @@ namespace PartNester4
 						break;
 
 					case ".csv":
+						LoadCSVDXF(filePath);
 						break;
 
 					case ".xml":
@@ -160,15 +161,12 @@ namespace PartNester4
 
 		/// <summary>
 		/// The first prompt whose name contains "qty" (in any case) and whose value parses to a
-		/// positive integer wins. Otherwise the subassembly Quantity is used if it is above zero,
-		/// and 1 if not, including when sa is null.
+		/// positive integer wins. Otherwise 1 (the caller multiplies by the subassembly Quantity).
 		/// </summary>
 		private int GetPartQty(RootProjectProductSubassembly sa)
 		{
 			int result;
 			int fallback = 1;
-			if (sa != null && sa.Quantity > 0)
-				fallback = sa.Quantity;
 
 			if (sa != null && sa.Prompts != null)
 			{

@@ -553,7 +553,8 @@ namespace PartNester4
                             PartNester4.My.MyProject.Forms.frmDXFsetDepth.LayerName = LayerName;
                             if (PartNester4.My.MyProject.Forms.frmDXFsetDepth.ShowDialog() == DialogResult.OK)
                             {
-                                foundDepth = PartNester4.My.MyProject.Forms.frmDXFsetDepth.Depth;
+                                // The dialog takes the depth as typed (0.25); below the top it is -0.25, as it stores it.
+                                foundDepth = -PartNester4.My.MyProject.Forms.frmDXFsetDepth.Depth;
                             }
                             else
                             {
