@@ -255,5 +255,44 @@ namespace PartNester4.Tests
             Assert.Equal(new[] { "Plywood", "Oak" }, main.usedMaterials.Sheets.Keys);
             Assert.Equal(main.Parts.Where(p => p.Material_Type == "Plywood" && p.SheetNumber == 1), main.SheetViewerControl1.PartsOnSheet());
         }
+
+        // Raises a control's event as the user's click or pick does.
+        private static void Raise(Control c, string on, EventArgs e) =>
+            c.GetType().GetMethod(on, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { e });
+
+        [Fact]
+        public void SavePartWritesItToThePartLibraryAndTheLibraryComboAddsItBackToTheSheet()
+        {
+            string name = "lib" + Guid.NewGuid().ToString("N");
+            string file = Dxf(name, 16, 8, "Outline", "Hole");
+            frmMain main = NewJob();
+            Run(() => OpenDXFpart(main, file));
+            frmPartInfo info = MyProject.Forms.frmPartInfo;
+            string prt = Path.Combine(SettingsSeed.Folder, "Part_Library", name + ".prt");
+            try
+            {
+                // Right-click the part in the sheet's list, then Save Part.
+                var row = info.lstParts.GetItemRectangle(info.lstParts.Items.IndexOf(name));
+                var click = new MouseEventArgs(MouseButtons.Right, 1, row.X + 2, row.Y + 2, 0);
+                Raise(info.lstParts, "OnMouseDown", click);
+                Raise(info.lstParts, "OnMouseUp", click);
+                info.SavePartToolStripMenuItem.PerformClick();
+
+                Assert.True(File.Exists(prt));
+                info.cboPart_Library.SelectedIndex = info.cboPart_Library.Items.IndexOf(name);
+                Raise(info.cboPart_Library, "OnSelectionChangeCommitted", EventArgs.Empty);
+
+                Assert.Equal(2, main.Parts.Count);
+                clsParts saved = main.Parts[0], added = main.Parts[1];
+                Assert.NotEqual(saved.PartID, added.PartID);
+                Assert.Equal((name, 16.0, 8.0, "Plywood", 1), (added.Part_Name, added.Width, added.Length, added.Material_Type, added.SheetNumber));
+                Assert.Equal(saved.Shapes.SelectMany(sh => sh.Shape).Select(g => (g.X1, g.Y1, g.X2, g.Y2, g.Z1)), added.Shapes.SelectMany(sh => sh.Shape).Select(g => (g.X1, g.Y1, g.X2, g.Y2, g.Z1)));
+                Assert.Equal(main.Parts, main.SheetViewerControl1.PartsOnSheet());
+            }
+            finally
+            {
+                File.Delete(prt);
+            }
+        }
     }
 }
