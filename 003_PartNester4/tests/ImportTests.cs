@@ -294,5 +294,22 @@ namespace PartNester4.Tests
                 File.Delete(prt);
             }
         }
+
+        [Fact]
+        public void CommandLineImportsTheFileAndWritesTheLegacyPartsXmlBesideXmlPart()
+        {
+            string csv = Path.Combine(dir, "cmd.csv");
+            File.WriteAllLines(csv, new[] { "top.dxf,Top,22.5,23.25,0.75,Plywood,1,2,0,0,0,0,CNC" });
+            NewJob();
+            frmSplash splash = MyProject.Forms.frmSplash;
+
+            clsLineOptions opts = splash.ParseCommandLine(new[] { csv + "=Silent", "XMLPart=" + Path.Combine(dir, "job.v2.xml") });
+            Run(() => splash.CommandLine(opts));
+
+            Assert.Equal((csv, true), (opts.FileName, opts.Silent));
+            Assert.Equal(new[] { "Top", "Top" }, MyProject.Forms.frmMain.Parts.Select(p => p.Part_Name));
+            string legacy = File.ReadAllText(Path.Combine(dir, "jobv2_PartsInfo.XML"));
+            Assert.Equal(2, legacy.Split(new[] { ">Top<" }, StringSplitOptions.None).Length - 1);
+        }
     }
 }
