@@ -102,7 +102,6 @@ namespace PartNester4
                 cboMaterial.Items.Add(mMaterial);
             }
 
-            cboMaterial.SelectedIndex = 0;
             if (usedMaterials.Sheets.ContainsKey(mMaterial))
             {
 
@@ -129,6 +128,8 @@ namespace PartNester4
                 }
             }
 
+            // Selected once the material has its sheet, which the combo's handler reads.
+            cboMaterial.SelectedIndex = 0;
             SheetViewerControl1.CurrentSheet = 1;
             SheetViewerControl1.CurrentMaterial = mMaterial;
             SheetViewerControl1.InvalidateQueued();

@@ -96,6 +96,18 @@ namespace PartNester4.Tests
             return path;
         }
 
+        // A part DXF as 001 (CalneLix) writes it: a closed POLYLINE of VERTEXes w x h at the cut depth on its layer
+        // Cut0_75 and a hinge hole 0.5 deep, so no layer needs the dialog.
+        private string Dxf001(string name, double w, double h)
+        {
+            var t = new List<string> { "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "Cut0_75", "66", "1", "10", "0", "20", "0", "30", "-0.75", "70", "1" };
+            foreach (var (x, y) in new[] { (0.0, 0.0), (w, 0.0), (w, h), (0.0, h) })
+                t.AddRange(new[] { "0", "VERTEX", "8", "Cut0_75", "10", x + "", "20", y + "", "30", "-0.75" });
+            t.AddRange(new[] { "0", "SEQEND", "8", "Cut0_75", "0", "CIRCLE", "8", "Hinge", "10", "3", "20", "3", "30", "-0.5", "40", "0.5", "0", "ENDSEC", "0", "EOF" });
+            File.WriteAllLines(Path.Combine(dir, name), t);
+            return Path.Combine(dir, name);
+        }
+
         private static void Box(lstShape s, double w, double h)
         {
             s.setBounding_box();
@@ -107,9 +119,12 @@ namespace PartNester4.Tests
         {
             string file = Dxf("door.dxf", 20, 10, "Outline", "Hole", new[] { 5.0, 5, 1 }, new[] { 15.0, 5, 1 });
             frmMain main = NewJob();
+            // As the program starts: no sheet in use and no material in the combo yet.
+            main.usedMaterials = new clsSheets();
+            main.cboMaterial.Items.Clear();
             var asked = new List<string>();
 
-            Run(() => OpenDXFpart(main, file), f =>
+            List<string> boxes = Run(() => OpenDXFpart(main, file), f =>
             {
                 var depth = (frmDXFsetDepth)f;
                 asked.Add(depth.lblLayerName.Text);
@@ -118,6 +133,7 @@ namespace PartNester4.Tests
                 return true;
             });
 
+            Assert.Empty(boxes);
             clsParts part = Assert.Single(main.Parts);
             Assert.Equal(new[] { "Hole" }, asked);
             Assert.Equal(("door.dxf", 20.0, 10.0, "Plywood", 1), (part.Part_Name, part.Width, part.Length, part.Material_Type, part.Quantity));
@@ -149,21 +165,24 @@ namespace PartNester4.Tests
         [Fact]
         public void ImportCsvLoadsTheDxfBesideARowAndBuildsTheOthersWithMainCsxEachQuantityTimes()
         {
-            Dxf("side.dxf", 12, 30, "Outline", "Hole", new[] { 6.0, 15, 0.5 });
-            string csv = Path.Combine(dir, "job.csv");
-            File.WriteAllLines(csv, new[] { "side.dxf,Side,30,12,0.75,Plywood,0,2,0,0,0,0,CNC", "shelf.dxf,Shelf,20,10,0.75,Plywood,0,3,0,0,0,0,CNC" });
+            // Rows laid out as 001's parts CSV: file, part, Y, X, thickness, thickness and material, cabinet, qty, 0, 0, F, edges.
+            Dxf001("Side_1.dxf", 12, 30);
+            string csv = Path.Combine(dir, "Parts.csv");
+            File.WriteAllLines(csv, new[] { "Side_1.dxf,Side,30,12,0.75,0.75 Melamine,1,2, 0, 0, F,1", "Shelf_1.dxf,Shelf,20,10,0.75,0.75 Melamine,1,3, 0, 0, F,1" });
             frmMain main = NewJob();
 
-            List<string> boxes = Run(() => main.LoadCSVDXF(csv), f => { ((frmDXFsetDepth)f).btnOK.PerformClick(); return true; });
+            List<string> boxes = Run(() => main.LoadCSVDXF(csv));
 
             Assert.Empty(boxes);
             Assert.Equal(new[] { "Side", "Side", "Shelf", "Shelf", "Shelf" }, main.Parts.Select(p => p.Part_Name));
-            Assert.All(main.Parts, p => Assert.True(p.DidFit && p.SheetNumber == 1 && p.Material_Type == "Plywood" && p.Depth == 0.75));
+            Assert.All(main.Parts, p => Assert.True(p.DidFit && p.SheetNumber == 1 && p.Material_Type == "0.75 Melamine" && p.Depth == 0.75 && p.Nest_Group == 1));
+            Assert.Equal(main.Parts, main.SheetViewerControl1.PartsOnSheet());
             foreach (clsParts side in main.Parts.Take(2))
             {
-                Assert.Equal((Path.Combine(dir, "side.dxf"), 12.0, 30.0), (side.File_Name.Replace('\\', '/'), side.Width, side.Length));
-                Assert.Equal(new[] { "Outline", "Hole" }, side.Shapes.Select(s => s.LayerName));
+                Assert.Equal((Path.Combine(dir, "Side_1.dxf"), 12.0, 30.0), (side.File_Name.Replace('\\', '/'), side.Width, side.Length));
+                Assert.Equal(new[] { "Cut0_75", "Hinge" }, side.Shapes.Select(s => s.LayerName));
                 Assert.True(side.Shapes[0].IsPerimeter);
+                Assert.Equal(new[] { -0.75, -0.5 }, side.Shapes.Select(s => s.Shape[0].Z1));
             }
             // Main.csx draws each shelf as a closed 10 x 20 outline cut through its 0.75.
             foreach (clsParts shelf in main.Parts.Skip(2))
