@@ -44,6 +44,8 @@ namespace PartNester4.Tests
             main.Show();
             Application.DoEvents();
             main.NewToolStripMenuItem.PerformClick();
+            // The shipped column map (CSVImport\KCD.json), whatever map another run left chosen.
+            modMisc.mySettings.ToolPath.CSVmap = "KCD.json";
             return main;
         }
 
