@@ -15,15 +15,11 @@ namespace PartNester4
     {
         public enum DrawMode { None = 0, Line, Polyline, Rectangle, Circle, Arc, Move, Copy, Measure }
 
-        public enum SelectMode { Shape, Part, Segment }
-
         /// <summary>Where a click landed after snapping to the nearest end point or centre.</summary>
         public class SnapResult
         {
             public PointF WorldPosition;
             public bool Snapped;
-            public lstShape Shape;
-            public clsXYZ Segment;
         }
 
         public delegate void MouseWorldPositionClickedEventHandler(double worldX, double worldY, Guid PartID, SnapResult snap);
@@ -44,7 +40,6 @@ namespace PartNester4
         public int Machine_Origin = 1;
         public bool showCutOrder;
         public bool OrthoMode;
-        public SelectMode CurrentSelectMode = SelectMode.Shape;
         public string CurrentLayer = "";
 
         private List<clsParts> _parts = new List<clsParts>();
@@ -301,29 +296,15 @@ namespace PartNester4
             InvalidateQueued();
         }
 
-        /// <summary>A click in the normal mode: picks the shape (or segment, or part) under the point.</summary>
+        /// <summary>A click in the normal mode: picks the shape under the point (Ctrl or Shift adds) and its segment.</summary>
         private void PickAt(double x, double y, bool add)
         {
             var seg = SegmentAt(x, y, PickPixels / _scale, out var owner);
-            if (CurrentSelectMode == SelectMode.Part)
-            {
-                if (!add) SelectPart(PartAt(x, y));
-                else if (PartAt(x, y) is clsParts p)
-                    _selectedShapes.AddRange(p.Shapes.Where(s => !s.isToolPath && !_selectedShapes.Contains(s)));
-                return;
-            }
-            if (!add) { _selectedShapes.Clear(); _selectedSegments.Clear(); }
+            if (!add) _selectedShapes.Clear();
+            _selectedSegments.Clear();
             if (seg == null) return;
-            if (CurrentSelectMode == SelectMode.Segment)
-            {
-                if (_selectedSegments.Contains(seg)) _selectedSegments.Remove(seg); else _selectedSegments.Add(seg);
-            }
-            else
-            {
-                if (_selectedShapes.Contains(owner)) _selectedShapes.Remove(owner); else _selectedShapes.Add(owner);
-                _selectedSegments.Clear();
-                _selectedSegments.Add(seg);
-            }
+            if (_selectedShapes.Contains(owner)) _selectedShapes.Remove(owner); else _selectedShapes.Add(owner);
+            _selectedSegments.Add(seg);
         }
 
         /// <summary>Snaps to the nearest end point, arc centre or circle centre within the pick distance.</summary>
@@ -344,7 +325,7 @@ namespace PartNester4
                         foreach (var pt in pts)
                         {
                             double d = Math.Sqrt((pt.X - x) * (pt.X - x) + (pt.Y - y) * (pt.Y - y));
-                            if (d <= best) { best = d; res.WorldPosition = pt; res.Snapped = true; res.Shape = s; res.Segment = seg; }
+                            if (d <= best) { best = d; res.WorldPosition = pt; res.Snapped = true; }
                         }
                     }
                 }
@@ -417,14 +398,21 @@ namespace PartNester4
             using (var toolPen = new Pen(Color.Green) { DashStyle = DashStyle.Dot })
             using (var selPen = new Pen(Color.Red, 2f))
             using (var segPen = new Pen(Color.Magenta, 3f))
+            using (var side2Pen = new Pen(Color.Purple) { DashStyle = DashStyle.DashDot })
             using (var font = new Font(Font.FontFamily, 9f))
             {
                 foreach (var p in PartsOnSheet())
                 {
                     foreach (var s in p.Shapes)
                     {
-                        var pen = _selectedShapes.Contains(s) ? selPen : s.isToolPath ? toolPen : s.IsPerimeter ? perimPen : shapePen;
+                        var pen = _selectedShapes.Contains(s) ? selPen : s.isToolPath ? toolPen : s.IsPerimeter ? perimPen : s.Side == 2 ? side2Pen : shapePen;
                         DrawShape(g, s, pen);
+                        // The perimeter's first segment starts at the plunge point.
+                        if (s.IsPerimeter && !s.isCircle && s.Shape.Count > 0)
+                        {
+                            var st = WorldToScreen(s.Shape[0].X1, s.Shape[0].Y1);
+                            g.FillEllipse(Brushes.Green, st.X - 3, st.Y - 3, 6, 6);
+                        }
                         foreach (var seg in s.Shape)
                             if (_selectedSegments.Contains(seg)) DrawSegment(g, s, seg, segPen);
                     }
@@ -523,9 +511,26 @@ namespace PartNester4
         #endregion
 
         #region "Mouse and keys"
+        // Every key but Tab reaches KeyDown (the shortcuts include Esc, Enter and the arrows).
         protected override bool IsInputKey(Keys keyData)
         {
-            return true;
+            return (keyData & Keys.KeyCode) != Keys.Tab || base.IsInputKey(keyData);
+        }
+
+        // The part menu's commands change parts: redraw when it closes.
+        protected override void OnContextMenuStripChanged(EventArgs e)
+        {
+            base.OnContextMenuStripChanged(e);
+            if (ContextMenuStrip != null)
+            {
+                ContextMenuStrip.Closed -= ContextMenuClosed;
+                ContextMenuStrip.Closed += ContextMenuClosed;
+            }
+        }
+
+        private void ContextMenuClosed(object sender, ToolStripDropDownClosedEventArgs e)
+        {
+            InvalidateQueued();
         }
 
         protected override void OnResize(EventArgs e)
@@ -600,7 +605,8 @@ namespace PartNester4
         {
             var snap = Snap(x, y);
             var part = PartAt(x, y);
-            if (_drawMode == DrawMode.None)
+            bool picking = _drawMode == DrawMode.None;
+            if (picking)
             {
                 PickAt(x, y, add);
                 MarkSelected(part);
@@ -609,7 +615,7 @@ namespace PartNester4
                 DrawClick(snap.WorldPosition);
             InvalidateQueued();
             // A click that feeds a draw mode is no pick, so the part info stays on the part being edited.
-            if (_drawMode == DrawMode.None && _clicks.Count == 0)
+            if (picking)
                 MouseWorldPositionClicked?.Invoke(x, y, part?.PartID ?? Guid.Empty, snap);
         }
 
