@@ -2,6 +2,7 @@
 // they add, with Part.PartIndex pointing at that part (its size already set) and Args[0] its name.
 // It draws the part's outline: a closed rectangle of the part's size, cut through its thickness.
 //****************************
+// Layer of the part outline
 string OutlineLayer = "Outline";
 //****************************
 
