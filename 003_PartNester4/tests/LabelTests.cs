@@ -48,6 +48,8 @@ namespace PartNester4.Tests
         public void CreateLabelsWithShippedTemplateWritesOneImagePerPartWithItsBarcode()
         {
             frmMain main = OpenMain();
+            // The viewer holds the job's own list: it is put back after, as the next test's job finds it.
+            List<clsParts> jobParts = main.Parts;
             main.Parts = new List<clsParts> { Part("Left Side", 12, 30, 1), Part("Waste", 5, 5, 1, waste: true), Part("Top", 15.5, 24, 2) };
             string dir = Path.Combine(Path.GetTempPath(), "pn4labels_" + Guid.NewGuid().ToString("N"));
 
@@ -69,6 +71,7 @@ namespace PartNester4.Tests
             }
             finally
             {
+                main.Parts = jobParts;
                 if (Directory.Exists(dir))
                     Directory.Delete(dir, true);
             }
@@ -82,6 +85,7 @@ namespace PartNester4.Tests
             string file = Path.Combine(SettingsSeed.Folder, "LabelTemplates", name + ".xml");
             string dir = Path.Combine(Path.GetTempPath(), name);
             var designer = new frmlblDesiner();
+            List<clsParts> jobParts = main.Parts;
             try
             {
                 designer.Show();
@@ -116,6 +120,7 @@ namespace PartNester4.Tests
             finally
             {
                 designer.Close();
+                main.Parts = jobParts;
                 File.Delete(file);
                 if (Directory.Exists(dir))
                     Directory.Delete(dir, true);
