@@ -281,7 +281,10 @@ namespace PartNester4.Tests
         {
             SettingsSeed.Ensure();
             MyProject.Forms.frmMain.Show();
-            Directory.CreateDirectory(Path.Combine(SettingsSeed.Folder, "post"));
+            // The shipped settings have no post folder; one left empty (no .pos) stops frmToolPath.loadPost at the next start.
+            string postDir = Path.Combine(SettingsSeed.Folder, "post");
+            bool hadPost = Directory.Exists(postDir);
+            Directory.CreateDirectory(postDir);
             string pos = Path.Combine(SettingsSeed.Folder, "post", "SettingsTest.pos");
             frmPost post = MyProject.Forms.frmPost;
             post.Show();
@@ -320,6 +323,8 @@ namespace PartNester4.Tests
                 post.Close();
                 File.Delete(pos);
                 File.Delete(Path.Combine(SettingsSeed.Folder, "Transfer.txt"));
+                if (!hadPost)
+                    Directory.Delete(postDir, true);
             }
         }
 
@@ -328,7 +333,10 @@ namespace PartNester4.Tests
         {
             SettingsSeed.Ensure();
             MyProject.Forms.frmMain.Show();
-            Directory.CreateDirectory(Path.Combine(SettingsSeed.Folder, "post"));
+            // The shipped settings have no post folder; one left empty (no .pos) stops frmToolPath.loadPost at the next start.
+            string postDir = Path.Combine(SettingsSeed.Folder, "post");
+            bool hadPost = Directory.Exists(postDir);
+            Directory.CreateDirectory(postDir);
             string xml = Path.Combine(SettingsSeed.Folder, "post", "SettingsTestBank.xml");
             frmPost post = MyProject.Forms.frmPost;
             post.Show();
@@ -369,6 +377,8 @@ namespace PartNester4.Tests
             {
                 post.Close();
                 File.Delete(xml);
+                if (!hadPost)
+                    Directory.Delete(postDir, true);
             }
         }
 
