@@ -403,7 +403,7 @@ namespace PartNester4
         {
             clsDxfExporter dx = new clsDxfExporter();
             List<lstShape> sd;
-            var sp = Parts.Where(n => n.Material_Type == NestingMaterialKey & n.DidFit == true & n.SheetNumber == Sheetno).ToList();
+            var sp = Parts.Where(n => n.Material_Type == cboMaterial.Text & n.DidFit == true & n.SheetNumber == Sheetno + 1).ToList();
             sd = sp.SelectMany(n => n.Shapes).ToList();
             if (modMisc.ProgramLevel > 0)
             {

@@ -704,7 +704,7 @@ namespace PartNester4
                 temlstshape = new lstShape();
                 temlstshape.Shape = tempXYZ;
                 temlstshape.setBounding_box();
-                temlstshape.LayerName = "Waste";
+                temlstshape.LayerName = "TrimSheet";
                 temlstshape.isclosed = true;
                 temlstshape.Side = 1;
                 toptp.Shapes.Add(temlstshape);

@@ -66,9 +66,9 @@ namespace PartNester4
 				ProjectData.ClearProjectError();
 			}
 			script = File.ReadAllText(modMyini.SettingsFolder + "\\Vectric.lua");
-			modMyini.SettingsFolder = Strings.Replace(modMyini.SettingsFolder, "\\", "\\\\");
-			script = script.Replace("MyDXFdir", modMyini.SettingsFolder + "\\\\Vectric");
-			script = script.Replace("SheetInfo", modMyini.SettingsFolder + "\\\\Vectric\\\\Sheet_Info.txt");
+			string settingsFolder = Strings.Replace(modMyini.SettingsFolder, "\\", "\\\\");
+			script = script.Replace("MyDXFdir", settingsFolder + "\\\\Vectric");
+			script = script.Replace("SheetInfo", settingsFolder + "\\\\Vectric\\\\Sheet_Info.txt");
 			Clipboard.SetText(script);
 			MessageBox.Show("Ready to paste to Vectric");
 		}

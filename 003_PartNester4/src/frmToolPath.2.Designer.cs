@@ -62,7 +62,7 @@ namespace PartNester4
             retparams.Add(recalcindent);
             
 
-            RunScript("Post\\" + post.Script, "Profile", retparams);
+            RunScript("post\\" + post.Script, "Profile", retparams);
 
             Console.WriteLine(NCfile);
 

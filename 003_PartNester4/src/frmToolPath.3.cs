@@ -98,18 +98,18 @@ public partial class frmToolPath : Form
                     Dictionary<int, string> dictionary = new Dictionary<int, string>();
                     drillBank = new List<Holes_XYZ>();
                     wrkSheetno = k;
-                    // hasSide2 is true when any part has WasteUseable set. In that case the
-                    // matching waste part is moved to side 2, and drill-bank holes are shifted or
-                    // mirrored per side.
-                    hasSide2 = PartNester4.My.MyProject.Forms.frmMain.Parts.Any((clsParts x) => x.WasteUseable);
+                    // hasSide2 is true when a part of this sheet has a shape on side 2. In that
+                    // case the matching waste part is moved to side 2, and drill-bank holes are
+                    // shifted or mirrored per side.
+                    hasSide2 = PartNester4.My.MyProject.Forms.frmMain.Parts.Any((clsParts x) => x.Material_Type == key && x.SheetNumber == k + 1 && x.Shapes.Any((lstShape s) => s.Side == 2));
                     int[] array = new int[2] { 1, 2 };
                     for (int l = 0; l < array.Length; l = checked(l + 1))
                     {
                         WhatSide = array[l];
-                        // Only parts with WasteUseable set are cut. Ordering by that same flag
-                        // leaves them in their existing order.
+                        // Only this sheet's parts with WasteUseable set are cut. Ordering by that
+                        // same flag leaves them in their existing order.
                         List<clsParts> list = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
-                            where x.WasteUseable
+                            where x.WasteUseable && x.Material_Type == key && x.SheetNumber == k + 1
                             orderby x.WasteUseable
                             select x).ToList();
                         if (hasSide2)
@@ -131,10 +131,9 @@ public partial class frmToolPath : Form
                                 }
                             }
                         }
-                        // Side 2 is skipped when there are no usable parts. With the filter above
-                        // this is the only case where list is empty, so side 2 is normally visited
-                        // too.
-                        if (WhatSide == 2 && list.Count == 0)
+                        // Side 2 is skipped when no part of the sheet has a side-2 shape, so its
+                        // file does not replace the side-1 program.
+                        if (WhatSide == 2 && !hasSide2)
                         {
                             continue;
                         }
@@ -342,7 +341,7 @@ public partial class frmToolPath : Form
                                         arguments.Add(k);
                                         arguments.Add(wrkLayerName);
                                         arguments.Add(value);
-                                        RunScript("Post\\" + post.Script, "DrillBank", arguments);
+                                        RunScript("post\\" + post.Script, "DrillBank", arguments);
                                         // The bank is cleared after the script runs, so holes are
                                         // not sent twice on the next layer or pass.
                                         drillBank.Clear();
@@ -422,7 +421,7 @@ public partial class frmToolPath : Form
                     List<object> arguments2 = new List<object>();
                     arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
                     arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.SawCut);
-                    RunScript("Post\\" + post.Script, "All_File", arguments2);
+                    RunScript("post\\" + post.Script, "All_File", arguments2);
                 }
                 // The job file is saved beside the toolpaths so the output folder can be reopened
                 // as a project.

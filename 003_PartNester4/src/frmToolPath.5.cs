@@ -38,7 +38,7 @@ namespace PartNester4
             args.Add(shapes);
             // The script runs before the layer settings are read below, so any changes the Profile
             // hook makes to LayerTemps for this layer are picked up.
-            RunScript("Post\\" + post.Script, "Profile", args);
+            RunScript("post\\" + post.Script, "Profile", args);
             CutDir = LayerTemps[wrkLayerName].CutDirection;
             ToolOff = LayerTemps[wrkLayerName].ToolOffset;
             Output += post.RapidCommand;
@@ -214,7 +214,7 @@ namespace PartNester4
 
             // The ToolChange hook runs on every call, even when the tool did not change.
             var args2 = new List<object> { toolN };
-            RunScript("Post\\" + post.Script, "ToolChange", args2);
+            RunScript("post\\" + post.Script, "ToolChange", args2);
 
             // add tool change before shapes
             returnvalue = ToolC;
@@ -240,7 +240,7 @@ namespace PartNester4
             args1.Add(wrkMaterialKey);
             args1.Add(wrkSheetno);
             args1.Add(MyProject.Forms.frmMain.usedMaterials);
-            RunScript("Post\\" + post.Script, "Header", args1);
+            RunScript("post\\" + post.Script, "Header", args1);
 
             // add NC file
             OutPut2 += NCfile;
@@ -260,7 +260,7 @@ namespace PartNester4
 
             List<object> args1 = new List<object>();
             args1.Add(wrkLayerName);
-            RunScript("Post\\" + post.Script, "BeginLayer", args1);
+            RunScript("post\\" + post.Script, "BeginLayer", args1);
             returnvalue = OutPut;
             return returnvalue;
         }
@@ -275,7 +275,7 @@ namespace PartNester4
 
             List<object> args1 = new List<object>();
             args1.Add(wrkLayerName);
-            RunScript("Post\\" + post.Script, "EndLayer", args1);
+            RunScript("post\\" + post.Script, "EndLayer", args1);
             returnvalue = OutPut;
             return returnvalue;
         }
@@ -293,7 +293,7 @@ namespace PartNester4
             args1.Add(wrkMaterialKey);
             args1.Add(wrkSheetno);
             args1.Add(MyProject.Forms.frmMain.usedMaterials);
-            RunScript("Post\\" + post.Script, "Footer", args1);
+            RunScript("post\\" + post.Script, "Footer", args1);
             returnvalue = OutPut;
             return returnvalue;
         }

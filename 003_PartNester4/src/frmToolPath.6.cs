@@ -323,7 +323,11 @@ namespace PartNester4
 						{
 							Argument.AddRange(Params);
 						}
-						await modScriptingVBnet.RunMainScriptAsync(ScriptFile,SetionSUb , Argument,null,UsePartscript);
+						// The routine's output must be in NCfile before the caller goes on, so the run is
+						// waited for here while the form keeps handling its messages.
+						Task run = modScriptingVBnet.RunMainScriptAsync(ScriptFile,SetionSUb , Argument,null,UsePartscript);
+						while (!run.IsCompleted) Application.DoEvents();
+						await run;
 					}
 				}
 			}

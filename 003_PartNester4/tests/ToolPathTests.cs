@@ -1,0 +1,162 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using System.Xml.Serialization;
+using PartNester4.My;
+using PartNester4_Labels;
+using Xunit;
+
+namespace PartNester4.Tests
+{
+    /// <summary>
+    /// Create ToolPaths (frmToolPath.calculateToolPaths(file, false)) on a two-sheet Plywood job with the shipped
+    /// Default post, layer templates, post script and drill bank, at the free level the program starts in.
+    /// </summary>
+    public class ToolPathTests
+    {
+        /// <summary>Runs a step and closes each message box it shows (they are modal), keeping their texts.</summary>
+        internal static List<string> Answering(Action step)
+        {
+            var texts = new List<string>();
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    if (f.GetType().Name != "MessageBoxForm")
+                        continue;
+                    FieldInfo text = f.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+                    texts.Add(Convert.ToString(text?.GetValue(f) ?? f.Text));
+                    f.Close();
+                }
+            };
+            timer.Start();
+            // The program's UI thread has the Windows Forms context (Application.Run); a test thread gets it here.
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+            try { step(); }
+            finally { timer.Stop(); timer.Dispose(); }
+            return texts;
+        }
+
+        private static List<clsXYZ> Rect(double x1, double y1, double x2, double y2, double z, string layer)
+        {
+            double[,] p = { { x1, y1 }, { x2, y1 }, { x2, y2 }, { x1, y2 } };
+            var r = new List<clsXYZ>();
+            for (int i = 0; i < 4; i++)
+                r.Add(new clsXYZ { X1 = p[i, 0], Y1 = p[i, 1], Z1 = z, X2 = p[(i + 1) % 4, 0], Y2 = p[(i + 1) % 4, 1], Z2 = z, LayerName = layer });
+            return r;
+        }
+
+        private static clsParts Part(string name, int sheet, double x, double y, double w, double l, params lstShape[] shapes)
+        {
+            var part = new clsParts { Part_Name = name, Material_Type = "Plywood", SheetNumber = sheet, Start_X = x, Start_Y = y, Width = w, Length = l, Depth = 0.75, DidFit = true };
+            part.Shapes.AddRange(shapes);
+            return part;
+        }
+
+        private static lstShape Closed(List<clsXYZ> pts, string layer) => new lstShape { Shape = pts, LayerName = layer, isclosed = true, Side = 1 };
+
+        internal static frmMain NewJob(params clsParts[] parts)
+        {
+            SettingsSeed.Ensure();
+            frmMain main = MyProject.Forms.frmMain;
+            main.Show();
+            Application.DoEvents();
+            main.NewToolStripMenuItem.PerformClick();
+            main.AddShhetToolStripMenuItem.PerformClick();
+            main.Parts.Clear();
+            main.Parts.AddRange(parts);
+            MyProject.Forms.frmToolPath.LoadLayers();
+            return main;
+        }
+
+        /// <summary>Sheet 1: a 12 x 8 part with an outline, a pocket and a drilled hole; sheet 2: a 6 x 6 part.</summary>
+        private static (string Dir, List<string> Messages) MakeJob()
+        {
+            var hole = new clsXYZ { CX = 20, CY = 14, CZ = -0.5, Radius = 0.1, X1 = 20.1, Y1 = 14, Z1 = -0.5, X2 = 19.9, Y2 = 14, Z2 = -0.5, EndAngle = 360 };
+            NewJob(Part("Side", 1, 10, 10, 12, 8,
+                        Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline"),
+                        Closed(Rect(13, 13, 17, 15, -0.25, "Pocket"), "Pocket"),
+                        new lstShape { Shape = { hole }, LayerName = "Drill", isCircle = true, isclosed = true, Side = 1 }),
+                   Part("Shelf", 2, 30, 30, 6, 6, Closed(Rect(30, 30, 36, 36, -0.75, "Outline"), "Outline")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            var messages = Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+            return (Path.Combine(dir, "job_Toolpaths"), messages);
+        }
+
+        private static readonly Lazy<(string Dir, List<string> Messages)> Job = new Lazy<(string, List<string>)>(MakeJob);
+
+        private static IEnumerable<double> Values(string gcode, char axis) =>
+            Regex.Matches(gcode, axis + @"(-?\d+\.\d+)").Cast<Match>().Select(m => double.Parse(m.Groups[1].Value, System.Globalization.CultureInfo.InvariantCulture));
+
+        [Fact]
+        public void SheetProgramFollowsItsPartsOffsetByTheToolRadiusAtTheLayerDepths()
+        {
+            string gcode = File.ReadAllText(Path.Combine(Job.Value.Dir, "Sheet_1_job_Plywood.nc"));
+            string Layer(string name) => Regex.Match(gcode, @"\(Layer " + name + @"\)(.*?)\(End of", RegexOptions.Singleline).Groups[1].Value;
+            string outline = Layer("Outline"), pocket = Layer("Pocket"), drill = Layer("Drill");
+
+            // Outline: outside the 10..22 x 10..18 part by the 0.375 tool's radius, cut through the 0.75 sheet (Z zero on the table).
+            Assert.Equal(9.8125, Values(outline, 'X').Min(), 3);
+            Assert.Equal(22.1875, Values(outline, 'X').Max(), 3);
+            Assert.Equal(9.8125, Values(outline, 'Y').Min(), 3);
+            Assert.Equal(18.1875, Values(outline, 'Y').Max(), 3);
+            Assert.Equal(0.0, Values(outline, 'Z').Min(), 3);
+            Assert.Contains("M6 T1", outline);
+            // Pocket: inside the 13..17 x 13..15 pocket by the 0.25 tool's radius, 0.25 deep, cleared between.
+            Assert.Equal(13.125, Values(pocket, 'X').Min(), 3);
+            Assert.Equal(16.875, Values(pocket, 'X').Max(), 3);
+            Assert.Equal(0.5, Values(pocket, 'Z').Min(), 3);
+            Assert.True(Regex.Matches(pocket, "G1 ").Count > 8);
+            // Drill: at the hole's centre, 0.5 deep.
+            Assert.Contains("G1 X20.0000 Y14.0000 Z0.2500", drill);
+            // The post script's Header routine ran (Roslyn) before the file was written.
+            Assert.StartsWith("(PartNester4 Plywood 96 x 48 x 0.75", gcode);
+            Assert.Contains("(Sheet 1 of Plywood)", gcode);
+            Assert.EndsWith("G0 X0.0000 Y0.0000\nM30", gcode.Replace("\r", "").TrimEnd());
+            // Sheet 2's part is not in sheet 1's program.
+            Assert.DoesNotContain(Values(gcode, 'X'), x => x > 25);
+        }
+
+        [Fact]
+        public void FreeLevelWritesOnlyTheFirstSheetAndSaysSo()
+        {
+            Assert.Equal(0, modMisc.ProgramLevel);
+            Assert.Equal(new[] { "Free/demo version will only safe 1 nested sheet" }, Job.Value.Messages);
+            Assert.Equal(new[] { "Job.pnl", "Sheet_1_job_Plywood.nc", "mine.ws" }.OrderBy(s => s),
+                         Directory.GetFiles(Job.Value.Dir).Select(Path.GetFileName).OrderBy(s => s));
+        }
+
+        [Fact]
+        public void JobFileBesideTheProgramsLoadsWithTheLabelsProgramsClasses()
+        {
+            var serializer = new XmlSerializer(typeof(PartNester4_Labels.clsProjectData));
+            PartNester4_Labels.clsProjectData job;
+            using (var fs = File.OpenRead(Path.Combine(Job.Value.Dir, "Job.pnl")))
+                job = (PartNester4_Labels.clsProjectData)serializer.Deserialize(fs);
+            job.Materials.RebuildDictionary();
+
+            Assert.Equal(2, job.Materials.Sheets["Plywood"].k.Count);
+            Assert.Equal(new[] { "Shelf", "Side" }, job.Parts.Select(p => p.Part_Name).OrderBy(n => n));
+            Assert.Contains(job.Parts.Single(p => p.Part_Name == "Side").Shapes, s => s.isToolPath && s.LayerName == "Outline");
+        }
+
+        [Fact]
+        public void LayerWithoutATemplateStopsWithItsMessageAndWritesNothing()
+        {
+            NewJob(Part("Door", 1, 0, 0, 10, 10, Closed(Rect(0, 0, 10, 10, -0.75, "Engrave"), "Engrave")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+
+            var messages = Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+
+            Assert.Equal(new[] { "Engrave Does not have a toolpath template setup" }, messages);
+            Assert.False(Directory.Exists(Path.Combine(dir, "job_Toolpaths")));
+        }
+    }
+}
