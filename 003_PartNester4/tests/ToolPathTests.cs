@@ -58,6 +58,12 @@ namespace PartNester4.Tests
             return part;
         }
 
+        private static lstShape Bank(double x, double y) => new lstShape
+        {
+            Shape = { new clsXYZ { CX = x, CY = y, CZ = -0.5, Radius = 0.0985, X1 = x + 0.0985, Y1 = y, Z1 = -0.5, X2 = x - 0.0985, Y2 = y, Z2 = -0.5, EndAngle = 360, LayerName = "DrillBank" } },
+            LayerName = "DrillBank", isCircle = true, isclosed = true, Side = 1
+        };
+
         private static lstShape Closed(List<clsXYZ> pts, string layer) => new lstShape { Shape = pts, LayerName = layer, isclosed = true, Side = 1 };
 
         internal static frmMain NewJob(params clsParts[] parts)
@@ -74,14 +80,15 @@ namespace PartNester4.Tests
             return main;
         }
 
-        /// <summary>Sheet 1: a 12 x 8 part with an outline, a pocket and a drilled hole; sheet 2: a 6 x 6 part.</summary>
+        /// <summary>Sheet 1: a 12 x 8 part with an outline, a pocket, a drilled hole and a row of drill-bank holes; sheet 2: a 6 x 6 part.</summary>
         private static (string Dir, List<string> Messages) MakeJob()
         {
             var hole = new clsXYZ { CX = 20, CY = 14, CZ = -0.5, Radius = 0.1, X1 = 20.1, Y1 = 14, Z1 = -0.5, X2 = 19.9, Y2 = 14, Z2 = -0.5, EndAngle = 360 };
             NewJob(Part("Side", 1, 10, 10, 12, 8,
                         Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline"),
                         Closed(Rect(13, 13, 17, 15, -0.25, "Pocket"), "Pocket"),
-                        new lstShape { Shape = { hole }, LayerName = "Drill", isCircle = true, isclosed = true, Side = 1 }),
+                        new lstShape { Shape = { hole }, LayerName = "Drill", isCircle = true, isclosed = true, Side = 1 },
+                        Bank(12, 11), Bank(13.25, 11), Bank(14.5, 11)),
                    Part("Shelf", 2, 30, 30, 6, 6, Closed(Rect(30, 30, 36, 36, -0.75, "Outline"), "Outline")));
             string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
@@ -115,6 +122,8 @@ namespace PartNester4.Tests
             Assert.True(Regex.Matches(pocket, "G1 ").Count > 8);
             // Drill: at the hole's centre, 0.5 deep.
             Assert.Contains("G1 X20.0000 Y14.0000 Z0.2500", drill);
+            // Drill bank: the three holes 1.25 apart in X are one stroke of drills X1-X3 (bits 1+2+4), through the post script.
+            Assert.Contains("(Drill bank X bits 7 X1 holes 3)\nG0 X12.0 Y11.0\nG81 Z0.25 R1.0 F30", Layer("DrillBank").Replace("\r", ""));
             // The post script's Header routine ran (Roslyn) before the file was written.
             Assert.StartsWith("(PartNester4 Plywood 96 x 48 x 0.75", gcode);
             Assert.Contains("(Sheet 1 of Plywood)", gcode);

@@ -7,7 +7,7 @@
 using PartNester4;
 
 //****************************
-double RetractZ = 0.25;   // drill-bank retract height above the hole start
+double RetractZ = 1.0;    // drill-bank retract height (R plane), from the same Z zero as the G-code
 //****************************
 
 void Header(string PartName, object[] Args)
@@ -37,7 +37,7 @@ void DrillBank(string PartName, object[] Args)
         Holes_XYZ h = holes.Item(i);
         NcFile.AddToFile("(Drill bank " + h.XorY + " bits " + h.Drill_Bits + " " + h.DrillName + " holes " + (h.Holes.Count + 1) + ")\r\n");
         NcFile.AddToFile("G0 X" + (h.X - h.Offset_X).ToString("0.0###") + " Y" + (h.Y - h.Offset_Y).ToString("0.0###") + "\r\n");
-        NcFile.AddToFile("G81 Z" + h.Z.ToString("0.0###") + " R" + (h.Z + RetractZ).ToString("0.0###") + " F" + feed + "\r\n");
+        NcFile.AddToFile("G81 Z" + h.Z.ToString("0.0###") + " R" + RetractZ.ToString("0.0###") + " F" + feed + "\r\n");
         NcFile.AddToFile("G80\r\n");
     }
 }
