@@ -156,6 +156,31 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void DxfExportAndCopyToVectricAreRefusedAtTheFreeLevelWhileTheExporterWritesTheSheetsShapes()
+        {
+            frmMain main = NewJob(Part("Side", 1, 10, 10, 12, 8, Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline")),
+                                  Part("Shelf", 2, 30, 30, 6, 6, Closed(Rect(30, 30, 36, 36, -0.75, "Outline"), "Outline")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4dxf_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            MethodInfo saveDXF = typeof(frmMain).GetMethod("saveDXF", BindingFlags.Instance | BindingFlags.NonPublic);
+
+            var messages = Answering(() =>
+            {
+                saveDXF.Invoke(main, new object[] { Path.Combine(dir, "job_s1.dxf"), 0 });
+                main.CopyToVectricToolStripMenuItem.PerformClick();
+            });
+
+            Assert.Equal(new[] { "Free version will not save DXF files", "Copy to vectric is only available in pro version" }, messages);
+            Assert.Empty(Directory.GetFiles(dir));
+            // Behind the gate: the exporter on sheet 1's shapes writes a DXF that the program's importer reads back.
+            string file = Path.Combine(dir, "sheet1.dxf");
+            new clsDxfExporter().ExportDxf(file, main.Parts.Where(p => p.SheetNumber == 1).SelectMany(p => p.Shapes).ToList());
+            lstShape back = new clsDxfImporter().ImportDxf(file).Single();
+            back.setBounding_box();
+            Assert.Equal(("Outline", 10.0, 10.0, 22.0, 18.0), (back.LayerName, back.BoundingMinX, back.BoundingMinY, back.BoundingMaxX, back.BoundingMaxY));
+        }
+
+        [Fact]
         public void LayerWithoutATemplateStopsWithItsMessageAndWritesNothing()
         {
             NewJob(Part("Door", 1, 0, 0, 10, 10, Closed(Rect(0, 0, 10, 10, -0.75, "Engrave"), "Engrave")));
