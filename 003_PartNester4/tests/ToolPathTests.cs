@@ -181,6 +181,34 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void SheetTrimIsCutByTheTrimSheetLayer()
+        {
+            frmMain main = NewJob(Part("Side", 0, 0, 0, 12, 8, Closed(Rect(0, 0, 12, 8, -0.75, "Outline"), "Outline")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4trim_" + Guid.NewGuid().ToString("N"));
+            modMyini.XMLWriteSettings("Nesting", "TrimSheet", "True");
+            try
+            {
+                Answering(() =>
+                {
+                    main.tsbtnNest.PerformClick();
+                    MyProject.Forms.frmToolPath.LoadLayers();
+                    MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false);
+                });
+            }
+            finally
+            {
+                modMyini.XMLWriteSettings("Nesting", "TrimSheet", "False");
+            }
+
+            string gcode = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
+            string trim = Regex.Match(gcode, @"\(Layer TrimSheet\)(.*?)\(End of", RegexOptions.Singleline).Groups[1].Value;
+            double e = modMisc.mySettings.Nesting.Edge_Spacing / 2;
+            Assert.Equal(e, Values(trim, 'X').Min(), 3);
+            Assert.Equal(96 - e, Values(trim, 'X').Max(), 3);
+            Assert.Equal(48 - e, Values(trim, 'Y').Max(), 3);
+        }
+
+        [Fact]
         public void LayerWithoutATemplateStopsWithItsMessageAndWritesNothing()
         {
             NewJob(Part("Door", 1, 0, 0, 10, 10, Closed(Rect(0, 0, 10, 10, -0.75, "Engrave"), "Engrave")));
