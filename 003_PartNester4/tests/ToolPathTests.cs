@@ -209,6 +209,31 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void SaveAsTemplateWritesTheShownLayerSettingsIntoTheMachinesLayerFile()
+        {
+            NewJob(Part("Side", 1, 10, 10, 12, 8, Closed(Rect(13, 13, 17, 15, -0.25, "Pocket"), "Pocket")));
+            frmToolPath tp = MyProject.Forms.frmToolPath;
+            string dat = Path.Combine(SettingsSeed.Folder, "Machine", modMisc.MachineName + ".dat");
+            string before = File.ReadAllText(dat);
+            try
+            {
+                tp.cboLayers.SelectedIndex = tp.cboLayers.Items.IndexOf("Pocket");
+                tp.cboLayers_SelectedIndexChanged("Pocket");
+                tp.txtFeedXY.Text = "175";
+
+                Assert.Empty(Answering(() => tp.btnSaveTemplate.PerformClick()));
+
+                Assert.Contains(File.ReadAllLines(dat), l => l.StartsWith("Pocket|0.25|0.25|0.125|1|2|Default|1|2|18000|175|50|0|EM250|"));
+                Assert.Contains(File.ReadAllLines(dat), l => l.StartsWith("Outline|0.375|"));
+            }
+            finally
+            {
+                File.WriteAllText(dat, before);
+                tp.LoadLayersTemps();
+            }
+        }
+
+        [Fact]
         public void LayerWithoutATemplateStopsWithItsMessageAndWritesNothing()
         {
             NewJob(Part("Door", 1, 0, 0, 10, 10, Closed(Rect(0, 0, 10, 10, -0.75, "Engrave"), "Engrave")));
