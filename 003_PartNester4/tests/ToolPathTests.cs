@@ -185,6 +185,7 @@ namespace PartNester4.Tests
         {
             frmMain main = NewJob(Part("Side", 0, 0, 0, 12, 8, Closed(Rect(0, 0, 12, 8, -0.75, "Outline"), "Outline")));
             string dir = Path.Combine(Path.GetTempPath(), "pn4trim_" + Guid.NewGuid().ToString("N"));
+            string trimSheet = modMyini.XMLReadSetting("Nesting", "TrimSheet", "False");
             modMyini.XMLWriteSettings("Nesting", "TrimSheet", "True");
             try
             {
@@ -197,7 +198,7 @@ namespace PartNester4.Tests
             }
             finally
             {
-                modMyini.XMLWriteSettings("Nesting", "TrimSheet", "False");
+                modMyini.XMLWriteSettings("Nesting", "TrimSheet", trimSheet);
             }
 
             string gcode = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
@@ -206,6 +207,33 @@ namespace PartNester4.Tests
             Assert.Equal(e, Values(trim, 'X').Min(), 3);
             Assert.Equal(96 - e, Values(trim, 'X').Max(), 3);
             Assert.Equal(48 - e, Values(trim, 'Y').Max(), 3);
+        }
+
+        [Fact]
+        public void WithoutSingleFileEachToolGetsItsOwnProgram()
+        {
+            NewJob(Part("Side", 1, 10, 10, 12, 8, Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline"), Closed(Rect(13, 13, 17, 15, -0.25, "Pocket"), "Pocket")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4tool_" + Guid.NewGuid().ToString("N"));
+            string single = modMyini.XMLReadSetting("ToolPath", "Single_File", "True"), mask = modMyini.XMLReadSetting("ToolPath", "FileName", "");
+            modMyini.XMLWriteSettings("ToolPath", "Single_File", "False");
+            modMyini.XMLWriteSettings("ToolPath", "FileName", "Sheet_[sheetNo]_T[ToolNo]");
+            try
+            {
+                Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+            }
+            finally
+            {
+                modMyini.XMLWriteSettings("ToolPath", "Single_File", single);
+                modMyini.XMLWriteSettings("ToolPath", "FileName", mask);
+            }
+
+            string t1 = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_T1.nc"));
+            string t2 = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_T2.nc"));
+            Assert.Contains("(Layer Outline)", t1);
+            Assert.DoesNotContain("(Layer Pocket)", t1);
+            Assert.Contains("(Layer Pocket)", t2);
+            Assert.Contains("G20 G90 G17", t2);
+            Assert.EndsWith("M30", t2.TrimEnd());
         }
 
         [Fact]
