@@ -102,7 +102,6 @@ namespace PartNester4
                 cboMaterial.Items.Add(mMaterial);
             }
 
-            cboMaterial.SelectedIndex = 0;
             if (usedMaterials.Sheets.ContainsKey(mMaterial))
             {
 
@@ -129,6 +128,8 @@ namespace PartNester4
                 }
             }
 
+            // Selected once the material has its sheet, which the combo's handler reads.
+            cboMaterial.SelectedIndex = 0;
             SheetViewerControl1.CurrentSheet = 1;
             SheetViewerControl1.CurrentMaterial = mMaterial;
             SheetViewerControl1.InvalidateQueued();
@@ -324,7 +325,7 @@ namespace PartNester4
                 if (dialogResult == System.Windows.Forms.DialogResult.Yes)
                 {
                     System.Console.WriteLine("User clicked Yes.");
-                    string RestoreToFolder = "C:\\ProgramData\\PartNester4\\PartNester4\\1.0.0.0";
+                    string RestoreToFolder = modMyini.SettingsFolder;
                     var loopTo = checked(PalsInFolder.Length - 1);
                     for (int i = 0; i <= loopTo; i = checked(i + 1))
                     {
