@@ -584,12 +584,13 @@ namespace PartNester4
             var order = new List<layerorder>();
             var lo = new layerorder();
 
-            // Shapes on Profile, ToolPath and unknown layers are never offered for cutting.
+            // Shapes on Profile, ToolPath and unknown layers, and tool paths made without a layer name,
+            // are never offered for cutting.
             // Distinct keeps each layer name once, in the order it is first found across parts.
             var lyrs = MyProject.Forms.frmMain.Parts
                         .SelectMany(p => p.Shapes)
                         .Select(s => s.LayerName)
-                        .Where(layer => layer != "Profile" && layer != "ToolPath" && layer != "unknown")
+                        .Where(layer => layer != null && layer != "Profile" && layer != "ToolPath" && layer != "unknown")
                         .Distinct()
                         .ToList();
 

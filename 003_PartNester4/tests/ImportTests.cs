@@ -207,6 +207,7 @@ namespace PartNester4.Tests
             frmMain main = NewJob();
 
             Run(() => main.LoadCSVDXF(csv), wait: false);
+            Application.DoEvents();   // the import's error is posted back to this thread: it ends here, not in a later test
 
             clsParts top = Assert.Single(main.Parts);
             Assert.Equal(("Top", false), (top.Part_Name, top.DidFit));

@@ -6,7 +6,8 @@ namespace PartNester4.Tests
 {
     /// <summary>
     /// Seeds the program's settings folder (Application.CommonAppDataPath) from 003_PartNester4/settings
-    /// as start.sh does: every file the folder lacks is copied, files already there are kept.
+    /// once per test run: every shipped file is copied over the folder's copy, so one an earlier run changed is put
+    /// back; other files in the folder are kept (001's tests use their own files in it at the same time).
     /// </summary>
     internal static class SettingsSeed
     {
@@ -29,8 +30,7 @@ namespace PartNester4.Tests
                 {
                     string target = Path.Combine(Folder, file.Substring(source.Length + 1));
                     Directory.CreateDirectory(Path.GetDirectoryName(target));
-                    if (!File.Exists(target))
-                        File.Copy(file, target);
+                    File.Copy(file, target, true);
                 }
                 Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Downloads"));
                 done = true;
