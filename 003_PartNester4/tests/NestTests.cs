@@ -26,10 +26,13 @@ namespace PartNester4.Tests
             main.Parts.Clear();
             main.Parts.AddRange(parts);
             MaterialOfType plywood = main.Materials.Sheets["Plywood"];
+            var shipped = (plywood.NestStyle, plywood.CollectSaw, plywood.CanRotate);
             plywood.NestStyle = style;
             plywood.CollectSaw = true;
             plywood.CanRotate = false;
             main.tsbtnNest.PerformClick();
+            // The next test's job nests the shipped stock (CollectSaw sheets get no tool-path files).
+            (plywood.NestStyle, plywood.CollectSaw, plywood.CanRotate) = shipped;
             return main;
         }
 
