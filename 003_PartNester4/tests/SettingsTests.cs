@@ -60,6 +60,21 @@ namespace PartNester4.Tests
         public void Dispose() => timer.Dispose();
     }
 
+    /// <summary>
+    /// Runs what an await posts back on the thread that pumps it, as the program's window thread does, so a
+    /// message box the continuation shows is on the test's thread and no other thread draws at the same time.
+    /// </summary>
+    internal sealed class PumpedContext : System.Threading.SynchronizationContext
+    {
+        private readonly System.Collections.Concurrent.ConcurrentQueue<(System.Threading.SendOrPostCallback, object)> posted = new System.Collections.Concurrent.ConcurrentQueue<(System.Threading.SendOrPostCallback, object)>();
+        public override void Post(System.Threading.SendOrPostCallback d, object state) => posted.Enqueue((d, state));
+        public void Pump()
+        {
+            while (posted.TryDequeue(out var p)) p.Item1(p.Item2);
+            Application.DoEvents();
+        }
+    }
+
     public class SettingsTests
     {
         private static string MachineXml(string name) => Path.Combine(SettingsSeed.Folder, "Machine", name + ".xml");
@@ -220,10 +235,12 @@ namespace PartNester4.Tests
                 try
                 {
                     modMyini.XMLWriteSettings("Update", "ConfigUrl", prefix + "PartNesterUpdate.json");
+                    var context = new PumpedContext();
+                    System.Threading.SynchronizationContext.SetSynchronizationContext(context);
                     main.tsUpdate.PerformClick();
                     for (int i = 0; i < 200 && answers.Messages.Count == 0; i++)
                     {
-                        Application.DoEvents();
+                        context.Pump();
                         System.Threading.Thread.Sleep(50);
                     }
                     Assert.True(serve.Wait(1000));
