@@ -34,7 +34,7 @@ namespace PartNester4.Tests
             return p;
         }
 
-        private static string DecodeDataMatrix(Bitmap label, Rectangle box)
+        internal static string DecodeDataMatrix(Bitmap label, Rectangle box)
         {
             box.Inflate(10, 10);
             using (var crop = label.Clone(Rectangle.Intersect(box, new Rectangle(Point.Empty, label.Size)), label.PixelFormat))

@@ -156,6 +156,22 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void ShippedPostNamesPlainSoEachPartsLabelTravelsInJobPnl()
+        {
+            var serializer = new XmlSerializer(typeof(PartNester4_Labels.clsProjectData));
+            PartNester4_Labels.clsProjectData job;
+            using (var fs = File.OpenRead(Path.Combine(Job.Value.Dir, "Job.pnl")))
+                job = (PartNester4_Labels.clsProjectData)serializer.Deserialize(fs);
+
+            // The post script's All_File made the labels (Plain.xml: 400 x 200, barcode Part_Name;Material_Type;Width;SheetNumber) before Job.pnl was written.
+            var label = (System.Drawing.Bitmap)job.Parts.Single(p => p.Part_Name == "Side").lblImage;
+            Assert.Equal(new System.Drawing.Size(400, 200), label.Size);
+            Assert.Equal("Side;Plywood;12;1", LabelTests.DecodeDataMatrix(label, new System.Drawing.Rectangle(250, 30, 130, 130)));
+            Assert.NotNull(job.Parts.Single(p => p.Part_Name == "Shelf").lblImage);
+            Assert.True(File.Exists(Path.Combine(Job.Value.Dir, "Labels", "0.bmp")));
+        }
+
+        [Fact]
         public void DxfExportAndCopyToVectricAreRefusedAtTheFreeLevelWhileTheExporterWritesTheSheetsShapes()
         {
             frmMain main = NewJob(Part("Side", 1, 10, 10, 12, 8, Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline")),

@@ -51,4 +51,8 @@ void All_File(string PartName, object[] Args)
             if (!string.IsNullOrEmpty(sheet.GcodeFile))
                 NcFile.AndersonWLline(sheet.GcodeFile, sheet.SheetX, sheet.SheetY, sheet.SheetZ, mat.Key);
     NcFile.AndersonCreateWL();
+    // When the post names a label template ([labelTemplate]), each non-waste part gets its label
+    // image (saved as Labels\<part index>.bmp beside the programs); Job.pnl, written next, carries it.
+    if (!string.IsNullOrWhiteSpace(NcFile.lblTemp))
+        Part.CreateLabels(NcFile.dirName + @"\Labels", NcFile.lblTemp.Trim());
 }
