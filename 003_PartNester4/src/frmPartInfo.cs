@@ -2098,6 +2098,7 @@ namespace PartNester4
 				// list the next time the list is rebuilt.
 				listOfValidParts[selectedItem].SheetNumber = Convert.ToInt32(UpDownSheetNumber.Value);
 				listOfValidParts[selectedItem].Shapes = trig.movePart(listOfValidParts[selectedItem].Shapes, TX, TY);
+				trig.LowerLeft(listOfValidParts[selectedItem]);
 				listOfValidParts[selectedItem].Part_Name = txtPartName.Text;
 				PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1.Invalidate();
 				PartNester4.My.MyProject.Forms.frmMain.setSheetInfo();

@@ -209,6 +209,7 @@ public class frmPartsList : Form
 		{
 			int num;
 
+			key = PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Text;
 			int num2 = PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Items.Count - 1;
 			num = 0;
 			while (num <= num2)

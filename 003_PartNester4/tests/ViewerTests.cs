@@ -166,5 +166,34 @@ namespace PartNester4.Tests
             Assert.Single(main.Parts);
             Assert.Equal(2, main.Parts[0].Shapes.Count);
         }
-    }
+
+        [Fact]
+        public void PartsListShowsTheShownMaterialsParts()
+        {
+            var (main, part) = MainWithPart();
+            var list = MyProject.Forms.frmPartsList;
+            list.Show();
+            Application.DoEvents();
+            Assert.Equal(main.cboMaterial.Text, list.cboMaterial.Text);
+            Assert.Equal("Side", list.dgvPartsList.Rows.Cast<DataGridViewRow>().Single().Cells[1].Value);
+            list.Close();
+        }
+
+        [Fact]
+        public void SavingTheSameStartTwiceMovesThePartOnce()
+        {
+            var (main, part) = MainWithPart();
+            part.Start_X = 10; part.Start_Y = 10;
+            var info = MyProject.Forms.frmPartInfo;
+            for (int i = 0; i < 2; i++)
+            {
+                info.lstParts.SelectedIndex = 0;
+                info.txtStartX.Text = "40";
+                info.txtStartY.Text = "10";
+                info.btnChangePart.PerformClick();
+            }
+            Assert.Equal(40.0, part.Shapes[0].BoundingMinX, 6);
+            Assert.Equal(40.0, part.Start_X, 6);
+        }
+}
 }
