@@ -289,5 +289,19 @@ namespace PartNester4.Tests
             Assert.Equal(new[] { "Engrave Does not have a toolpath template setup" }, messages);
             Assert.False(Directory.Exists(Path.Combine(dir, "job_Toolpaths")));
         }
+
+        [Fact]
+        public void CalneLixLayersAreCutWithTheShippedMachinesTemplates()
+        {
+            // 001 draws a part's outline on Cut0_75 (through) and its dadoes on 2Inside.
+            NewJob(Part("Side", 1, 0, 0, 24, 34.5, Closed(Rect(0, 0, 34.5, 24, -0.75, "Cut0_75"), "Cut0_75"), Closed(Rect(1, 1, 1.4, 22, -0.4, "2Inside"), "2Inside")));
+            string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+
+            Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+
+            string gcode = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
+            Assert.Matches(@"\(Layer 2Inside\)[^(]*M6 T2[\s\S]*\(Layer Cut0_75\)[^(]*M6 T1", gcode);
+        }
     }
 }
