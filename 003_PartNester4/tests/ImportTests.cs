@@ -124,6 +124,7 @@ namespace PartNester4.Tests
             // As the program starts: no sheet in use and no material in the combo yet.
             main.usedMaterials = new clsSheets();
             main.cboMaterial.Items.Clear();
+            main.cboMaterial.Text = "";
             main.trkSheet.Value = 1;
             var asked = new List<string>();
 

@@ -33,6 +33,10 @@ namespace PartNester4.Tests
                     File.Copy(file, target, true);
                 }
                 Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Downloads"));
+                // As the program's Startup does (MyApplication.OnThreadException), an exception in a message handler is
+                // reported and the window thread keeps running; without a handler Mono ends every form (Application.Exit),
+                // and its file dialog's list sometimes fails to paint under Xvfb.
+                Application.ThreadException += (s, e) => Console.WriteLine("ThreadException: " + e.Exception.Message);
                 done = true;
             }
         }

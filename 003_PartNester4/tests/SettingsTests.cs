@@ -46,7 +46,13 @@ namespace PartNester4.Tests
                 }
                 else if (f.GetType().GetField("owner", bf)?.GetValue(f) is FileDialog dialog)
                 {
-                    // Types the name into the dialog's file name box and presses its Open/Save button.
+                    // Shows the answer's folder (Mono checks that the shown folder exists: a fresh machine has no
+                    // Desktop), types the name into the file name box and presses its Open/Save button.
+                    if (answer is string name)
+                    {
+                        object view = typeof(FileDialog).GetField("mwfFileView", bf).GetValue(dialog);
+                        view.GetType().GetMethod("ChangeDirectory", new[] { typeof(object), typeof(string) }).Invoke(view, new object[] { null, Path.GetDirectoryName(name) });
+                    }
                     ((Control)typeof(FileDialog).GetField("fileNameComboBox", bf).GetValue(dialog)).Text = answer as string;
                     ((Button)typeof(FileDialog).GetField(answer is string ? "openSaveButton" : "cancelButton", bf).GetValue(dialog)).PerformClick();
                 }

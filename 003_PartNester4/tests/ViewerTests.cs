@@ -7,12 +7,26 @@ using System.Windows.Forms;
 using PartNester4.My;
 using PartNester4_Labels;
 using Xunit;
+using Xunit.Abstractions;
+using Xunit.Sdk;
 
-// The forms share modMisc's settings and My.Forms' instances, so the test classes run one after another.
+// The forms share modMisc's settings and My.Forms' instances, so the test classes run one after another, and
+// always in the same order (by name), so that a run repeats the one before it.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
+[assembly: TestCollectionOrderer("PartNester4.Tests.ByName", "PartNester4.Tests")]
+[assembly: TestCaseOrderer("PartNester4.Tests.ByName", "PartNester4.Tests")]
 
 namespace PartNester4.Tests
 {
+    public sealed class ByName : ITestCollectionOrderer, ITestCaseOrderer
+    {
+        public IEnumerable<ITestCollection> OrderTestCollections(IEnumerable<ITestCollection> collections) =>
+            collections.OrderBy(c => c.DisplayName, StringComparer.Ordinal);
+
+        public IEnumerable<T> OrderTestCases<T>(IEnumerable<T> testCases) where T : ITestCase =>
+            testCases.OrderBy(t => t.DisplayName, StringComparer.Ordinal);
+    }
+
     public class ViewerTests
     {
         // A new job with one 20 x 10 part whose perimeter's lower-left corner is (10, 10) on sheet 1.
