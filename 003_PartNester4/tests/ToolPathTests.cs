@@ -90,10 +90,22 @@ namespace PartNester4.Tests
                         new lstShape { Shape = { hole }, LayerName = "Drill", isCircle = true, isclosed = true, Side = 1 },
                         Bank(12, 11), Bank(13.25, 11), Bank(14.5, 11)),
                    Part("Shelf", 2, 30, 30, 6, 6, Closed(Rect(30, 30, 36, 36, -0.75, "Outline"), "Outline")));
+            var (dir, messages) = CreateToolPaths();
+            return (Path.Combine(dir, "job_Toolpaths"), messages);
+        }
+
+        /// <summary>Create ToolPaths for job.nc in a new temporary folder; returns the folder and the message boxes' texts.</summary>
+        private static (string Dir, List<string> Messages) CreateToolPaths()
+        {
             string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
-            var messages = Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
-            return (Path.Combine(dir, "job_Toolpaths"), messages);
+            return (dir, Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false)));
+        }
+
+        private static PartNester4_Labels.clsProjectData ReadJobPnl()
+        {
+            using (var fs = File.OpenRead(Path.Combine(Job.Value.Dir, "Job.pnl")))
+                return (PartNester4_Labels.clsProjectData)new XmlSerializer(typeof(PartNester4_Labels.clsProjectData)).Deserialize(fs);
         }
 
         private static readonly Lazy<(string Dir, List<string> Messages)> Job = new Lazy<(string, List<string>)>(MakeJob);
@@ -144,10 +156,7 @@ namespace PartNester4.Tests
         [Fact]
         public void JobFileBesideTheProgramsLoadsWithTheLabelsProgramsClasses()
         {
-            var serializer = new XmlSerializer(typeof(PartNester4_Labels.clsProjectData));
-            PartNester4_Labels.clsProjectData job;
-            using (var fs = File.OpenRead(Path.Combine(Job.Value.Dir, "Job.pnl")))
-                job = (PartNester4_Labels.clsProjectData)serializer.Deserialize(fs);
+            PartNester4_Labels.clsProjectData job = ReadJobPnl();
             job.Materials.RebuildDictionary();
 
             Assert.Equal(2, job.Materials.Sheets["Plywood"].k.Count);
@@ -158,10 +167,7 @@ namespace PartNester4.Tests
         [Fact]
         public void ShippedPostNamesPlainSoEachPartsLabelTravelsInJobPnl()
         {
-            var serializer = new XmlSerializer(typeof(PartNester4_Labels.clsProjectData));
-            PartNester4_Labels.clsProjectData job;
-            using (var fs = File.OpenRead(Path.Combine(Job.Value.Dir, "Job.pnl")))
-                job = (PartNester4_Labels.clsProjectData)serializer.Deserialize(fs);
+            PartNester4_Labels.clsProjectData job = ReadJobPnl();
 
             // The post script's All_File made the labels (Plain.xml: 400 x 200, barcode Part_Name;Material_Type;Width;SheetNumber) before Job.pnl was written.
             var label = (System.Drawing.Bitmap)job.Parts.Single(p => p.Part_Name == "Side").lblImage;
@@ -281,10 +287,8 @@ namespace PartNester4.Tests
         public void LayerWithoutATemplateStopsWithItsMessageAndWritesNothing()
         {
             NewJob(Part("Door", 1, 0, 0, 10, 10, Closed(Rect(0, 0, 10, 10, -0.75, "Engrave"), "Engrave")));
-            string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(dir);
 
-            var messages = Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+            var (dir, messages) = CreateToolPaths();
 
             Assert.Equal(new[] { "Engrave Does not have a toolpath template setup" }, messages);
             Assert.False(Directory.Exists(Path.Combine(dir, "job_Toolpaths")));
@@ -295,10 +299,8 @@ namespace PartNester4.Tests
         {
             // 001 draws a part's outline on Cut0_75 (through) and its dadoes on 2Inside.
             NewJob(Part("Side", 1, 0, 0, 24, 34.5, Closed(Rect(0, 0, 34.5, 24, -0.75, "Cut0_75"), "Cut0_75"), Closed(Rect(1, 1, 1.4, 22, -0.4, "2Inside"), "2Inside")));
-            string dir = Path.Combine(Path.GetTempPath(), "pn4tp_" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(dir);
 
-            Answering(() => MyProject.Forms.frmToolPath.calculateToolPaths(Path.Combine(dir, "job.nc"), false));
+            string dir = CreateToolPaths().Dir;
 
             string gcode = File.ReadAllText(Path.Combine(dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
             Assert.Matches(@"\(Layer 2Inside\)[^(]*M6 T2[\s\S]*\(Layer Cut0_75\)[^(]*M6 T1", gcode);
