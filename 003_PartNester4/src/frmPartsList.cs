@@ -703,7 +703,9 @@ public class frmPartsList : Form
 
 	private void frmPartsList_Closed(object sender, EventArgs e)
 	{
-		// The form disposes itself on close, so it cannot be shown again after closing.
+		// The current cell's edit ends first, so its tick reaches the part; the form disposes itself on close,
+		// so it cannot be shown again after closing.
+		dgvPartsList.EndEdit();
 		Dispose();
 	}
 

@@ -233,9 +233,10 @@ namespace PartNester4
 
             }
 
-            // Closes the form once every file has been processed. A missing file or a file without
-            // markers only shows a message and does not stop the other files being saved.
-            base.Dispose();
+            // Closes the form once every file has been processed, which gives the main window back when it
+            // was shown as a dialog. A missing file or a file without markers only shows a message and does not
+            // stop the other files being saved.
+            Close();
         }
 
         private void SaveScriptFileVB()

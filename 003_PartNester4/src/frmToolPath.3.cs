@@ -106,11 +106,10 @@ public partial class frmToolPath : Form
                     for (int l = 0; l < array.Length; l = checked(l + 1))
                     {
                         WhatSide = array[l];
-                        // Only this sheet's parts with WasteUseable set are cut. Ordering by that
-                        // same flag leaves them in their existing order.
+                        // Only this sheet's parts with WasteUseable set are cut, in their cut order.
                         List<clsParts> list = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
                             where x.WasteUseable && x.Material_Type == key && x.SheetNumber == k + 1
-                            orderby x.WasteUseable
+                            orderby x.CutOrder
                             select x).ToList();
                         if (hasSide2)
                         {

@@ -418,14 +418,24 @@ namespace PartNester4.Tests
                 File.WriteAllText(shelf, "//****************************\n// Pin hole depth\ndouble PinDepth = 0.5; // inch\n//****************************\n");
                 try
                 {
-                    var form = new frmScriptSettings();
-                    form.Show();
-                    Application.DoEvents();
-                    Assert.Equal(new[] { "Outline", "0.5" }, form.txtVariable.Where(t => t.Visible).Select(t => t.Text));
-                    form.txtVariable.First(t => t.Text == "Outline").Text = "Cut";
-                    form.txtVariable.First(t => t.Text == "0.5").Text = "0.625";
-                    Find<Button>(form, b => b.Text == "Save").PerformClick();
+                    frmMain program = MyProject.Forms.frmMain;
+                    program.Show();
+                    string[] shown = null;
+                    Action<Form> edit = f =>
+                    {
+                        var form = (frmScriptSettings)f;
+                        shown = form.txtVariable.Where(t => t.Visible).Select(t => t.Text).ToArray();
+                        form.txtVariable.First(t => t.Text == "Outline").Text = "Cut";
+                        form.txtVariable.First(t => t.Text == "0.5").Text = "0.625";
+                        Find<Button>(form, b => b.Text == "Save").PerformClick();
+                    };
+                    using (new DialogAnswers(edit))
+                        program.ScriptSettingsToolStripMenuItem.PerformClick();
 
+                    // Save closed the dialog and gave the main window back.
+                    Assert.Equal(new[] { "Outline", "0.5" }, shown);
+                    object window = Type.GetType("System.Windows.Forms.Hwnd, System.Windows.Forms").GetMethod("ObjectFromHandle").Invoke(null, new object[] { program.Handle });
+                    Assert.True((bool)window.GetType().GetProperty("Enabled").GetValue(window));
                     Assert.Contains("string OutlineLayer = \"Cut\";", File.ReadAllLines(main));
                     Assert.Contains("double PinDepth = 0.625; // inch", File.ReadAllLines(shelf));
                 }

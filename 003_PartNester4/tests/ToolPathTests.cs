@@ -145,6 +145,21 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void SheetProgramCutsItsPartsInCutOrder()
+        {
+            clsParts a = Part("A", 1, 10, 10, 6, 6, Closed(Rect(10, 10, 16, 16, -0.75, "Outline"), "Outline"));
+            clsParts b = Part("B", 1, 30, 10, 6, 6, Closed(Rect(30, 10, 36, 16, -0.75, "Outline"), "Outline"));
+            clsParts c = Part("C", 1, 50, 10, 6, 6, Closed(Rect(50, 10, 56, 16, -0.75, "Outline"), "Outline"));
+            (a.CutOrder, b.CutOrder, c.CutOrder) = (3, 1, 2);
+            NewJob(a, b, c);
+
+            string gcode = File.ReadAllText(Path.Combine(CreateToolPaths().Dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
+
+            // Each outline's left side (the part's X less the tool's radius) comes in the order B, C, A.
+            Assert.Equal(new[] { 29.8125, 49.8125, 9.8125 }, Values(gcode, 'X').Select(x => Math.Round(x, 4)).Where(x => x % 20 == 9.8125).Distinct());
+        }
+
+        [Fact]
         public void FreeLevelWritesOnlyTheFirstSheetAndSaysSo()
         {
             Assert.Equal(0, modMisc.ProgramLevel);

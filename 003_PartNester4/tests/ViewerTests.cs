@@ -185,12 +185,20 @@ namespace PartNester4.Tests
         public void PartsListShowsTheShownMaterialsParts()
         {
             var (main, part) = MainWithPart();
+            main.Parts.Add(new clsParts { Part_Name = "Shelf", Width = 10, Length = 10, Material_Type = main.cboMaterial.Text, SheetNumber = 1 });
             var list = MyProject.Forms.frmPartsList;
             list.Show();
             Application.DoEvents();
             Assert.Equal(main.cboMaterial.Text, list.cboMaterial.Text);
-            Assert.Equal("Side", list.dgvPartsList.Rows.Cast<DataGridViewRow>().Single().Cells[1].Value);
+            Assert.Equal(new[] { "Side", "Shelf" }, list.dgvPartsList.Rows.Cast<DataGridViewRow>().Select(row => row.Cells[1].Value));
+
+            // A tick unticked while its cell is still the current one reaches the part when the list is closed.
+            Rectangle r = list.dgvPartsList.GetCellDisplayRectangle(0, 0, false);
+            var click = new MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width / 2, r.Y + r.Height / 2, 0);
+            foreach (string m in new[] { "OnMouseDown", "OnMouseUp", "OnMouseClick" })
+                typeof(Control).GetMethod(m, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(list.dgvPartsList, new object[] { click });
             list.Close();
+            Assert.False(part.IncludeNest);
         }
 
         [Fact]
