@@ -1,8 +1,8 @@
 Imports System.IO
 
 ''' <summary>
-''' Cabinet-type settings: lists the cabinet types and, for the chosen one, each feature with its Cut check and a
-''' button that opens frmFeatureSettings on it. With Editing False the type's defaults are edited and saved to
+''' Cabinet-type settings: lists the cabinet types and, for the chosen one, its construction, MDF door and drawer
+''' styles, and each feature with its Cut check and a button that opens frmFeatureSettings on it. With Editing False the type's defaults are edited and saved to
 ''' Cabinets.xml; with Editing True the job cabinet frmMain.ChangedSettings is edited and nothing is saved to file.
 ''' </summary>
 Public Class frmSettings
@@ -14,6 +14,8 @@ Public Class frmSettings
     ''' <summary>One Cut check per feature, by feature key.</summary>
     Public lstFeatures As New Dictionary(Of String, CheckBox)
     Private _features As Dictionary(Of String, Object)
+    ''' <summary>The cabinet whose construction and MDF styles are shown: the job cabinet, or the type's.</summary>
+    Private _cabinet As clsCabinet
 
     Private Sub frmSettings_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Not Visible Then Return
@@ -36,20 +38,24 @@ Public Class frmSettings
         LoadFeatures()
     End Sub
 
-    ''' <summary>Lists the features: the job cabinet's own, or a new cabinet's read from the type's settings.</summary>
+    ''' <summary>Lists the features and styles: the job cabinet's own, or a new cabinet's read from the type's settings.</summary>
     Private Sub LoadFeatures()
         CabType = cboCabinetType.Text
         If Editing Then
+            _cabinet = frmMain.ChangedSettings
             _features = frmMain.ChangedSettings.FetureList
         Else
             Dim c As New clsCabinet
             c.Load_Features()
+            c.LoadSettings(CabType)
+            _cabinet = c
             _features = c.FetureList
             For Each f In _features.Values
                 f.getSettings(CabType)
             Next
         End If
 
+        LoadStyles()
         pnFeatures.Controls.Clear()
         lstFeatures.Clear()
         Dim top As Integer = 5
@@ -66,6 +72,34 @@ Public Class frmSettings
             End If
             top += 28
         Next
+    End Sub
+
+    ''' <summary>Shows the cabinet's construction option and its MDF door and drawer styles: "Slab" or a style in Doors.</summary>
+    Private Sub LoadStyles()
+        cboConstruction.Items.Clear()
+        cboConstruction.Items.AddRange(New clsConstructionOptions().Options().ToArray())
+        cboConstruction.SelectedIndex = _cabinet.constructionType
+        For Each cbo In {cboMDFDoor, cboMDFDrawer}
+            cbo.Items.Clear()
+            cbo.Items.Add("Slab")
+            For Each f In Directory.GetFiles(SettingsFolder & "\Doors", "*.bin")
+                cbo.Items.Add(Path.GetFileNameWithoutExtension(f))
+            Next
+        Next
+        cboMDFDoor.SelectedItem = If(_cabinet.MDFDoor = "", "Slab", _cabinet.MDFDoor)
+        cboMDFDrawer.SelectedItem = If(_cabinet.MDFDrawer = "", "Slab", _cabinet.MDFDrawer)
+    End Sub
+
+    Private Sub cboConstruction_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboConstruction.SelectedIndexChanged
+        If cboConstruction.SelectedIndex >= 0 Then _cabinet.constructionType = cboConstruction.SelectedIndex
+    End Sub
+
+    Private Sub cboMDFDoor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMDFDoor.SelectedIndexChanged
+        If cboMDFDoor.SelectedIndex >= 0 Then _cabinet.MDFDoor = CStr(cboMDFDoor.SelectedItem)
+    End Sub
+
+    Private Sub cboMDFDrawer_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMDFDrawer.SelectedIndexChanged
+        If cboMDFDrawer.SelectedIndex >= 0 Then _cabinet.MDFDrawer = CStr(cboMDFDrawer.SelectedItem)
     End Sub
 
     Private Sub chkFeature_CheckedChanged(sender As Object, e As EventArgs)
@@ -117,9 +151,13 @@ Public Class frmSettings
         Return frm
     End Function
 
-    ''' <summary>Saves every feature of the type, with its Cut check; while editing a job cabinet nothing is saved.</summary>
+    ''' <summary>
+    ''' Saves the type's construction and MDF styles and every feature, with its Cut check; while editing a job cabinet
+    ''' nothing is saved.
+    ''' </summary>
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         If Editing Then Return
+        _cabinet.SavesUB(CabType)
         For Each f In _features.Values
             f.SavesUB(CabType)
         Next

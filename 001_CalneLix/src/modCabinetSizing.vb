@@ -51,7 +51,7 @@ Partial Module ModCabinetSizing
             csv &= PartName & "_" & Number & ".dxf" & "," & PartName & "," & cb.Parts(PartName).Y & "," & cb.Parts(PartName).X & "," & cb.Parts(PartName).MaterialThickness & "," & cb.Parts(PartName).MaterialThickness & " " & cb.Parts(PartName).MaterialName & "," & Number & "," & cb.Parts(PartName).Qty * cb.Qty & ", 0, 0, F," & cb.Parts(PartName).EdgeBanding & vbCrLf
         End If
         ' Partition
-        If cb.FetureList("AddPartition").Cut Then
+        If cb.FetureList("AddPartition").Cut And cb.Parts("Partition").X > 0 Then
             PartitionDXF(cb)
             ShelfHoles(cb, "Partition")
             PartName = "Partition"

@@ -101,6 +101,12 @@ Public Class CabinetModelTests
         Assert.Equal("24", row("Top")(2))
         ' The back fits between the sides and into a dado in each.
         Assert.Equal(30 - 2 * 0.75 + 2 * bd.Depth, CDbl(row("Back")(2)), 6)
+
+        ' An Extra_part cabinet is only its part, the cabinet's height long and depth wide; its partition is never sized.
+        Dim extra = NewCabinet("Extra_part", 3, 30, 12)
+        extra.PartName = "Top" : extra.Qty = 2
+        Dim extraRow = CStr(makeDXF(extra, 5)).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Single().Split(","c)
+        Assert.Equal({"Top_5.dxf", "Top", "12", "30", "2"}, extraRow.Take(4).Append(extraRow(7)))
     End Sub
 
     <Fact>
@@ -141,9 +147,16 @@ Public Class CabinetModelTests
             row(0).Text = "2" : row(1).Text = "2.5" : row(2).Text = "0.25" : row(3).Text = "Profile"
             f.btnSave.PerformClick()
         End Using
+        ' The style is chosen for the Base type in the cabinet settings and saved there.
+        Using s As New frmSettings
+            s.Show()
+            s.cboCabinetType.SelectedItem = "Base"
+            Assert.Equal({"Slab", "Shaker"}, s.cboMDFDoor.Items.Cast(Of String)())
+            s.cboMDFDoor.SelectedItem = "Shaker"
+            s.btnSave.PerformClick()
+        End Using
         Dim cb = NewCabinet("Base", 18, 30, 12)
         cb.FetureList("Doors").Cut = True
-        cb.MDFDoor = "Shaker"
         makeDXF(cb, 3)
 
         Dim door = cb.Parts("Doors")

@@ -45,6 +45,25 @@ Public Class SetupFormTests
     End Sub
 
     <Fact>
+    Public Sub ConstructionChosenWhileEditingAJobCabinetChangesThatCabinetOnly()
+        Dim f = MainForm()
+        AddCabinet(f, "Wall", 30, 36, 12, 1)
+        f.ChangedSettings = f.Cabinets(0)
+        Dim settings = CalneLix.My.MyProject.Forms.frmSettings
+        settings.Editing = True
+        settings.Show()
+        settings.cboConstruction.SelectedIndex = 3
+        settings.btnSave.PerformClick()
+        settings.Hide()
+        settings.Editing = False
+
+        Assert.Equal(3, f.Cabinets(0).constructionType)
+        Dim saved As New CalneLix.clsCabinet
+        saved.LoadSettings("Wall")
+        Assert.Equal(0, saved.constructionType)
+    End Sub
+
+    <Fact>
     Public Sub MaterialUseForAllWhileEditingAJobCabinetKeepsItsParts()
         Dim f = MainForm()
         AddCabinet(f, "Base", 24, 30, 24, 1)
