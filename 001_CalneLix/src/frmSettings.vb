@@ -2,8 +2,9 @@ Imports System.IO
 
 ''' <summary>
 ''' Cabinet-type settings: lists the cabinet types and, for the chosen one, its construction, MDF door and drawer
-''' styles, and each feature with its Cut check and a button that opens frmFeatureSettings on it. With Editing False the type's defaults are edited and saved to
-''' Cabinets.xml; with Editing True the job cabinet frmMain.ChangedSettings is edited and nothing is saved to file.
+''' styles, and each feature with its Cut check and a button that opens frmFeatureSettings on it. With Editing False
+''' the type's defaults are edited and saved to Cabinets.xml; with Editing True the job cabinet
+''' frmMain.ChangedSettings is edited and nothing is saved to file.
 ''' </summary>
 Public Class frmSettings
     Public Editing As Boolean

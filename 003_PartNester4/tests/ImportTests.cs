@@ -281,7 +281,7 @@ namespace PartNester4.Tests
         }
 
         // Raises a control's event as the user's click or pick does.
-        private static void Raise(Control c, string on, EventArgs e) =>
+        internal static void Raise(Control c, string on, EventArgs e) =>
             c.GetType().GetMethod(on, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { e });
 
         [Fact]

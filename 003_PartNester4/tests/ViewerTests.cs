@@ -196,7 +196,7 @@ namespace PartNester4.Tests
             Rectangle r = list.dgvPartsList.GetCellDisplayRectangle(0, 0, false);
             var click = new MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width / 2, r.Y + r.Height / 2, 0);
             foreach (string m in new[] { "OnMouseDown", "OnMouseUp", "OnMouseClick" })
-                typeof(Control).GetMethod(m, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(list.dgvPartsList, new object[] { click });
+                ImportTests.Raise(list.dgvPartsList, m, click);
             list.Close();
             Assert.False(part.IncludeNest);
         }
