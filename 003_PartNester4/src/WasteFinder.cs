@@ -528,6 +528,19 @@ namespace PartNester4
             return result;
         }
 
+        // 凸包是否與 i、j 以外的矩形部分重疊（完全包含者除外）
+        static bool PartlyOverlapsOthers(RectD hull, List<RectD> list, int i, int j)
+        {
+            for (int k = 0; k < list.Count; k++)
+            {
+                if (k == i || k == j) continue;
+                if (TryIntersect(hull, list[k], out var inter)
+                    && inter.W > MERGE_EPS && inter.H > MERGE_EPS
+                    && !IsFullyInsideWithTol(list[k], hull, MERGE_EPS)) return true;
+            }
+            return false;
+        }
+
         // 若兩矩形的凸包仍在可用區域內、且不碰任何零件，就合併為最大的矩形
         static List<RectD> MergeByHullIfClear(List<RectD> rects, List<RectD> occParts,
                                        RectD usable, double minW, double minH)
@@ -553,6 +566,7 @@ namespace PartNester4
                         if (!IsFullyInsideWithTol(hull, usable, MERGE_EPS)) continue;
                         // ② 凸包不得碰任何零件（已膨脹）
                         if (IntersectsAny(hull, occParts)) continue;
+                        if (PartlyOverlapsOthers(hull, list, i, j)) continue;
                         // ③ 必須符合尺寸下限
                         if (!hull.IsValid(minW, minH)) continue;
                         // 計算額外增加的面積（凸包面積 − a 面積 − b 面積）
