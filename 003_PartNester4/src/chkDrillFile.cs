@@ -88,10 +88,13 @@ namespace PartNester4
             // Check for vaild data before closing.
             bool err = false;
             // Validation runs first so that e.Cancel is set before the settings are written. The
-            // writes that follow still run when the close is cancelled.
+            // writes that follow are skipped when the close is cancelled.
             CheckSettings(ref err);
             if (err)
+            {
                 e.Cancel = true;
+                return;
+            }
 
             // Keys are built from the form Name, so renaming the form changes which placement
             // entries are read and written.
