@@ -86,7 +86,7 @@ namespace PartNester4
 						if (Math.Abs(a_next - a_prev) > AngleToleranceDeg)
 							break;
 						// Attempt to fit a circle to segList[i..end]
-						int winCount = (end - i + 1);
+						int winCount = Math.Max(end - i + 1, 3);
 						var segWin = segList.GetRange(i, winCount);
 						var cInfo = FitCircleKasa(segWin);
 						if (cInfo is null)
