@@ -243,7 +243,10 @@ namespace PartNester4 {
                         byte[] bytes = System.Convert.FromBase64String(value);
                         using (var ms = new System.IO.MemoryStream(bytes))
                         {
-                            _lblImage = System.Drawing.Image.FromStream(ms);
+                            using (var img = System.Drawing.Image.FromStream(ms))
+                            {
+                                _lblImage = new System.Drawing.Bitmap(img);
+                            }
                         }
                     }
                 }
