@@ -452,6 +452,8 @@ namespace PartNester4
                     // distance from chord mid to center along perpendicular:
                     // standard circular-segment relation: h = sqrt(r^2 - (chord/2)^2)
                     double h = Math.Sqrt(Math.Max(r * r - Math.Pow(chord / 2d, 2d), 0d));
+                    if (Math.Abs(bulge) > 1d)
+                        h = -h; // arc wider than a half circle: center lies on the opposite side
 
                     double cx_calc;
                     double cy_calc;
