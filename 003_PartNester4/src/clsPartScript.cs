@@ -172,7 +172,7 @@ public class clsPartScript
         lstShape Shape = new lstShape();
         Shape.LayerName = LayerName;
         Shape.IsPerimeter = IsPerimeter;
-        Shape.isclosed = true;
+        Shape.isclosed = false;
         Shape.Side = Side;
 
         // poly must hold at least one segment, otherwise indexing throws; closure is judged only
@@ -189,11 +189,11 @@ public class clsPartScript
             Shape.isCircle = true;
         }
 
-        // Mirror runs before this shape is added, so it flips only the part's earlier shapes; this
-        // shape's segments are stored unmirrored.
+        // Only this shape's segments are mirrored; the part's earlier shapes were mirrored when they
+        // were added.
         if (PartY > 0) // then it is a step-milled file. the drawings have to be mirrored
         {
-            Mirror(PartY);
+            poly = MirrorAboutXAxis(poly, PartY);
         }
 
         // this is the order of the lines and arcs for this closed shape in either DXF or STEP format
