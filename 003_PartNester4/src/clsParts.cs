@@ -82,9 +82,11 @@ public class clsParts
                 // the part.
                 var bytes = Convert.FromBase64String(value);
                 using (var ms = new System.IO.MemoryStream(bytes)) {
-                    // The stream is disposed right after Image.FromStream, and GDI+ may read the
-                    // stream lazily, so this image can fail when it is later drawn or saved.
-                    _lblImage = Image.FromStream(ms);
+                    // GDI+ may read the stream lazily, so the decoded image is copied into a
+                    // Bitmap that does not depend on the stream before the stream is disposed.
+                    using (var img = Image.FromStream(ms)) {
+                        _lblImage = new Bitmap(img);
+                    }
                 }
             }
         }
