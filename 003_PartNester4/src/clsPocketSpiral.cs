@@ -63,12 +63,14 @@ namespace PartNester4
                 pts.Add(new Coordinate(p.X1, p.Y1));
             }
 
-            if (pts.Count < 4) return null;
+            if (pts.Count < 3) return null;
 
             if (!pts[0].Equals2D(pts[pts.Count - 1]))
             {
                 pts.Add(new Coordinate(pts[0].X, pts[0].Y));
             }
+
+            if (pts.Count < 4) return null;
 
             return _factory.CreatePolygon(pts.ToArray());
         }
@@ -80,45 +82,28 @@ namespace PartNester4
             List<Geometry> regions = new List<Geometry>();
             regions.Add(poly);
 
-            // Regions are processed as a queue. Each region yields one contour set, and its own
-            // first offset is then queued as new regions.
+            // Regions are processed as a queue. Each region yields one contour set, and the pieces
+            // of its offsets that the set does not follow are queued as new regions.
             while (regions.Count > 0)
             {
                 Geometry current = regions[0];
                 regions.RemoveAt(0);
 
-                // This call already walks every inward offset of current. Re-queuing the first
-                // offset below repeats those rings as further sets.
-                List<List<Coordinate>> contours = ComputeOffsetContours(current, stepover);
+                // This call walks every inward offset of current, following the largest piece when
+                // an offset splits and queueing the other pieces. A non-positive stepover never
+                // shrinks the region, so the walk would not end.
+                List<List<Coordinate>> contours = ComputeOffsetContours(current, stepover, regions);
 
                 if (contours.Count > 0)
                 {
                     contourSets.Add(contours);
-
-                    // A non-positive stepover never shrinks the region, so this loop and the inner
-                    // one would not end.
-                    Geometry offset = current.Buffer(-stepover);
-
-                    if (offset is MultiPolygon)
-                    {
-                        MultiPolygon mp = (MultiPolygon)offset;
-                        int i;
-                        for (i = 0; i <= mp.NumGeometries - 1; i++)
-                        {
-                            regions.Add(mp.GetGeometryN(i));
-                        }
-                    }
-                    else if (offset is Polygon)
-                    {
-                        regions.Add(offset);
-                    }
                 }
             }
 
             return contourSets;
         }
 
-        private List<List<Coordinate>> ComputeOffsetContours(Geometry region, double stepover)
+        private List<List<Coordinate>> ComputeOffsetContours(Geometry region, double stepover, List<Geometry> pending)
         {
             List<List<Coordinate>> contours = new List<List<Coordinate>>();
 
@@ -138,7 +123,7 @@ namespace PartNester4
                 {
                     MultiPolygon mp = (MultiPolygon)current;
                     // When an offset splits, only the largest piece continues this spiral. Smaller
-                    // pieces are dropped at this level.
+                    // pieces are queued as regions of their own.
                     Polygon largest = null;
                     double maxArea = -1;
                     int i;
@@ -152,6 +137,11 @@ namespace PartNester4
                         }
                     }
                     if (largest == null) break;
+                    for (i = 0; i <= mp.NumGeometries - 1; i++)
+                    {
+                        if (mp.GetGeometryN(i) != largest) pending.Add(mp.GetGeometryN(i));
+                    }
+                    current = largest;
                     ring = largest.ExteriorRing;
                 }
                 else break;
@@ -203,8 +193,8 @@ namespace PartNester4
                 int nIdx = connection.Item2;
 
                 // The link leaves the current ring at cIdx, not at its end point. The path
-                // therefore jumps from the ring's closing point to cIdx without an explicit
-                // segment.
+                // therefore follows the ring from its closing point to cIdx first.
+                AddContourSegments(sh, current.GetRange(0, cIdx + 1));
                 Coordinate cur = current[cIdx];
                 Coordinate nxt = next[nIdx];
 
