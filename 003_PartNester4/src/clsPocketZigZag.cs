@@ -85,10 +85,11 @@ namespace PartNester4
 
             while (curPerp <= maxPerp + spacing * 2.0)
             {
-                // Each pass goes through the point at distance curPerp along the normal from the
-                // origin. For example, at 90° and curPerp 5000 that point is (-5000, 0).
-                double basePtX = perpX * curPerp;
-                double basePtY = perpY * curPerp;
+                // Each pass goes through the point at distance curPerp along the normal, moved along
+                // the pass to the middle of the shape, so the pass reaches a shape far from the origin.
+                double along = ((env.MinX + env.MaxX) / 2) * cosA + ((env.MinY + env.MaxY) / 2) * sinA;
+                double basePtX = perpX * curPerp + cosA * along;
+                double basePtY = perpY * curPerp + sinA * along;
 
                 // Create a long virtual line
                 Coordinate p1 = new Coordinate(basePtX - cosA * extLen,
@@ -132,15 +133,14 @@ namespace PartNester4
                 outList.Add(new Coordinate(xyz.X1, xyz.Y1));
             }
 
-            // This check runs before closing the loop, so a three-segment triangle is accepted
-            // only if its last start point equals its first.
-            if (outList.Count < 4) return null;
-
             // Ensure closed
             if (!outList[0].Equals2D(outList[outList.Count - 1]))
             {
                 outList.Add(new Coordinate(outList[0].X, outList[0].Y));
             }
+
+            // This check runs after closing the loop, so a three-segment triangle is accepted.
+            if (outList.Count < 4) return null;
 
             return _factory.CreatePolygon(outList.ToArray());
         }
