@@ -55,16 +55,16 @@ namespace PartNester4
                 pts.Add(new Coordinate(p.X1, p.Y1));
             }
 
-            // Fewer than four points cannot form a closed ring with area once the closing point is
-            // counted, so no paths are produced.
-            if (pts.Count < 4) return null;
-
             // NTS requires the ring's first and last coordinates to match, so the start point is
             // appended when the outline is not already closed.
-            if (!pts[0].Equals2D(pts[pts.Count - 1]))
+            if (pts.Count > 0 && !pts[0].Equals2D(pts[pts.Count - 1]))
             {
                 pts.Add(new Coordinate(pts[0].X, pts[0].Y));
             }
+
+            // Fewer than four points cannot form a closed ring with area once the closing point is
+            // counted, so no paths are produced.
+            if (pts.Count < 4) return null;
 
             return _factory.CreatePolygon(pts.ToArray());
         }
@@ -108,8 +108,9 @@ namespace PartNester4
             // A spacing of zero or less never advances scanPos, so this loop does not end.
             while (scanPos <= maxScan + spacing)
             {
-                double baseX = perpX * scanPos;
-                double baseY = perpY * scanPos;
+                double along = ((env.MinX + env.MaxX) / 2) * cos + ((env.MinY + env.MaxY) / 2) * sin;
+                double baseX = perpX * scanPos + cos * along;
+                double baseY = perpY * scanPos + sin * along;
 
                 Coordinate p1 = new Coordinate(
                     baseX - cos * lineLength,
