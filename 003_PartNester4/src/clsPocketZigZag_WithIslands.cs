@@ -204,7 +204,7 @@ namespace PartNester4
                 return new List<List<LineSegment>>();
 
             // Example: a span of 10000 with stepOver 3000 gives ceil(3.33)+1 = 5. The loop below
-            // runs i from 0 to rows inclusive, so any offset past projMax is clamped back to
+            // runs i from 0 to rows - 1, so any offset past projMax is clamped back to
             // projMax - eps.
             int rows = (int)Math.Ceiling((projMax - projMin) / stepOver) + 1;
             if (rows <= 0) return new List<List<LineSegment>>();
@@ -220,9 +220,8 @@ namespace PartNester4
             // Nudge start/end inward by a tiny fraction of step
             double eps = Math.Min(1.0, stepOver * 0.001);
 
-            // Because of that clamping, the first and last rows can sit on the same offset as a
-            // neighbouring row, and both are added.
-            for (int i = 0; i <= rows; i++)
+            // Because of that clamping, the last row sits at projMax - eps.
+            for (int i = 0; i < rows; i++)
             {
                 // One row per integer step (removes half-step phase)
                 double projVal = projMin + i * stepOver;
