@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
@@ -7,14 +8,24 @@ namespace PartNester4
 {
 	public class clsRestore
 	{
-		public void Restore(string zipFilePath, string extractFolder)
+		public bool Restore(string zipFilePath, string extractFolder)
 		{
-			// Call the method to extract the zip file
-			ExtractZipFile(zipFilePath, extractFolder);
+			// Call the method to extract the zip file; entries that could not be written are shown
+			// and the restore counts as failed.
+			try
+			{
+				ExtractZipFile(zipFilePath, extractFolder);
+			}
+			catch (IOException ex)
+			{
+				System.Windows.Forms.MessageBox.Show(ex.Message, "Restore");
+				return false;
+			}
 
 			// Output a message indicating the extraction is complete
 			Console.WriteLine("Extraction complete.");
 			Console.ReadLine();
+			return true;
 		}
 		public void BackUp(string zipFilePath, string extractFolder)
 		{
@@ -45,6 +56,7 @@ namespace PartNester4
 			{
 				extractRoot += Path.DirectorySeparatorChar;
 			}
+			var failedEntries = new List<string>();
 			// Open the zip file for reading
 			using (var archive = ZipFile.OpenRead(zipFilePath))
 			{
@@ -77,11 +89,15 @@ namespace PartNester4
 						try
 						{
 							// Overwrites existing files; any entry that fails to extract is
-							// skipped and the rest continue.
+							// skipped, the rest continue and the failed ones are reported below.
 							entry.ExtractToFile(fullPath, true);
 						}
 						catch (Exception)
 						{
+							if (entry.Name.Length > 0)
+							{
+								failedEntries.Add(entry.FullName);
+							}
 						}
 
 					}
@@ -89,6 +105,10 @@ namespace PartNester4
 			}
 			// Removes the working copy made above.
 			File.Delete(zipFilePath);
+			if (failedEntries.Count > 0)
+			{
+				throw new IOException("Some entries could not be extracted: " + string.Join(", ", failedEntries));
+			}
 		}
 		/// <summary>
 		/// The first argument is the folder to pack and the second the archive to write, the

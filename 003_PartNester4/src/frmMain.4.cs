@@ -330,8 +330,8 @@ namespace PartNester4
                     for (int i = 0; i <= loopTo; i = checked(i + 1))
                     {
                         string FName = PalsInFolder[i];
-                        bu.Restore(FName, RestoreToFolder);
-                        System.IO.File.Delete(PalsInFolder[i]);
+                        if (bu.Restore(FName, RestoreToFolder))
+                            System.IO.File.Delete(PalsInFolder[i]);
                     }
                 }
                 else
