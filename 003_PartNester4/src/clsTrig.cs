@@ -452,13 +452,13 @@ namespace PartNester4
                 var lastPoint = orderedPoints[orderedPoints.Count - 1];
 
                 if (lastPoint.X > firstPoint.X)
-                    DetermineDirectionRet = Conversions.ToInteger("Right");  // Moving right
+                    DetermineDirectionRet = 0;  // Moving right
                 else if (lastPoint.X < firstPoint.X)
-                    DetermineDirectionRet = Conversions.ToInteger("Left");  // Moving left
+                    DetermineDirectionRet = 0;  // Moving left
                 else if (lastPoint.Y > firstPoint.Y)
-                    DetermineDirectionRet = Conversions.ToInteger("Up");  // Moving up
+                    DetermineDirectionRet = 0;  // Moving up
                 else if (lastPoint.Y < firstPoint.Y)
-                    DetermineDirectionRet = Conversions.ToInteger("Down");  // Moving down
+                    DetermineDirectionRet = 0;  // Moving down
                 else
                     DetermineDirectionRet = 0;  // Straight line with no clear horizontal or vertical movement
             }
