@@ -302,6 +302,10 @@ public class frmBackupRestore : Form
 		// The CheckState cast gives 0 when unchecked and 1 when checked. It is written on every
 		// close, including the title-bar close, so the choice persists without a save button.
 		modMyini.XMLWriteSettings("UserInfo", "DeleteToolPathFolder", Conversions.ToString((int)chkDeleteGcodefolder.CheckState));
+		if (chkDeletUserMaterial.Checked != MaterialStatus)
+		{
+			modMyini.XMLWriteSettings("UserInfo", "RemoveUsedMaterial", Conversions.ToString((int)chkDeletUserMaterial.CheckState));
+		}
 	}
 
 	private void chkDeleteGcodefolder_CheckedChanged(object sender, EventArgs e)
