@@ -308,8 +308,12 @@ public class frmChangeXY : Form
 
 	private void btnChange_Click(object sender, EventArgs e)
 	{
-		// Needs at least one selected segment, because index 0 throws on an empty list. When
+		// Needs at least one selected segment and numeric coordinates, else nothing is changed. When
 		// several are selected, only the first is edited.
+		if (MyProject.Forms.frmMain.SheetViewerControl1._selectedSegments.Count == 0 || !Information.IsNumeric(txtX.Text) || !Information.IsNumeric(txtY.Text))
+		{
+			return;
+		}
 		Guid selectedsegments = MyProject.Forms.frmMain.SheetViewerControl1._selectedSegments[0].ID;
 		// The snapshot is saved before the geometry changes, so undo returns to the pre-edit
 		// segment.
