@@ -127,6 +127,12 @@ namespace PartNester4
                 newLayer.LayerName = lstLayerName[i].Text;
                 // The whole file is rebuilt from the on-screen rows, so it holds exactly what is
                 // shown.
+                if (!Information.IsNumeric(lstCutDepth[i].Text))
+                {
+                    MessageBox.Show("Depth must be a number.");
+                    lstCutDepth[i].Focus();
+                    return;
+                }
                 newLayer.Depth = Conversions.ToDouble(lstCutDepth[i].Text);
                 newLayer.isPerm = lstIsPerm[i].CheckState != CheckState.Unchecked;
                 lyrToWrite.lstlayers.Add(newLayer);
