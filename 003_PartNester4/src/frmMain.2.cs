@@ -8,6 +8,7 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using System.Xml.Serialization;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.IO;
 
@@ -459,6 +460,7 @@ namespace PartNester4
             using (FileStream readerFilestream = new FileStream(filePath, FileMode.Open))
             {
                 var deserializer = new BinaryFormatter();
+                deserializer.Binder = new ProjectDataBinder();
                 projectData = (clsProjectData)deserializer.Deserialize(readerFilestream);
             }
             Parts = projectData.Parts;
@@ -492,6 +494,37 @@ namespace PartNester4
             SheetViewerControl1.InvalidateQueued();
             cboMaterial.SelectedIndex = 0;
             MyProject.Forms.frmToolPath.LoadLayers();
+        }
+
+        // Limits project file contents to the application's own types and plain data types
+        private sealed class ProjectDataBinder : SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                var type = Type.GetType(typeName + ", " + assemblyName, false);
+                if (type == null || !IsAllowed(type))
+                    throw new SerializationException("Type not allowed in project file: " + typeName);
+                return type;
+            }
+
+            private static bool IsAllowed(Type t)
+            {
+                if (t.IsArray)
+                    return IsAllowed(t.GetElementType());
+                if (t.IsGenericType && !t.GetGenericArguments().All(IsAllowed))
+                    return false;
+                if (typeof(Delegate).IsAssignableFrom(t))
+                    return false;
+                if (t.Assembly == typeof(clsProjectData).Assembly || t.Assembly == typeof(lstShape).Assembly || t.IsPrimitive || t.IsEnum)
+                    return true;
+                if (t == typeof(string) || t == typeof(System.Drawing.Bitmap) || t == typeof(decimal) || t == typeof(Guid) || t == typeof(DateTime) || t == typeof(TimeSpan) || t == typeof(DateTimeOffset))
+                    return true;
+                if (typeof(StringComparer).IsAssignableFrom(t))
+                    return true;
+                if (t.IsGenericType && t.GetGenericTypeDefinition() == typeof(Nullable<>))
+                    return true;
+                return t.Namespace == "System.Collections.Generic" || (t.Namespace == "System.Drawing" && t.IsValueType);
+            }
         }
 
         // Load a DXF or CSV Fiel
