@@ -15,6 +15,9 @@ namespace PartNester4
 		// licence identification of the optimization component (placeholder)
 		private const int OptimizerIdentification = 0;
 
+		// sheet number of the sheet being manually arranged
+		private int manualSheetNumber;
+
 		/// <summary>
 		/// Parts are shifted by AdjustXYZStart(-1) before nesting, and nest() shifts them back with
 		/// AdjustXYZStart(1) once it finishes.
@@ -326,6 +329,7 @@ namespace PartNester4
 				if (Materials.Sheets.ContainsKey(key))
 				{
 					int sheet_count = Materials.Sheets[key].cv.Count;
+					mEdgeTrim = Materials.Sheets[key].EdgeTrm;
 					int loopTo3 = checked(sheet_count - 1);
 					for (int sc = 0; sc <= loopTo3; sc++)
 					{
@@ -367,14 +371,14 @@ namespace PartNester4
 
 				// buildmaterial to set offsetx and offsetY
 				Optimization2DX1.BladeWidth = (int)Math.Round(Conversion.Val(BladWidth * 1000));
-				allow_rotate = Canrotate;
+				int mat_rotate = Canrotate;
 				var SheetXx = modMisc.mySettings.Nesting.SheetX;
 				var SheetYy = modMisc.mySettings.Nesting.SheetY;
 				mEdgeTrim = modMisc.mySettings.Nesting.Edge_Spacing;
 				var priorityOn = i;
 				// When left blank it is used as a wildcard to use that sheet
 				var j = Optimization2DX1.NumberOfRepositoryPieces;
-				var loopTo5 = j;
+				var loopTo5 = j - i + 1;
 				for (j = 1; j <= loopTo5; j++)
 					Optimization2DX1.SetRepositoryPiece(j + i - 1, (int)Math.Round(SheetXx * 1000), (int)Math.Round(SheetYy * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), 1000, priorityOn, 0);
 
@@ -401,6 +405,8 @@ namespace PartNester4
 							MessageBox.Show($"Nesting stopped. Part \"{Parts[p].Part_Name}\" has an invalid size." +
 									"\r\nWidth and Length must be greater than zero.",
 									"Nesting Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+							for (int k = 0; k <= Parts.Count - 1; k++)
+								AdjustXYZStart(k, 1);
 							modMisc.HideSplash();
 							return;
 						}
@@ -425,7 +431,7 @@ namespace PartNester4
 						j = checked(j + 1);
 						// Rotation is reset after each part so that a part's own CanRotate never
 						// carries over to the next one.
-						Canrotate = allow_rotate;
+						Canrotate = mat_rotate;
 					}
 				}
 
@@ -514,6 +520,7 @@ namespace PartNester4
 			bool IsSheetArranging = false;
 			int ct = usedMaterials.Sheets[key].cv.Count;
 			Sheetnumber = mPart.SheetNumber;
+			manualSheetNumber = Sheetnumber;
 			j_PartSpacing = modMisc.mySettings.Nesting.Part_Spacing;
 			opt_level = Conversions.ToLong(modMisc.mySettings.Nesting.OptimizationLevel);
 			seed = 1000;
@@ -534,13 +541,13 @@ namespace PartNester4
 			SheetY = usedMaterials.Sheets[key].cv[checked(Sheetnumber - 1)].SheetY;
 			Optimization2DX1.BladeWidth = (int)Math.Round(Conversion.Val(j_PartSpacing * 1000));
 			Optimization2DX1.ManualArrangeSetRepositoryPiece((int)Math.Round(SheetX * 1000), (int)Math.Round(SheetY * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), 0);
-			Optimization2DX1.ManualArrangeNumberOfDemandPieces = Parts.Count;
+			Optimization2DX1.ManualArrangeNumberOfDemandPieces = projectedPart.Count;
 			int loopTo = checked(projectedPart.Count - 1);
 			for (j = 0; j <= loopTo; j++)
 			{
 				if (Operators.CompareString(projectedPart[j].Material_Type, key, false) == 0)
 				{
-					if (Parts[j].CanRotate == 1)
+					if (projectedPart[j].CanRotate == 1)
 					{
 						AllowRotate = 1;
 					}
@@ -561,16 +568,17 @@ namespace PartNester4
 			}
 
 			// Find waste to nest onto
-			Optimization2DX1.ManualArrangeNumberOfWastes = Waste.Count;
-			int loopTo1 = checked(Waste.Count - 1);
+			var sheetWaste = Waste.Where(w => w.SheetNumber == Sheetnumber && Operators.CompareString(w.Material_Type, key, false) == 0).ToList();
+			Optimization2DX1.ManualArrangeNumberOfWastes = sheetWaste.Count;
+			int loopTo1 = checked(sheetWaste.Count - 1);
 			for (j = 0; j <= loopTo1; j++)
 			{
 				// Each waste piece is sent to the optimizer as the bounding box of its first
 				// shape.
-				x1 = Waste[j].Shapes[0].BoundingMinX;
-				y1 = Waste[j].Shapes[0].BoundingMinY;
-				x2 = Waste[j].Shapes[0].BoundingMaxX;
-				y2 = Waste[j].Shapes[0].BoundingMaxY;
+				x1 = sheetWaste[j].Shapes[0].BoundingMinX;
+				y1 = sheetWaste[j].Shapes[0].BoundingMinY;
+				x2 = sheetWaste[j].Shapes[0].BoundingMaxX;
+				y2 = sheetWaste[j].Shapes[0].BoundingMaxY;
 				Optimization2DX1.ManualArrangeSetWaste(j, (int)Math.Round(x1 * 1000), (int)Math.Round(y1 * 1000), (int)Math.Round(x2 * 1000), (int)Math.Round(y2 * 1000));
 			}
 
@@ -644,7 +652,7 @@ namespace PartNester4
 			int Partnum, key;
 			int sheetnum;
 			double Scrap_SqIn = modMisc.mySettings.Nesting.Scrap_SqIn;
-			var query = Parts.Where(a => Operators.CompareString(a.Material_Type, cboMaterial.Text, false) == 0).ToList();
+			var query = Parts.Where(a => a.SheetNumber == manualSheetNumber && Operators.CompareString(a.Material_Type, cboMaterial.Text, false) == 0).ToList();
 			SheetViewerControl1.CleanSheet = true;
 			SheetViewerControl1.InvalidateQueued();
 			int loopTo = checked(Parts.Count - 1);
@@ -662,7 +670,7 @@ namespace PartNester4
 			}
 
 			// Update Waste to when Sheet arrange changed them.
-			Waste.Clear();
+			Waste.RemoveAll(w => w.SheetNumber == manualSheetNumber && Operators.CompareString(w.Material_Type, cboMaterial.Text, false) == 0);
 			int loopTo2 = checked(waste - 1);
 			for (int i = 0; i <= loopTo2; i++)
 			{
@@ -680,8 +688,8 @@ namespace PartNester4
 				NewShape.LayerName = "Waste";
 				NewShape.isclosed = true;
 				list1.Shapes.Add(NewShape);
-				list1.SheetNumber = 1;
-				list1.Material_Type = NestingMaterialKey;
+				list1.SheetNumber = manualSheetNumber;
+				list1.Material_Type = cboMaterial.Text;
 				list1.Part_Name = "Waste";
 				list1.isWaste = true;
 				if (NewShape.BoundingArea > Scrap_SqIn)
