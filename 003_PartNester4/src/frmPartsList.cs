@@ -475,9 +475,9 @@ public class frmPartsList : Form
 	private void dgvPartsList_ColumnHeaderMouseClick(object sender, DataGridViewCellMouseEventArgs e)
 	{
 		DataGridViewColumn column = dgvPartsList.Columns[e.ColumnIndex];
-		// If the grid reports no sort order, the click sorts descending; any other order sorts
-		// ascending.
-		ListSortDirection direction = ((dgvPartsList.SortOrder == SortOrder.None) ? ListSortDirection.Descending : ListSortDirection.Ascending);
+		// If the column is currently sorted descending, the click sorts ascending; otherwise it
+		// sorts descending.
+		ListSortDirection direction = ((column.HeaderCell.SortGlyphDirection == SortOrder.Descending) ? ListSortDirection.Ascending : ListSortDirection.Descending);
 		// If DataSource is not a List<clsParts>, the sort falls back to the main form's full parts
 		// list.
 		List<clsParts> list = dgvPartsList.DataSource as List<clsParts>;
@@ -489,6 +489,7 @@ public class frmPartsList : Form
 		// ListSortDirection.Ascending is 0, so any nonzero value here means descending.
 		List<clsParts> userSource = ((direction != 0) ? list.OrderByDescending((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList() : list.OrderBy((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList());
 		dgvPartsList.DataSource = userSource;
+		column.HeaderCell.SortGlyphDirection = ((direction == ListSortDirection.Ascending) ? SortOrder.Ascending : SortOrder.Descending);
 		UpdateHeaderCheckBoxState();
 		PositionHeaderCheckBox();
 	}
