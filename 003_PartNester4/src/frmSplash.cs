@@ -274,7 +274,8 @@ namespace PartNester4
 						break;
 
 					default:
-						MessageBox.Show("Unsupported file type: " + ext);
+						if (!opts.Silent)
+							MessageBox.Show("Unsupported file type: " + ext);
 						break;
 				}
 			}
@@ -288,9 +289,9 @@ namespace PartNester4
 				baseName = baseName.Replace(".", "");
 				string folder = Path.GetDirectoryName(opts.partsList);
 
-				// A bare file name gives an empty folder, so the output path starts with a
-				// backslash and resolves from the root of the current drive.
-				string outPath = folder + "\\" + baseName + "_PartsInfo.XML";
+				// A bare file name gives an empty folder, so the output path is relative to the
+				// current working folder.
+				string outPath = Path.Combine(folder ?? "", baseName + "_PartsInfo.XML");
 
 				My.MyProject.Forms.frmToolPath.LegacySave(outPath);
 			}
