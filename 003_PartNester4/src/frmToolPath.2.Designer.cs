@@ -141,9 +141,9 @@ namespace PartNester4
                             retval = retval + post.CircleCommandCW;
                             retval = retval.Replace("[newX]", Strings.FormatNumber(endX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                             retval = retval.Replace("[newY]", Strings.FormatNumber(endY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
-                            retval = retval.Replace("[newI]", Strings.FormatNumber(cirX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                            retval = retval.Replace("[newJ]", Strings.FormatNumber(cirY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                            retval = retval.Replace("[NewR]", Strings.FormatNumber(thiscuts[i].Radius, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
+                            retval = retval.Replace("[newI]", Strings.FormatNumber(cirX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                            retval = retval.Replace("[newJ]", Strings.FormatNumber(cirY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                            retval = retval.Replace("[NewR]", Strings.FormatNumber(thiscuts[i].Radius, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                             retval = retval.Replace("[cenX]", Conversions.ToString(thiscuts[i].CX));        // used for Mach3
                             retval = retval.Replace("[cenY]", Conversions.ToString(thiscuts[i].CY));
                             retval = retval.Replace("[AnewI]", Conversions.ToString(thiscuts[i].X2));     //reversal of endpoints
@@ -154,9 +154,9 @@ namespace PartNester4
                             retval = retval + post.CircleCommand;
                             retval = retval.Replace("[newX]", Strings.FormatNumber(endX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                             retval = retval.Replace("[newY]", Strings.FormatNumber(endY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
-                            retval = retval.Replace("[newI]", Strings.FormatNumber(cirX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                            retval = retval.Replace("[newJ]", Strings.FormatNumber(cirY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                            retval = retval.Replace("[NewR]", Strings.FormatNumber(thiscuts[i].Radius, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
+                            retval = retval.Replace("[newI]", Strings.FormatNumber(cirX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                            retval = retval.Replace("[newJ]", Strings.FormatNumber(cirY, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                            retval = retval.Replace("[NewR]", Strings.FormatNumber(thiscuts[i].Radius, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                             retval = retval.Replace("[cenX]", Conversions.ToString(thiscuts[i].CX));        // used for Mach3
                             retval = retval.Replace("[cenY]", Conversions.ToString(thiscuts[i].CY));
                             retval = retval.Replace("[AnewI]", Conversions.ToString(thiscuts[i].X2));     //reversal of endpoints
