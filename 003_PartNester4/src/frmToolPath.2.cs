@@ -572,7 +572,8 @@ namespace PartNester4
 
             // Setting SelectedIndex raises SelectedIndexChanged through the handler attached by
             // the cboPost setter.
-            cboPost.SelectedIndex = i;
+            if (cboPost.Items.Count > 0)
+                cboPost.SelectedIndex = i;
             LoadLayersTemps();
         }
 
