@@ -194,9 +194,12 @@ namespace PartNester4
                 l[k].PolyDir = partsOnSheet[P].Shapes[i].PolyDir;
                 l[k].isToolPath = true;
                 l[k].isclosed = partsOnSheet[P].Shapes[i].isclosed;
-                lin[k].PolyDir = partsOnSheet[P].Shapes[i].PolyDir;
-                lin[k].isToolPath = true;
-                lin[k].isclosed = partsOnSheet[P].Shapes[i].isclosed;
+                if (k < lin.Count)
+                {
+                    lin[k].PolyDir = partsOnSheet[P].Shapes[i].PolyDir;
+                    lin[k].isToolPath = true;
+                    lin[k].isclosed = partsOnSheet[P].Shapes[i].isclosed;
+                }
                 
                 pd = trig.DetermineDirectionByArea(l[k].Shape, .000000001);
                 // The non-short-circuit & evaluates both sides; with bools the result is the same
