@@ -123,9 +123,9 @@ namespace PartNester4
                                 parttoolpath += post.CircleCommandCW;
                                 parttoolpath = parttoolpath.Replace("[newX]", Strings.FormatNumber(snappedX2, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                                 parttoolpath = parttoolpath.Replace("[newY]", Strings.FormatNumber(snappedY2, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
-                                parttoolpath = parttoolpath.Replace("[newI]", Strings.FormatNumber(deltaI, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                                parttoolpath = parttoolpath.Replace("[newJ]", Strings.FormatNumber(deltaj, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                                parttoolpath = parttoolpath.Replace("[NewR]", Strings.FormatNumber(shape[i].Radius, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
+                                parttoolpath = parttoolpath.Replace("[newI]", Strings.FormatNumber(deltaI, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                                parttoolpath = parttoolpath.Replace("[newJ]", Strings.FormatNumber(deltaj, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                                parttoolpath = parttoolpath.Replace("[NewR]", Strings.FormatNumber(shape[i].Radius, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                                 parttoolpath = parttoolpath.Replace("[cenX]", Conversions.ToString(shape[i].CX));
                                 parttoolpath = parttoolpath.Replace("[cenY]", Conversions.ToString(shape[i].CY));
                                 parttoolpath = parttoolpath.Replace("[AnewI]", Conversions.ToString(shape[i].X2));
@@ -137,9 +137,9 @@ namespace PartNester4
                                 parttoolpath += post.CircleCommand;
                                 parttoolpath = parttoolpath.Replace("[newX]", Strings.FormatNumber(snappedX2, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                                 parttoolpath = parttoolpath.Replace("[newY]", Strings.FormatNumber(snappedY2, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
-                                parttoolpath = parttoolpath.Replace("[newI]", Strings.FormatNumber(deltaI, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                                parttoolpath = parttoolpath.Replace("[newJ]", Strings.FormatNumber(deltaj, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
-                                parttoolpath = parttoolpath.Replace("[NewR]", Strings.FormatNumber(shape[i].Radius, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault));
+                                parttoolpath = parttoolpath.Replace("[newI]", Strings.FormatNumber(deltaI, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                                parttoolpath = parttoolpath.Replace("[newJ]", Strings.FormatNumber(deltaj, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
+                                parttoolpath = parttoolpath.Replace("[NewR]", Strings.FormatNumber(shape[i].Radius, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));
                                 parttoolpath = parttoolpath.Replace("[cenX]", Conversions.ToString(shape[i].CX));
                                 parttoolpath = parttoolpath.Replace("[cenY]", Conversions.ToString(shape[i].CY));
                                 parttoolpath = parttoolpath.Replace("[AnewI]", Conversions.ToString(shape[i].X2));
