@@ -350,8 +350,8 @@ namespace PartNester4
 
 				// Loads each layer into the form first, then forces the new post, so SaveTemplate
 				// writes that layer's own values with only the post changed.
-				cboLayers_SelectedIndexChanged(Conversions.ToString(cboLayers.Items[x]));
 				cboLayers.SelectedIndex = x;
+				cboLayers_SelectedIndexChanged(Conversions.ToString(cboLayers.Items[x]));
 				cboPost.SelectedIndex = Newpost;
 
 				// Saves only layers that already have an entry in LayerTemps; layers never set are
@@ -369,8 +369,11 @@ namespace PartNester4
 
 			// Restores the layer that was selected before, so the form ends showing the same layer
 			// it started with.
-			cboLayers_SelectedIndexChanged(Conversions.ToString(cboLayers.Items[orgLayer]));
 			cboLayers.SelectedIndex = orgLayer;
+			if (orgLayer >= 0)
+			{
+				cboLayers_SelectedIndexChanged(Conversions.ToString(cboLayers.Items[orgLayer]));
+			}
 		}
 
 		private void cboPost_Click(object sender, EventArgs e)
