@@ -253,7 +253,7 @@ public partial class frmlblDesiner
 
 	private void btnUpdate_Click(object sender, EventArgs e)
 	{
-		int num3 = default(int);
+		int num3 = -1;
 		if (Operators.CompareString(cboInfo.Text, "", TextCompare: false) == 0)
 		{
 			return;
@@ -270,6 +270,10 @@ public partial class frmlblDesiner
 					break;
 				}
 				lstbtn[i].BackColor = Color.Gray;
+			}
+			if (num3 < 0)
+			{
+				return;
 			}
 			lstbtn[num3].lbl_Info = cboInfo.Text;
 			lstbtn[num3].lbl_FontName = cboFont.Text;
@@ -374,6 +378,10 @@ public partial class frmlblDesiner
 		{
 			// Draws the label outline from the width and height boxes. Lost focus on either box
 			// repaints it.
+			if (!Information.IsNumeric(txtlblWidth.Text) || !Information.IsNumeric(txtlblHeight.Text))
+			{
+				return;
+			}
 			Rectangle rect = new Rectangle(0, 0, Conversions.ToInteger(txtlblWidth.Text), Conversions.ToInteger(txtlblHeight.Text));
 			e.Graphics.DrawRectangle(pen, rect);
 		}
@@ -446,6 +454,11 @@ public partial class frmlblDesiner
 	{
 		clsLabelSet clsLabelSet2 = new clsLabelSet();
 		clsLabelPos clsLabelPos2 = new clsLabelPos();
+		if (!Information.IsNumeric(txtlblWidth.Text) || !Information.IsNumeric(txtlblHeight.Text))
+		{
+			MessageBox.Show("Label size must be a number.");
+			return;
+		}
 		clsLabelSet2.labeSize.X = Conversions.ToInteger(txtlblWidth.Text);
 		clsLabelSet2.labeSize.Y = Conversions.ToInteger(txtlblHeight.Text);
 		// Every saved template gets the same LabelType and BandingFH.
@@ -541,6 +554,7 @@ public partial class frmlblDesiner
 		string text = cboLabels.Text;
 		cboLabels.Text = "";
 		Panel1.Controls.Clear();
+		lstbtn.Clear();
 		if (cboLabels.Items.Contains(text))
 		{
 			cboLabels.Items.Remove(text);
