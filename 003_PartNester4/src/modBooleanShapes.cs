@@ -351,8 +351,8 @@ namespace PartNester4
             if (p.Area < minArea)
                 return;
 
-            // Only the exterior ring is kept, so holes from Difference or Union are lost in the
-            // output.
+            // The exterior ring becomes this shape; interior rings (holes from Difference or
+            // Union) are added after it as separate closed shapes.
             LineString ring = p.ExteriorRing;
             var coords = ring.Coordinates;
             if (coords == null || coords.Length < 4)
@@ -382,6 +382,49 @@ namespace PartNester4
                 var ej = new clsXYZ();
                 ej.X1 = x1; ej.Y1 = y1; ej.Z1 = 0;
                 ej.X2 = x2; ej.Y2 = y2; ej.Z2 = 0;
+                ej.isArc = 0;
+                ej.ArcDir = 0;
+                ej.Radius = 0;
+                ej.CX = 0; ej.CY = 0; ej.CZ = 0;
+                ej.Vx = 0; ej.Vy = 0; ej.Vz = 0;
+                ej.StartAngle = 0; ej.EndAngle = 0;
+
+                s.Shape.Add(ej);
+            }
+
+            @out.Add(s);
+
+            int h;
+            for (h = 0; h <= p.NumInteriorRings - 1; h++)
+                AddRingAsShape(@out, p.GetInteriorRingN(h), coordScaleFactor);
+        }
+
+        private static void AddRingAsShape(List<lstShape> @out, LineString ring, double coordScaleFactor)
+        {
+            if (ring == null || ring.IsEmpty)
+                return;
+
+            var coords = ring.Coordinates;
+            if (coords == null || coords.Length < 4)
+                return;
+
+            var s = new lstShape();
+            s.isclosed = true;
+            s.isCircle = false;
+            s.isDrill = 0;
+            s.PolyDir = 0;
+
+            double unscale = (coordScaleFactor != 0.0) ? 1.0 / coordScaleFactor : 1.0;
+
+            int i;
+            for (i = 0; i <= coords.Length - 2; i++)
+            {
+                Coordinate a = coords[i];
+                Coordinate b = coords[i + 1];
+
+                var ej = new clsXYZ();
+                ej.X1 = a.X * unscale; ej.Y1 = a.Y * unscale; ej.Z1 = 0;
+                ej.X2 = b.X * unscale; ej.Y2 = b.Y * unscale; ej.Z2 = 0;
                 ej.isArc = 0;
                 ej.ArcDir = 0;
                 ej.Radius = 0;
