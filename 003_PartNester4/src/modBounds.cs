@@ -9,8 +9,9 @@ namespace PartNester4
     public sealed class modBounds
     {
         /// <summary>
-        /// This flag is shared by every thread, while the depth counter is kept per thread.
+        /// This flag and the depth counter are both kept per thread.
         /// </summary>
+        [ThreadStatic]
         private static bool _inBoundsCalc;
 
         [ThreadStatic]
@@ -92,10 +93,13 @@ namespace PartNester4
             // exit, including the throws.
             _boundsDepth++;
 
-            // This throw happens before the try, so the flag and the depth stay as the other call
-            // left them and the depth raised above is not lowered.
+            // This throw happens before the try, so the flag stays as the other call left it and
+            // the depth raised above is lowered here first.
             if (_inBoundsCalc)
+            {
+                _boundsDepth--;
                 throw new InvalidOperationException("RE-ENTERED GetCombinedBounds");
+            }
             _inBoundsCalc = true;
 
             var b = new Bounds2D();
