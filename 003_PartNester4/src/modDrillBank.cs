@@ -36,9 +36,9 @@ namespace PartNester4
 			{
 				dBank = (clsDrillBank)serializer.Deserialize(myFileStream);
 			}
-			// DrillSpacingX from the XML sets the row pitch for both the Y and X grouping passes;
-			// the 1.259 default is always overwritten.
-			drill_offset = dBank.DrillSpacingX;
+			// DrillSpacingY from the XML sets the row pitch for the Y grouping pass and
+			// DrillSpacingX for the X pass; the 1.259 default is always overwritten.
+			drill_offset = dBank.DrillSpacingY;
 			bool jump_to = false;
 			while (allholes.Count != 0)
 			{
@@ -83,7 +83,7 @@ namespace PartNester4
 					{
 						break;
 					}
-					// A hole joins the current Y row when it sits counter * DrillSpacingX further
+					// A hole joins the current Y row when it sits counter * DrillSpacingY further
 					// along Y than the row start, within 0.03, at the same X and exact same
 					// diameter. With spacing 1.25, the second member must lie near Y+1.25, the
 					// third near Y+2.5.
@@ -137,6 +137,7 @@ namespace PartNester4
 				}
 			}
 			sheetslider = 0;
+			drill_offset = dBank.DrillSpacingX;
 			while (allholes.Count != 0)
 			{
 				allholes.Sort((Holes_XYZ x, Holes_XYZ y) => x.X.CompareTo(y.X));
@@ -485,9 +486,9 @@ namespace PartNester4
 				}
 				while (sheetslider != Y_Holes[i].Holes.Count);
 			}
-			// Rows that no bank run could take are emitted as single hits: first with the matching
-			// X drill, then with the matching Y drill, each hole carrying only that drill's Binary
-			// as its mask.
+			// Rows that no bank run could take are emitted once as single hits: with the first
+			// matching X drill, or else the first matching Y drill, each hole carrying only that
+			// drill's Binary as its mask.
 			firstHole = new Holes_XYZ();
 			drillBits = 0;
 			newRow = true;
@@ -500,6 +501,7 @@ namespace PartNester4
 				do
 				{
 					drillBits = 0;
+					int rowStart = tempHoles.Count;
 					localUbound12 = checked(dBank.Drills_X.Count - 1);
 					int xDrillIndex = 0;
 					while (xDrillIndex <= localUbound12)
@@ -541,19 +543,24 @@ namespace PartNester4
 									tempHoles[checked(tempHoles.Count - 1)].Drill_Bits = dBank.Drills_X[xDrillIndex].Binary;
 									firstHole = new Holes_XYZ();
 								}
+								break;
 							}
 						}
 						else if (sheetslider > 0)
 						{
 							break;
 						}
-						// sheetslider only exceeds the member count after the inner emit loop,
-						// which ends the drill search for this row.
+						// The break after the emit loop ends the drill search for this row.
 						if (sheetslider > NOT_FOUND_LIST[i].Holes.Count)
 						{
 							break;
 						}
 						xDrillIndex = checked(xDrillIndex + 1);
+					}
+					// A row that an X drill took is not emitted again with a Y drill.
+					if (tempHoles.Count > rowStart)
+					{
+						break;
 					}
 					localUbound12 = checked(dBank.drills_Y.Count - 1);
 					yDrillIndex = 0;
@@ -596,6 +603,7 @@ namespace PartNester4
 									tempHoles[checked(tempHoles.Count - 1)].Drill_Bits = dBank.drills_Y[yDrillIndex].Binary;
 									firstHole = new Holes_XYZ();
 								}
+								break;
 							}
 						}
 						else if (sheetslider > 0)
