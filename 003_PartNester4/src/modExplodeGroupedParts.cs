@@ -90,13 +90,16 @@ namespace PartNester4
                 bool placed = false;
 
                 // Prefer exact polygon match (most robust for nested features)
-                foreach (var g in groups)
+                foreach (var g in Enumerable.Reverse(groups))
                 {
                     // Cheap box test first; the polygon test only runs for outlines whose widened
                     // box holds the point.
                     if (!BBoxContains(g.Perimeter, x, y, tol)) continue;
-                    // Groups are in descending area order, so a feature inside nested outlines
-                    // goes to the largest one that contains its point, not the tightest.
+                    if (!BBoxContains(g.Perimeter, s.BoundingMinX, s.BoundingMinY, tol) ||
+                        !BBoxContains(g.Perimeter, s.BoundingMaxX, s.BoundingMaxY, tol)) continue;
+                    // Groups are walked in ascending area order, so a feature inside nested
+                    // outlines goes to the smallest one whose box holds it whole and that contains
+                    // its point.
                     if (PointInPolygon(x, y, g.Polygon))
                     {
                         g.Shapes.Add(s);
