@@ -45,7 +45,7 @@ namespace PartNester4
             // ------ Handle normal fractions: "1/2", "10/4", "5/2" ------
             s = System.Text.RegularExpressions.Regex.Replace(
                 s,
-                @"(?<![\w\.])(\d+)\s*/\s*(\d+)(?!\s*/\s*\d)(?![\w\.])",
+                @"(?<![\w\.])(?<!/)(\d+)\s*/\s*(\d+)(?!\s*/\s*\d)(?![\w\.])",
                 "($1m/$2m)");
 
             // ------ Pad leading-dot decimals: ".5" → "0.5m" ------
