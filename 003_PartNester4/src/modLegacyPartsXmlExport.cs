@@ -147,8 +147,8 @@ namespace PartNester4
             var seen = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
             foreach (var p in parts)
             {
-                // Assumes no null entries in parts; a null part would throw here even though the
-                // caller's loop skips nulls.
+                // Null entries in parts are skipped, as the caller's loop skips them.
+                if (p == null) continue;
                 var m = NormalizeMat(p.Material_Type);
                 if (!seen.Contains(m))
                 {
@@ -162,7 +162,7 @@ namespace PartNester4
             {
                 // Sheet numbers are sorted ascending within a material, so local ids follow sheet
                 // order, not part order; gaps in the source numbering are closed up.
-                var sheetsForMat = parts.Where(p => string.Equals(NormalizeMat(p.Material_Type), m, StringComparison.OrdinalIgnoreCase))
+                var sheetsForMat = parts.Where(p => p != null && string.Equals(NormalizeMat(p.Material_Type), m, StringComparison.OrdinalIgnoreCase))
                                         .Select(p => p.SheetNumber)
                                         .Distinct()
                                         .OrderBy(n => n)
