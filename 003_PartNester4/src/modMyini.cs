@@ -47,7 +47,7 @@ namespace PartNester4
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                functionReturnValue = Conversions.ToString(false);
+                functionReturnValue = DefaultS;
                 ProjectData.ClearProjectError();
                 return functionReturnValue;
             }
@@ -99,9 +99,9 @@ namespace PartNester4
                 var node = xDoc.SelectSingleNode("/" + Application.ProductName + "/" + MainHeading + "/" + SettingName);
                 if (node is not null)
                 {
-                    // The value is written into the node's first child, so a node that exists but
-                    // is empty throws here.
-                    node.ChildNodes[0].InnerText = SettingValue;
+                    // The node's text is replaced, so a node that exists but is empty is filled
+                    // as well.
+                    node.InnerText = SettingValue;
                 }
                 else
                 {
