@@ -158,9 +158,10 @@ namespace PartNester4
                 // never modified.
                 lstShape lstShape2 = input.Clone();
 
-                // Factors within eps of each other count as uniform; only then do arcs and circles
-                // keep their true arc form, otherwise they are flattened to straight segments.
-                bool flag3 = Math.Abs(sx - sy) <= eps;
+                // Factors whose magnitudes are within eps of each other count as uniform; only then
+                // do arcs and circles keep their true arc form, otherwise they are flattened to
+                // straight segments.
+                bool flag3 = Math.Abs(Math.Abs(sx) - Math.Abs(sy)) <= eps;
                 // True when exactly one factor is negative, i.e. the result is mirrored, which
                 // reverses the turning direction of a kept arc.
                 bool flag4 = sx * sy < 0.0;
@@ -452,7 +453,7 @@ namespace PartNester4
                 EnsureBoundsForAnchor(lstShape);
                 GetAnchorPoint(lstShape, anchor, out num, out num2);
 
-                bool flag3 = Math.Abs(sx - sy) <= eps;
+                bool flag3 = Math.Abs(Math.Abs(sx) - Math.Abs(sy)) <= eps;
                 bool flag4 = sx * sy < 0.0;
 
                 // --- Special case: circle that remains a circle (possible DXF CIRCLE entity) ---
@@ -560,7 +561,7 @@ namespace PartNester4
                                 ValueTuple<double, double> valueTuple2 = TransformPoint(clsXYZ3.CX, clsXYZ3.CY, sx, sy, num, num2);
                                 clsXYZ3.CX = valueTuple2.Item1;
                                 clsXYZ3.CY = valueTuple2.Item2;
-                                // Only valid because sx and sy are equal within eps here, so one
+                                // Only valid because sx and sy are equal in magnitude within eps here, so one
                                 // factor fits both axes.
                                 clsXYZ3.Radius *= Math.Abs(sx);
 
