@@ -145,7 +145,11 @@ namespace PartNester4
                     // The path is recorded before recursing, so it still reaches the signature if
                     // reading it throws.
                     loaded.Add(p);
+                    int lineBeforeLoad = combinedLine;
                     nl.Add(ExpandFileInternalWithMap(p, baseDir, visited, loaded, lineMap, ref combinedLine));
+                    // An empty expansion still occupies one line in the joined text.
+                    if (combinedLine == lineBeforeLoad)
+                        combinedLine++;
                 }
                 else
                 {
