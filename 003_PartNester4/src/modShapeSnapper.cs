@@ -576,6 +576,14 @@ namespace PartNester4
             //  ArcDir > 0 => CW, ArcDir < 0 => CCW
             //  ArcDir = 0 => 기존 중심에 가까운 쪽
             bool pickA = ChooseCenter(seg.ArcDir, x1, y1, x2, y2, cxA, cyA, cxB, cyB, oldCx, oldCy);
+            // An arc longer than half a turn keeps its centre on the far side of the chord, where
+            // the old centre lies.
+            if (seg.ArcDir != 0)
+            {
+                double zOld = CrossZ(x1 - oldCx, y1 - oldCy, x2 - oldCx, y2 - oldCy);
+                if ((seg.ArcDir > 0 && zOld < 0) || (seg.ArcDir < 0 && zOld > 0))
+                    pickA = !pickA;
+            }
             double cxUse = pickA ? cxA : cxB;
             double cyUse = pickA ? cyA : cyB;
 
