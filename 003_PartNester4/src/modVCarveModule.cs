@@ -68,9 +68,10 @@ internal static class modVCarveModule
         int loop = 0;
         // Depth grows by depthStep from the first step, and the 1e-7 slack lets float drift still
         // reach the last layer. For example, final 1.5 with step 0.5 gives layers 0.5, 1.0 and
-        // 1.5. A step that does not divide the depth stops short of it: final 1.2 with step 0.5
-        // gives 0.5 and 1.0 only.
-        for (double currentDepth = depthStep; currentDepth <= final_depth + 1e-7; currentDepth += depthStep)
+        // 1.5. A step that does not divide the depth ends on a shorter last layer: final 1.2 with
+        // step 0.5 gives 0.5, 1.0 and 1.2.
+        for (double currentDepth = Math.Min(depthStep, final_depth); currentDepth <= final_depth + 1e-7;
+             currentDepth = (currentDepth >= final_depth - 1e-7) ? final_depth + depthStep : Math.Min(currentDepth + depthStep, final_depth))
         {
             loop++;
             // maxLoops caps the layer count as a second guard against runaway loops.
