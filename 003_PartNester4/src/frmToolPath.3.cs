@@ -361,7 +361,7 @@ public partial class frmToolPath : Form
                         {
                             continue;
                         }
-                        string text4 = Path.GetDirectoryName(WhatFile);
+                        string text4 = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
                         string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(WhatFile);
                         Directory.CreateDirectory(text4 + "\\" + fileNameWithoutExtension + "_Toolpaths");
                         text4 = text4 + "\\" + fileNameWithoutExtension + "_Toolpaths";
@@ -410,7 +410,7 @@ public partial class frmToolPath : Form
             string text5 = "";
             if (!CalulateOnly)
             {
-                text5 = Path.GetDirectoryName(WhatFile);
+                text5 = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
                 string fileNameWithoutExtension2 = Path.GetFileNameWithoutExtension(WhatFile);
                 Directory.CreateDirectory(text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths");
                 text5 = text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths";
