@@ -69,7 +69,9 @@ Imports System.IO
                 ' Text that is not valid Base64 throws FormatException here.
                 Dim bytes As Byte() = Convert.FromBase64String(value)
                 Using ms As New MemoryStream(bytes)
-                    _lblImage = Drawing.Image.FromStream(ms)
+                    Using img = Drawing.Image.FromStream(ms)
+                        _lblImage = New Drawing.Bitmap(img)
+                    End Using
                 End Using
             End If
         End Set
