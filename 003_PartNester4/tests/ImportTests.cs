@@ -154,6 +154,21 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void DxfArcWiderThanAHalfCircleBulgesAwayFromItsCentre()
+        {
+            // A 10 x 10 outline whose top edge is an arc of bulge 2: it rises 10 above its chord, radius 6.25.
+            string file = Path.Combine(dir, "arch.dxf");
+            File.WriteAllLines(file, new[] { "0", "SECTION", "2", "ENTITIES", "0", "LWPOLYLINE", "8", "Outline", "90", "4", "70", "1",
+                "10", "0", "20", "0", "10", "10", "20", "0", "10", "10", "20", "10", "42", "2", "10", "0", "20", "10", "0", "ENDSEC", "0", "EOF" });
+            frmMain main = NewJob();
+
+            Assert.Empty(Run(() => OpenDXFpart(main, file)));
+
+            clsXYZ arc = Assert.Single(Assert.Single(main.Parts).Shapes[0].Shape, g => g.isArc != 0);
+            Assert.Equal((3.75, 10.0, 6.25), (Math.Round(arc.CY - arc.Y1, 6), Math.Round(arc.Vy - arc.Y1, 6), Math.Round(arc.Radius, 6)));
+        }
+
+        [Fact]
         public void DxfLayerWithNoDepthLeftBlankInTheDialogStaysAtZero()
         {
             string file = Dxf("plain.dxf", 8, 6, "Outline", "Mark", new[] { 4.0, 3, 0.5 });
@@ -267,6 +282,7 @@ namespace PartNester4.Tests
             frmMain main = NewJob();
             Run(() => main.LoadCSVDXF(csv));
             string pad = Path.Combine(dir, "job.pad");
+            main.Parts[0].lblImage = new System.Drawing.Bitmap(40, 20);
             var saved = main.Parts.Select(p => (p.Part_Name, p.Material_Type, p.Width, p.Length, p.SheetNumber, p.Start_X, p.Start_Y, p.Shapes.Count)).ToList();
 
             main.SaveProjectData(pad);
@@ -275,6 +291,7 @@ namespace PartNester4.Tests
             main.LoadProjectData(pad);
 
             Assert.Equal(saved, main.Parts.Select(p => (p.Part_Name, p.Material_Type, p.Width, p.Length, p.SheetNumber, p.Start_X, p.Start_Y, p.Shapes.Count)));
+            Assert.Equal(40, main.Parts[0].lblImage.Width);
             Assert.Equal(new[] { "Plywood", "Oak" }, main.cboMaterial.Items.Cast<object>().Select(o => o.ToString()));
             Assert.Equal(new[] { "Plywood", "Oak" }, main.usedMaterials.Sheets.Keys);
             Assert.Equal(main.Parts.Where(p => p.Material_Type == "Plywood" && p.SheetNumber == 1), main.SheetViewerControl1.PartsOnSheet());

@@ -93,6 +93,10 @@ namespace PartNester4.Tests
                 designer.cboLabels.Text = name;
                 designer.txtlblWidth.Text = "300";
                 designer.txtlblHeight.Text = "150";
+                // Update with no field to update changes nothing.
+                designer.cboInfo.Text = "Part_Name";
+                designer.btnUpdate.PerformClick();
+                Assert.Empty(designer.Panel1.Controls.OfType<clsLabelInfoButton>());
                 AddField(designer, "Part_Name", "10", "10", "", "0", "0");
                 AddField(designer, "AddBarCode", "150", "20", "Part_Name", "110", "110");
                 designer.btnSave.PerformClick();

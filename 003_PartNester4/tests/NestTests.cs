@@ -116,6 +116,26 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void EachMaterialNestsWithItsOwnEdgeTrimAndTurnsOnlyWhereItMay()
+        {
+            // Oak, nested first, turns its parts; Plywood does not, and trims 1 from its edges.
+            SettingsSeed.Ensure();
+            MyProject.Forms.frmMain.Show();
+            Dictionary<string, MaterialOfType> materials = MyProject.Forms.frmMain.Materials.Sheets;
+            MaterialOfType plywood = materials["Plywood"];
+            double trim = plywood.EdgeTrm;
+            materials["Oak"] = new MaterialOfType { PartSpacing = 0.5, EdgeTrm = 0.25, CanRotate = true, CollectSaw = true, cv = { new clsSheet { Quantity = 1, SheetX = 96, SheetY = 48, SheetZ = 0.75, MaterialName = "Oak", priority = 1 } } };
+            plywood.EdgeTrm = 1;
+            clsParts shelf = Part("Shelf", 10, 10, 0, "Oak"), side = Part("Side", 30, 20), upright = Part("Upright", 40, 90);
+            try { NestParts(1, shelf, side, upright); }
+            finally { plywood.EdgeTrm = trim; materials.Remove("Oak"); }
+
+            Assert.True(shelf.DidFit && side.DidFit);
+            Assert.Equal(new[] { 1.0, 1.0 }, new[] { side.Start_X, side.Start_Y });
+            Assert.False(upright.DidFit);
+        }
+
+        [Fact]
         public void CutOrderLeftToRightAndLowerLeftPlungePointFollowTheirLabels()
         {
             // Placed at A (0.25, 0.25), D (60.75, 0.25), B (0.25, 30.75): by X A, B, D; by Y A, D, B.

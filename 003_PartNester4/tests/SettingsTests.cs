@@ -130,6 +130,19 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void SettingFirstReadWithAnEmptyDefaultIsWrittenAndReadBack()
+        {
+            string file = Path.Combine(Path.GetTempPath(), "pn4ini_" + Guid.NewGuid().ToString("N") + ".xml");
+            try
+            {
+                Assert.Equal("", modMyini.XMLReadSetting("UserInfo", "LastJob", "", file));
+                modMyini.XMLWriteSettings("UserInfo", "LastJob", "Kitchen", file);
+                Assert.Equal("Kitchen", modMyini.XMLReadSetting("UserInfo", "LastJob", "", file));
+            }
+            finally { File.Delete(file); }
+        }
+
+        [Fact]
         public void NewMachineIsAddedAndDeletedButTheDefaultCannotBe()
         {
             SettingsSeed.Ensure();

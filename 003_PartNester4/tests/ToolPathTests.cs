@@ -132,6 +132,10 @@ namespace PartNester4.Tests
             Assert.Equal(16.875, Values(pocket, 'X').Max(), 3);
             Assert.Equal(0.5, Values(pocket, 'Z').Min(), 3);
             Assert.True(Regex.Matches(pocket, "G1 ").Count > 8);
+            // Each clearing pass lies at its own Y; the last is not cut twice.
+            var moves = Regex.Matches(pocket, @"G1 X(\S+) Y(\S+) Z\S+ F150").Cast<Match>().Select(m => (X: m.Groups[1].Value, Y: m.Groups[2].Value)).ToList();
+            var passes = moves.Skip(1).Where((m, i) => m.Y == moves[i].Y && m.X != moves[i].X).Select(m => m.Y).ToList();
+            Assert.Equal(passes.Distinct(), passes);
             // Drill: at the hole's centre, 0.5 deep.
             Assert.Contains("G1 X20.0000 Y14.0000 Z0.2500", drill);
             // Drill bank: the three holes 1.25 apart in X are one stroke of drills X1-X3 (bits 1+2+4), through the post script.
@@ -157,6 +161,19 @@ namespace PartNester4.Tests
 
             // Each outline's left side (the part's X less the tool's radius) comes in the order B, C, A.
             Assert.Equal(new[] { 29.8125, 49.8125, 9.8125 }, Values(gcode, 'X').Select(x => Math.Round(x, 4)).Where(x => x % 20 == 9.8125).Distinct());
+        }
+
+        [Fact]
+        public void PocketWhoseNarrowLobeClosesAtTheClearingOffsetIsStillCut()
+        {
+            // A 13..17 block with a 0.2 wide neck to a 0.3 wide lobe: the tool's offset keeps the lobe, the clearing offset loses it.
+            double[] xy = { 13, 13, 17, 13, 17, 13.9, 17.5, 13.9, 17.5, 13, 17.8, 13, 17.8, 15, 17.5, 15, 17.5, 14.1, 17, 14.1, 17, 15, 13, 15 };
+            var pts = Enumerable.Range(0, xy.Length / 2).Select(i => new clsXYZ { X1 = xy[2 * i], Y1 = xy[2 * i + 1], Z1 = -0.25, X2 = xy[(2 * i + 2) % xy.Length], Y2 = xy[(2 * i + 3) % xy.Length], Z2 = -0.25, LayerName = "Pocket" }).ToList();
+            NewJob(Part("Side", 1, 10, 10, 12, 8, Closed(Rect(10, 10, 22, 18, -0.75, "Outline"), "Outline"), Closed(pts, "Pocket")));
+
+            string gcode = File.ReadAllText(Path.Combine(CreateToolPaths().Dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
+
+            Assert.Contains("(Layer Pocket)", gcode);
         }
 
         [Fact]

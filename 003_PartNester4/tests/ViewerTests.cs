@@ -153,6 +153,20 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void DifferenceOfAShapeInsideAnotherKeepsItAsAHole()
+        {
+            var (main, part) = MainWithPart();
+            var svc = main.SheetViewerControl1;
+            part.Shapes.Add(Rect(12, 12, 28, 18));
+            part.Shapes.Add(Rect(15, 14, 17, 16));
+            svc.ClearSelection();
+            svc._selectedShapes.AddRange(part.Shapes.Skip(1));
+            typeof(frmPartInfo).GetMethod("Button2_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(MyProject.Forms.frmPartInfo, new object[] { null, EventArgs.Empty });
+
+            Assert.Equal(new[] { 16.0 * 6, 2.0 * 2 }, part.Shapes.Skip(1).Select(s => Math.Round(Math.Abs(s.Shape.Sum(g => g.X1 * g.Y2 - g.X2 * g.Y1)) / 2, 3)));
+        }
+
+        [Fact]
         public void HSnapsTheSelectedSlopedSegmentLevel()
         {
             var (main, part) = MainWithPart();
