@@ -1,5 +1,5 @@
 ' Stand-in for MSScriptControl.ScriptControl, the Windows (COM) script control that 001's RunScript
-' (ModCabinetSizing.10.vb) hands a feature's VBScript to. There is no COM and no VBScript engine here: the
+' (ModCabinetSizing.Scripts.vb) hands a feature's VBScript to. There is no COM and no VBScript engine here: the
 ' control keeps the objects and code it is given, checks that the procedure asked for is declared in that
 ' code, and runs nothing, so the sizing run goes on without the script's drawing.
 Imports System.Runtime.InteropServices
