@@ -91,8 +91,8 @@ namespace PartNester4
 			{
 				// Read fresh from the ToolPath settings on every access, so changes made elsewhere
 				// show up at once. It falls back to "0.0" when the setting is absent.
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "homeX", "0.0", "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "homeX", "0.0", "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -101,8 +101,8 @@ namespace PartNester4
 		{
 			get
 			{
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "homeY", "0.0", "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "homeY", "0.0", "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -113,8 +113,8 @@ namespace PartNester4
 			{
 				// The default home Z is "1.5", returned as text in whatever units the settings
 				// use.
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "homeZ", "1.5", "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "homeZ", "1.5", "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -125,8 +125,8 @@ namespace PartNester4
 			{
 				// The default safe Z is ".26". It is returned as text, so callers must parse it
 				// themselves.
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "safeZ", ".26", "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "safeZ", ".26", "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -136,8 +136,8 @@ namespace PartNester4
 			get
 			{
 				// The default is the text of true, which is "True".
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "Zero_Z", true.ToString(), "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "Zero_Z", true.ToString(), "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -147,8 +147,8 @@ namespace PartNester4
 			get
 			{
 				// The default is Conversions.ToString(0), which is "0".
-				string argDefaultVal = modMyini.XMLReadSetting("ToolPath", "PositivePlunge", Conversions.ToString(0), "");
-				string returnValue = argDefaultVal;
+				string settingValue = modMyini.XMLReadSetting("ToolPath", "PositivePlunge", Conversions.ToString(0), "");
+				string returnValue = settingValue;
 				return returnValue;
 			}
 		}
@@ -393,8 +393,7 @@ namespace PartNester4
 			}
 			catch (Exception ex)
 			{
-				var ex1 = ex;
-				MessageBox.Show(ex1.Message);
+				MessageBox.Show(ex.Message);
 			}
 		}
 
@@ -404,9 +403,9 @@ namespace PartNester4
 		/// </summary>
 		public void LoadPostData(string PostFile)
 		{
-			object obj;
-			string Convert;
-			string Convert2;
+			object sectionRegex;
+			string postText;
+			string sectionTag;
 			string MetricSetting;
 			string PostData;
 			// If the file is missing, a message is shown and no field is changed.
@@ -416,536 +415,536 @@ namespace PartNester4
 			}
 			else
 			{
-				Convert = File.ReadAllText(Conversions.ToString(modMyini.PostFolder + @"\post\" + PostFile + ".pos"));
+				postText = File.ReadAllText(Conversions.ToString(modMyini.PostFolder + @"\post\" + PostFile + ".pos"));
 
-				Convert2 = "roundto";
+				sectionTag = "roundto";
 				// Each section is written by SavePostData as its tag, a CRLF, the value, a CRLF
 				// and the same tag again. The lazy ".*?" stops at the first closing tag, and
 				// Singleline lets "." cross line breaks, so a value may span several lines. A
 				// value that itself contains its own tag text, such as "[roundto]", would end the
 				// match early.
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj = obj;
-				// The late-bound Match call may write its argument back. CopyBack asks for that,
-				// and the next lines copy any returned value into Convert so every later section
+				var roundToRegex = sectionRegex;
+				// The late-bound Match call may write its argument back. roundToCopyBack asks for that,
+				// and the next lines copy any returned value into postText so every later section
 				// still searches the same full file text.
-				bool[] CopyBack = { true };
-				object[] argArgs = { Convert };
+				bool[] roundToCopyBack = { true };
+				object[] roundToMatchArgs = { postText };
 				// Each section is looked up in the whole file text, so the order of sections in
 				// the file does not need to match the order they are read here.
-				var MatchTemp = NewLateBinding.LateGet(argobj, null, "Match", argArgs, null, null, CopyBack);
-				if (CopyBack[0])
+				var MatchTemp = NewLateBinding.LateGet(roundToRegex, null, "Match", roundToMatchArgs, null, null, roundToCopyBack);
+				if (roundToCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(roundToMatchArgs[0])), typeof(string));
 				}
 
-				var argobj1 = MatchTemp;
-				var temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(argobj1, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var roundToMatch = MatchTemp;
+				var sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(roundToMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 				// The CRLF forms must be removed before the bare LF forms. Removing "[roundto]\n"
 				// first would leave a stray "\r" behind. Example: "[roundto]\r\n3\r\n[roundto]"
 				// becomes "3".
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { Convert2 + "\r\n", "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { "\r\n" + Convert2, "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { Convert2 + "\n", "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { "\n" + Convert2, "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { sectionTag + "\r\n", "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { "\r\n" + sectionTag, "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { sectionTag + "\n", "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { "\n" + sectionTag, "" }, null, null, null));
 				// Unlike NumberLines below, this conversion has no empty check. The roundto
 				// section must hold an integer, or Conversions.ToInteger throws.
-				_RoundTo = Conversions.ToInteger(temp);
+				_RoundTo = Conversions.ToInteger(sectionValue);
 
-				Convert2 = "NumberLines";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "NumberLines";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj2 = obj;
-				bool[] CopyBack1 = { true };
-				object[] argArgs1 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj2, null, "Match", argArgs1, null, null, CopyBack1);
-				if (CopyBack1[0])
+				var numberLinesRegex = sectionRegex;
+				bool[] numberLinesCopyBack = { true };
+				object[] numberLinesMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(numberLinesRegex, null, "Match", numberLinesMatchArgs, null, null, numberLinesCopyBack);
+				if (numberLinesCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs1[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(numberLinesMatchArgs[0])), typeof(string));
 				}
 
-				var argobj3 = MatchTemp;
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(argobj3, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { Convert2 + "\r\n", "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { "\r\n" + Convert2, "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { Convert2 + "\n", "" }, null, null, null));
-				temp = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(temp, null, "Replace", new object[] { "\n" + Convert2, "" }, null, null, null));
+				var numberLinesMatch = MatchTemp;
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(numberLinesMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { sectionTag + "\r\n", "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { "\r\n" + sectionTag, "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { sectionTag + "\n", "" }, null, null, null));
+				sectionValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sectionValue, null, "Replace", new object[] { "\n" + sectionTag, "" }, null, null, null));
 				// Only a non-empty value replaces _lineCount. If the section is empty or missing,
 				// the earlier value stays, which is 1 from the constructor on a fresh object.
-				if (Operators.ConditionalCompareObjectGreater(temp, "", false))
+				if (Operators.ConditionalCompareObjectGreater(sectionValue, "", false))
 				{
-					_lineCount = Conversions.ToInteger(temp);
+					_lineCount = Conversions.ToInteger(sectionValue);
 				}
 
-				Convert2 = "fileExtension";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "fileExtension";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj4 = obj;
-				bool[] CopyBack2 = { true };
-				object[] argArgs2 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj4, null, "Match", argArgs2, null, null, CopyBack2);
-				if (CopyBack2[0])
+				var fileExtensionRegex = sectionRegex;
+				bool[] fileExtensionCopyBack = { true };
+				object[] fileExtensionMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(fileExtensionRegex, null, "Match", fileExtensionMatchArgs, null, null, fileExtensionCopyBack);
+				if (fileExtensionCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs2[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(fileExtensionMatchArgs[0])), typeof(string));
 				}
 
-				var argobj5 = MatchTemp;
+				var fileExtensionMatch = MatchTemp;
 				// These sections carry the same tag handling as roundto, but they are kept as
 				// text. An empty or missing section leaves an empty string, with no exception.
-				_FileExtinsion = Conversions.ToString(NewLateBinding.LateGet(argobj5, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				_FileExtinsion = Conversions.ToString(NewLateBinding.LateGet(fileExtensionMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_FileExtinsion = _FileExtinsion.Replace(Convert2 + "\r\n", "");
-				_FileExtinsion = _FileExtinsion.Replace("\r\n" + Convert2, "");
-				_FileExtinsion = _FileExtinsion.Replace(Convert2 + "\n", "");
-				_FileExtinsion = _FileExtinsion.Replace("\n" + Convert2, "");
+				_FileExtinsion = _FileExtinsion.Replace(sectionTag + "\r\n", "");
+				_FileExtinsion = _FileExtinsion.Replace("\r\n" + sectionTag, "");
+				_FileExtinsion = _FileExtinsion.Replace(sectionTag + "\n", "");
+				_FileExtinsion = _FileExtinsion.Replace("\n" + sectionTag, "");
 
-				Convert2 = "BeginComment";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "BeginComment";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj6 = obj;
-				bool[] CopyBack3 = { true };
-				object[] argArgs3 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj6, null, "Match", argArgs3, null, null, CopyBack3);
-				if (CopyBack3[0])
+				var beginCommentRegex = sectionRegex;
+				bool[] beginCommentCopyBack = { true };
+				object[] beginCommentMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(beginCommentRegex, null, "Match", beginCommentMatchArgs, null, null, beginCommentCopyBack);
+				if (beginCommentCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs3[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(beginCommentMatchArgs[0])), typeof(string));
 				}
 
-				var argobj7 = MatchTemp;
-				_BeginningCommet = Conversions.ToString(NewLateBinding.LateGet(argobj7, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var beginCommentMatch = MatchTemp;
+				_BeginningCommet = Conversions.ToString(NewLateBinding.LateGet(beginCommentMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_BeginningCommet = _BeginningCommet.Replace(Convert2 + "\r\n", "");
-				_BeginningCommet = _BeginningCommet.Replace("\r\n" + Convert2, "");
-				_BeginningCommet = _BeginningCommet.Replace(Convert2 + "\n", "");
-				_BeginningCommet = _BeginningCommet.Replace("\n" + Convert2, "");
+				_BeginningCommet = _BeginningCommet.Replace(sectionTag + "\r\n", "");
+				_BeginningCommet = _BeginningCommet.Replace("\r\n" + sectionTag, "");
+				_BeginningCommet = _BeginningCommet.Replace(sectionTag + "\n", "");
+				_BeginningCommet = _BeginningCommet.Replace("\n" + sectionTag, "");
 
-				Convert2 = "EndComment";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "EndComment";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj8 = obj;
-				bool[] CopyBack4 = { true };
-				object[] argArgs4 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj8, null, "Match", argArgs4, null, null, CopyBack4);
-				if (CopyBack4[0])
+				var endCommentRegex = sectionRegex;
+				bool[] endCommentCopyBack = { true };
+				object[] endCommentMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(endCommentRegex, null, "Match", endCommentMatchArgs, null, null, endCommentCopyBack);
+				if (endCommentCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs4[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(endCommentMatchArgs[0])), typeof(string));
 				}
 
-				var argobj9 = MatchTemp;
-				_EndingComment = Conversions.ToString(NewLateBinding.LateGet(argobj9, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var endCommentMatch = MatchTemp;
+				_EndingComment = Conversions.ToString(NewLateBinding.LateGet(endCommentMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_EndingComment = _EndingComment.Replace(Convert2 + "\r\n", "");
-				_EndingComment = _EndingComment.Replace("\r\n" + Convert2, "");
-				_EndingComment = _EndingComment.Replace(Convert2 + "\n", "");
-				_EndingComment = _EndingComment.Replace("\n" + Convert2, "");
+				_EndingComment = _EndingComment.Replace(sectionTag + "\r\n", "");
+				_EndingComment = _EndingComment.Replace("\r\n" + sectionTag, "");
+				_EndingComment = _EndingComment.Replace(sectionTag + "\n", "");
+				_EndingComment = _EndingComment.Replace("\n" + sectionTag, "");
 
-				Convert2 = "cutting";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "cutting";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj10 = obj;
-				bool[] CopyBack5 = { true };
-				object[] argArgs5 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj10, null, "Match", argArgs5, null, null, CopyBack5);
-				if (CopyBack5[0])
+				var cuttingRegex = sectionRegex;
+				bool[] cuttingCopyBack = { true };
+				object[] cuttingMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(cuttingRegex, null, "Match", cuttingMatchArgs, null, null, cuttingCopyBack);
+				if (cuttingCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs5[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(cuttingMatchArgs[0])), typeof(string));
 				}
 
-				var argobj11 = MatchTemp;
-				_CuttingCommad = Conversions.ToString(NewLateBinding.LateGet(argobj11, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var cuttingMatch = MatchTemp;
+				_CuttingCommad = Conversions.ToString(NewLateBinding.LateGet(cuttingMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_CuttingCommad = _CuttingCommad.Replace(Convert2 + "\r\n", "");
-				_CuttingCommad = _CuttingCommad.Replace("\r\n" + Convert2, "");
-				_CuttingCommad = _CuttingCommad.Replace(Convert2 + "\n", "");
-				_CuttingCommad = _CuttingCommad.Replace("\n" + Convert2, "");
+				_CuttingCommad = _CuttingCommad.Replace(sectionTag + "\r\n", "");
+				_CuttingCommad = _CuttingCommad.Replace("\r\n" + sectionTag, "");
+				_CuttingCommad = _CuttingCommad.Replace(sectionTag + "\n", "");
+				_CuttingCommad = _CuttingCommad.Replace("\n" + sectionTag, "");
 
-				Convert2 = "rapid";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "rapid";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj12 = obj;
-				bool[] CopyBack6 = { true };
-				object[] argArgs6 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj12, null, "Match", argArgs6, null, null, CopyBack6);
-				if (CopyBack6[0])
+				var rapidRegex = sectionRegex;
+				bool[] rapidCopyBack = { true };
+				object[] rapidMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(rapidRegex, null, "Match", rapidMatchArgs, null, null, rapidCopyBack);
+				if (rapidCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs6[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(rapidMatchArgs[0])), typeof(string));
 				}
 
-				var argobj13 = MatchTemp;
-				_RapidCommand = Conversions.ToString(NewLateBinding.LateGet(argobj13, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var rapidMatch = MatchTemp;
+				_RapidCommand = Conversions.ToString(NewLateBinding.LateGet(rapidMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_RapidCommand = _RapidCommand.Replace(Convert2 + "\r\n", "");
-				_RapidCommand = _RapidCommand.Replace("\r\n" + Convert2, "");
-				_RapidCommand = _RapidCommand.Replace(Convert2 + "\n", "");
-				_RapidCommand = _RapidCommand.Replace("\n" + Convert2, "");
+				_RapidCommand = _RapidCommand.Replace(sectionTag + "\r\n", "");
+				_RapidCommand = _RapidCommand.Replace("\r\n" + sectionTag, "");
+				_RapidCommand = _RapidCommand.Replace(sectionTag + "\n", "");
+				_RapidCommand = _RapidCommand.Replace("\n" + sectionTag, "");
 
-				Convert2 = "cutcircle";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "cutcircle";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj14 = obj;
-				bool[] CopyBack7 = { true };
-				object[] argArgs7 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj14, null, "Match", argArgs7, null, null, CopyBack7);
-				if (CopyBack7[0])
+				var cutCircleRegex = sectionRegex;
+				bool[] cutCircleCopyBack = { true };
+				object[] cutCircleMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(cutCircleRegex, null, "Match", cutCircleMatchArgs, null, null, cutCircleCopyBack);
+				if (cutCircleCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs7[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(cutCircleMatchArgs[0])), typeof(string));
 				}
 
-				var argobj15 = MatchTemp;
-				_CircleCommand = Conversions.ToString(NewLateBinding.LateGet(argobj15, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var cutCircleMatch = MatchTemp;
+				_CircleCommand = Conversions.ToString(NewLateBinding.LateGet(cutCircleMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_CircleCommand = _CircleCommand.Replace(Convert2 + "\r\n", "");
-				_CircleCommand = _CircleCommand.Replace("\r\n" + Convert2, "");
-				_CircleCommand = _CircleCommand.Replace(Convert2 + "\n", "");
-				_CircleCommand = _CircleCommand.Replace("\n" + Convert2, "");
+				_CircleCommand = _CircleCommand.Replace(sectionTag + "\r\n", "");
+				_CircleCommand = _CircleCommand.Replace("\r\n" + sectionTag, "");
+				_CircleCommand = _CircleCommand.Replace(sectionTag + "\n", "");
+				_CircleCommand = _CircleCommand.Replace("\n" + sectionTag, "");
 
-				Convert2 = "cutcloclkcircle";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "cutcloclkcircle";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj16 = obj;
-				bool[] CopyBack8 = { true };
-				object[] argArgs8 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj16, null, "Match", argArgs8, null, null, CopyBack8);
-				if (CopyBack8[0])
+				var cutClockCircleRegex = sectionRegex;
+				bool[] cutClockCircleCopyBack = { true };
+				object[] cutClockCircleMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(cutClockCircleRegex, null, "Match", cutClockCircleMatchArgs, null, null, cutClockCircleCopyBack);
+				if (cutClockCircleCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs8[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(cutClockCircleMatchArgs[0])), typeof(string));
 				}
 
-				var argobj17 = MatchTemp;
-				_CircleCommandCW = Conversions.ToString(NewLateBinding.LateGet(argobj17, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var cutClockCircleMatch = MatchTemp;
+				_CircleCommandCW = Conversions.ToString(NewLateBinding.LateGet(cutClockCircleMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_CircleCommandCW = _CircleCommandCW.Replace(Convert2 + "\r\n", "");
-				_CircleCommandCW = _CircleCommandCW.Replace("\r\n" + Convert2, "");
-				_CircleCommandCW = _CircleCommandCW.Replace(Convert2 + "\n", "");
-				_CircleCommandCW = _CircleCommandCW.Replace("\n" + Convert2, "");
+				_CircleCommandCW = _CircleCommandCW.Replace(sectionTag + "\r\n", "");
+				_CircleCommandCW = _CircleCommandCW.Replace("\r\n" + sectionTag, "");
+				_CircleCommandCW = _CircleCommandCW.Replace(sectionTag + "\n", "");
+				_CircleCommandCW = _CircleCommandCW.Replace("\n" + sectionTag, "");
 
-				Convert2 = "ToolChange";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "ToolChange";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj18 = obj;
-				bool[] CopyBack9 = { true };
-				object[] argArgs9 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj18, null, "Match", argArgs9, null, null, CopyBack9);
-				if (CopyBack9[0])
+				var toolChangeRegex = sectionRegex;
+				bool[] toolChangeCopyBack = { true };
+				object[] toolChangeMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(toolChangeRegex, null, "Match", toolChangeMatchArgs, null, null, toolChangeCopyBack);
+				if (toolChangeCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs9[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(toolChangeMatchArgs[0])), typeof(string));
 				}
 
-				var argobj19 = MatchTemp;
-				_ToolChange = Conversions.ToString(NewLateBinding.LateGet(argobj19, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var toolChangeMatch = MatchTemp;
+				_ToolChange = Conversions.ToString(NewLateBinding.LateGet(toolChangeMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_ToolChange = _ToolChange.Replace(Convert2 + "\r\n", "");
-				_ToolChange = _ToolChange.Replace("\r\n" + Convert2, "");
-				_ToolChange = _ToolChange.Replace(Convert2 + "\n", "");
-				_ToolChange = _ToolChange.Replace("\n" + Convert2, "");
+				_ToolChange = _ToolChange.Replace(sectionTag + "\r\n", "");
+				_ToolChange = _ToolChange.Replace("\r\n" + sectionTag, "");
+				_ToolChange = _ToolChange.Replace(sectionTag + "\n", "");
+				_ToolChange = _ToolChange.Replace("\n" + sectionTag, "");
 
-				Convert2 = "BeginningCommands";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "BeginningCommands";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj20 = obj;
-				bool[] CopyBack10 = { true };
-				object[] argArgs10 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj20, null, "Match", argArgs10, null, null, CopyBack10);
-				if (CopyBack10[0])
+				var beginningCommandsRegex = sectionRegex;
+				bool[] beginningCommandsCopyBack = { true };
+				object[] beginningCommandsMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(beginningCommandsRegex, null, "Match", beginningCommandsMatchArgs, null, null, beginningCommandsCopyBack);
+				if (beginningCommandsCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs10[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(beginningCommandsMatchArgs[0])), typeof(string));
 				}
 
-				var argobj21 = MatchTemp;
-				_BeginningCommands = Conversions.ToString(NewLateBinding.LateGet(argobj21, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var beginningCommandsMatch = MatchTemp;
+				_BeginningCommands = Conversions.ToString(NewLateBinding.LateGet(beginningCommandsMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_BeginningCommands = _BeginningCommands.Replace(Convert2 + "\r\n", "");
-				_BeginningCommands = _BeginningCommands.Replace("\r\n" + Convert2, "");
-				_BeginningCommands = _BeginningCommands.Replace(Convert2 + "\n", "");
-				_BeginningCommands = _BeginningCommands.Replace("\n" + Convert2, "");
+				_BeginningCommands = _BeginningCommands.Replace(sectionTag + "\r\n", "");
+				_BeginningCommands = _BeginningCommands.Replace("\r\n" + sectionTag, "");
+				_BeginningCommands = _BeginningCommands.Replace(sectionTag + "\n", "");
+				_BeginningCommands = _BeginningCommands.Replace("\n" + sectionTag, "");
 
-				Convert2 = "EndingCommands";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "EndingCommands";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj22 = obj;
-				bool[] CopyBack11 = { true };
-				object[] argArgs11 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj22, null, "Match", argArgs11, null, null, CopyBack11);
-				if (CopyBack11[0])
+				var endingCommandsRegex = sectionRegex;
+				bool[] endingCommandsCopyBack = { true };
+				object[] endingCommandsMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(endingCommandsRegex, null, "Match", endingCommandsMatchArgs, null, null, endingCommandsCopyBack);
+				if (endingCommandsCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs11[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(endingCommandsMatchArgs[0])), typeof(string));
 				}
 
-				var argobj23 = MatchTemp;
-				_EndingCommands = Conversions.ToString(NewLateBinding.LateGet(argobj23, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var endingCommandsMatch = MatchTemp;
+				_EndingCommands = Conversions.ToString(NewLateBinding.LateGet(endingCommandsMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_EndingCommands = _EndingCommands.Replace(Convert2 + "\r\n", "");
-				_EndingCommands = _EndingCommands.Replace("\r\n" + Convert2, "");
-				_EndingCommands = _EndingCommands.Replace(Convert2 + "\n", "");
-				_EndingCommands = _EndingCommands.Replace("\n" + Convert2, "");
+				_EndingCommands = _EndingCommands.Replace(sectionTag + "\r\n", "");
+				_EndingCommands = _EndingCommands.Replace("\r\n" + sectionTag, "");
+				_EndingCommands = _EndingCommands.Replace(sectionTag + "\n", "");
+				_EndingCommands = _EndingCommands.Replace("\n" + sectionTag, "");
 
-				Convert2 = "BeginningLayer";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "BeginningLayer";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj24 = obj;
-				bool[] CopyBack12 = { true };
-				object[] argArgs12 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj24, null, "Match", argArgs12, null, null, CopyBack12);
-				if (CopyBack12[0])
+				var beginningLayerRegex = sectionRegex;
+				bool[] beginningLayerCopyBack = { true };
+				object[] beginningLayerMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(beginningLayerRegex, null, "Match", beginningLayerMatchArgs, null, null, beginningLayerCopyBack);
+				if (beginningLayerCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs12[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(beginningLayerMatchArgs[0])), typeof(string));
 				}
 
-				var argobj25 = MatchTemp;
-				_BeginningNewLayer = Conversions.ToString(NewLateBinding.LateGet(argobj25, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var beginningLayerMatch = MatchTemp;
+				_BeginningNewLayer = Conversions.ToString(NewLateBinding.LateGet(beginningLayerMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_BeginningNewLayer = _BeginningNewLayer.Replace(Convert2 + "\r\n", "");
-				_BeginningNewLayer = _BeginningNewLayer.Replace("\r\n" + Convert2, "");
-				_BeginningNewLayer = _BeginningNewLayer.Replace(Convert2 + "\n", "");
-				_BeginningNewLayer = _BeginningNewLayer.Replace("\n" + Convert2, "");
+				_BeginningNewLayer = _BeginningNewLayer.Replace(sectionTag + "\r\n", "");
+				_BeginningNewLayer = _BeginningNewLayer.Replace("\r\n" + sectionTag, "");
+				_BeginningNewLayer = _BeginningNewLayer.Replace(sectionTag + "\n", "");
+				_BeginningNewLayer = _BeginningNewLayer.Replace("\n" + sectionTag, "");
 
-				Convert2 = "EndingLayer";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "EndingLayer";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj26 = obj;
-				bool[] CopyBack13 = { true };
-				object[] argArgs13 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj26, null, "Match", argArgs13, null, null, CopyBack13);
-				if (CopyBack13[0])
+				var endingLayerRegex = sectionRegex;
+				bool[] endingLayerCopyBack = { true };
+				object[] endingLayerMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(endingLayerRegex, null, "Match", endingLayerMatchArgs, null, null, endingLayerCopyBack);
+				if (endingLayerCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs13[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(endingLayerMatchArgs[0])), typeof(string));
 				}
 
-				var argobj27 = MatchTemp;
-				_EndingNewLayer = Conversions.ToString(NewLateBinding.LateGet(argobj27, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var endingLayerMatch = MatchTemp;
+				_EndingNewLayer = Conversions.ToString(NewLateBinding.LateGet(endingLayerMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_EndingNewLayer = _EndingNewLayer.Replace(Convert2 + "\r\n", "");
-				_EndingNewLayer = _EndingNewLayer.Replace("\r\n" + Convert2, "");
-				_EndingNewLayer = _EndingNewLayer.Replace(Convert2 + "\n", "");
-				_EndingNewLayer = _EndingNewLayer.Replace("\n" + Convert2, "");
+				_EndingNewLayer = _EndingNewLayer.Replace(sectionTag + "\r\n", "");
+				_EndingNewLayer = _EndingNewLayer.Replace("\r\n" + sectionTag, "");
+				_EndingNewLayer = _EndingNewLayer.Replace(sectionTag + "\n", "");
+				_EndingNewLayer = _EndingNewLayer.Replace("\n" + sectionTag, "");
 
-				Convert2 = "MoveBeforePlunge";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "MoveBeforePlunge";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj28 = obj;
-				bool[] CopyBack14 = { true };
-				object[] argArgs14 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj28, null, "Match", argArgs14, null, null, CopyBack14);
-				if (CopyBack14[0])
+				var moveBeforePlungeRegex = sectionRegex;
+				bool[] moveBeforePlungeCopyBack = { true };
+				object[] moveBeforePlungeMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(moveBeforePlungeRegex, null, "Match", moveBeforePlungeMatchArgs, null, null, moveBeforePlungeCopyBack);
+				if (moveBeforePlungeCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs14[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(moveBeforePlungeMatchArgs[0])), typeof(string));
 				}
 
-				var argobj29 = MatchTemp;
-				_MoveBeforePlunge = Conversions.ToString(NewLateBinding.LateGet(argobj29, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var moveBeforePlungeMatch = MatchTemp;
+				_MoveBeforePlunge = Conversions.ToString(NewLateBinding.LateGet(moveBeforePlungeMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_MoveBeforePlunge = _MoveBeforePlunge.Replace(Convert2 + "\r\n", "");
-				_MoveBeforePlunge = _MoveBeforePlunge.Replace("\r\n" + Convert2, "");
-				_MoveBeforePlunge = _MoveBeforePlunge.Replace(Convert2 + "\n", "");
-				_MoveBeforePlunge = _MoveBeforePlunge.Replace("\n" + Convert2, "");
+				_MoveBeforePlunge = _MoveBeforePlunge.Replace(sectionTag + "\r\n", "");
+				_MoveBeforePlunge = _MoveBeforePlunge.Replace("\r\n" + sectionTag, "");
+				_MoveBeforePlunge = _MoveBeforePlunge.Replace(sectionTag + "\n", "");
+				_MoveBeforePlunge = _MoveBeforePlunge.Replace("\n" + sectionTag, "");
 
-				Convert2 = "MoveAfterCut";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "MoveAfterCut";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj30 = obj;
-				bool[] CopyBack15 = { true };
-				object[] argArgs15 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj30, null, "Match", argArgs15, null, null, CopyBack15);
-				if (CopyBack15[0])
+				var moveAfterCutRegex = sectionRegex;
+				bool[] moveAfterCutCopyBack = { true };
+				object[] moveAfterCutMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(moveAfterCutRegex, null, "Match", moveAfterCutMatchArgs, null, null, moveAfterCutCopyBack);
+				if (moveAfterCutCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs15[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(moveAfterCutMatchArgs[0])), typeof(string));
 				}
 
-				var argobj31 = MatchTemp;
-				_MoveAfterCut = Conversions.ToString(NewLateBinding.LateGet(argobj31, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var moveAfterCutMatch = MatchTemp;
+				_MoveAfterCut = Conversions.ToString(NewLateBinding.LateGet(moveAfterCutMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_MoveAfterCut = _MoveAfterCut.Replace(Convert2 + "\r\n", "");
-				_MoveAfterCut = _MoveAfterCut.Replace("\r\n" + Convert2, "");
-				_MoveAfterCut = _MoveAfterCut.Replace(Convert2 + "\n", "");
-				_MoveAfterCut = _MoveAfterCut.Replace("\n" + Convert2, "");
+				_MoveAfterCut = _MoveAfterCut.Replace(sectionTag + "\r\n", "");
+				_MoveAfterCut = _MoveAfterCut.Replace("\r\n" + sectionTag, "");
+				_MoveAfterCut = _MoveAfterCut.Replace(sectionTag + "\n", "");
+				_MoveAfterCut = _MoveAfterCut.Replace("\n" + sectionTag, "");
 
 				// The value is read back as a string and trimmed of its tags like the others.
-				Convert2 = "IsMetric";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "IsMetric";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj32 = obj;
-				bool[] CopyBack16 = { true };
-				object[] argArgs16 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj32, null, "Match", argArgs16, null, null, CopyBack16);
-				if (CopyBack16[0])
+				var isMetricRegex = sectionRegex;
+				bool[] isMetricCopyBack = { true };
+				object[] isMetricMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(isMetricRegex, null, "Match", isMetricMatchArgs, null, null, isMetricCopyBack);
+				if (isMetricCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs16[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(isMetricMatchArgs[0])), typeof(string));
 				}
 
-				var argobj33 = MatchTemp;
-				MetricSetting = Conversions.ToString(NewLateBinding.LateGet(argobj33, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var isMetricMatch = MatchTemp;
+				MetricSetting = Conversions.ToString(NewLateBinding.LateGet(isMetricMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				MetricSetting = MetricSetting.Replace(Convert2 + "\r\n", "");
-				MetricSetting = MetricSetting.Replace("\r\n" + Convert2, "");
-				MetricSetting = MetricSetting.Replace(Convert2 + "\n", "");
-				MetricSetting = MetricSetting.Replace("\n" + Convert2, "");
+				MetricSetting = MetricSetting.Replace(sectionTag + "\r\n", "");
+				MetricSetting = MetricSetting.Replace("\r\n" + sectionTag, "");
+				MetricSetting = MetricSetting.Replace(sectionTag + "\n", "");
+				MetricSetting = MetricSetting.Replace("\n" + sectionTag, "");
 				// SavePostData writes this as Conversions.ToString of a bool ("True" or "False").
 				// Conversions.ToBoolean reads that back, and it also accepts numeric text such as
 				// "0".
 				_isMetric = Conversions.ToBoolean(MetricSetting);
 
-				Convert2 = "DrillBank";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "DrillBank";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj34 = obj;
-				bool[] CopyBack17 = { true };
-				object[] argArgs17 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj34, null, "Match", argArgs17, null, null, CopyBack17);
-				if (CopyBack17[0])
+				var drillBankRegex = sectionRegex;
+				bool[] drillBankCopyBack = { true };
+				object[] drillBankMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(drillBankRegex, null, "Match", drillBankMatchArgs, null, null, drillBankCopyBack);
+				if (drillBankCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs17[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(drillBankMatchArgs[0])), typeof(string));
 				}
 
-				var argobj35 = MatchTemp;
-				_DrillFile = Conversions.ToString(NewLateBinding.LateGet(argobj35, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var drillBankMatch = MatchTemp;
+				_DrillFile = Conversions.ToString(NewLateBinding.LateGet(drillBankMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_DrillFile = _DrillFile.Replace(Convert2 + "\r\n", "");
-				_DrillFile = _DrillFile.Replace("\r\n" + Convert2, "");
-				_DrillFile = _DrillFile.Replace(Convert2 + "\n", "");
-				_DrillFile = _DrillFile.Replace("\n" + Convert2, "");
+				_DrillFile = _DrillFile.Replace(sectionTag + "\r\n", "");
+				_DrillFile = _DrillFile.Replace("\r\n" + sectionTag, "");
+				_DrillFile = _DrillFile.Replace(sectionTag + "\n", "");
+				_DrillFile = _DrillFile.Replace("\n" + sectionTag, "");
 
-				Convert2 = "Script";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "Script";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj36 = obj;
-				bool[] CopyBack18 = { true };
-				object[] argArgs18 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj36, null, "Match", argArgs18, null, null, CopyBack18);
-				if (CopyBack18[0])
+				var scriptRegex = sectionRegex;
+				bool[] scriptCopyBack = { true };
+				object[] scriptMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(scriptRegex, null, "Match", scriptMatchArgs, null, null, scriptCopyBack);
+				if (scriptCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs18[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(scriptMatchArgs[0])), typeof(string));
 				}
 
-				var argobj37 = MatchTemp;
-				_Script = Conversions.ToString(NewLateBinding.LateGet(argobj37, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var scriptMatch = MatchTemp;
+				_Script = Conversions.ToString(NewLateBinding.LateGet(scriptMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_Script = _Script.Replace(Convert2 + "\r\n", "");
-				_Script = _Script.Replace("\r\n" + Convert2, "");
-				_Script = _Script.Replace(Convert2 + "\n", "");
-				_Script = _Script.Replace("\n" + Convert2, "");
+				_Script = _Script.Replace(sectionTag + "\r\n", "");
+				_Script = _Script.Replace("\r\n" + sectionTag, "");
+				_Script = _Script.Replace(sectionTag + "\n", "");
+				_Script = _Script.Replace("\n" + sectionTag, "");
 
-				Convert2 = "Changed";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "Changed";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj38 = obj;
-				bool[] CopyBack19 = { true };
-				object[] argArgs19 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj38, null, "Match", argArgs19, null, null, CopyBack19);
-				if (CopyBack19[0])
+				var changedRegex = sectionRegex;
+				bool[] changedCopyBack = { true };
+				object[] changedMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(changedRegex, null, "Match", changedMatchArgs, null, null, changedCopyBack);
+				if (changedCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs19[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(changedMatchArgs[0])), typeof(string));
 				}
 
-				var argobj39 = MatchTemp;
-				_ChangeDate = Conversions.ToString(NewLateBinding.LateGet(argobj39, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var changedMatch = MatchTemp;
+				_ChangeDate = Conversions.ToString(NewLateBinding.LateGet(changedMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_ChangeDate = _ChangeDate.Replace(Convert2 + "\r\n", "");
-				_ChangeDate = _ChangeDate.Replace("\r\n" + Convert2, "");
-				_ChangeDate = _ChangeDate.Replace(Convert2 + "\n", "");
-				_ChangeDate = _ChangeDate.Replace("\n" + Convert2, "");
+				_ChangeDate = _ChangeDate.Replace(sectionTag + "\r\n", "");
+				_ChangeDate = _ChangeDate.Replace("\r\n" + sectionTag, "");
+				_ChangeDate = _ChangeDate.Replace(sectionTag + "\n", "");
+				_ChangeDate = _ChangeDate.Replace("\n" + sectionTag, "");
 
 				// The MoveBlock section stores the AfterMoveBlock value (_MoveafterMoveBlock), not
 				// BeginMoveBlock.
-				Convert2 = "MoveBlock";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "MoveBlock";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj40 = obj;
-				bool[] CopyBack20 = { true };
-				object[] argArgs20 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj40, null, "Match", argArgs20, null, null, CopyBack20);
-				if (CopyBack20[0])
+				var moveBlockRegex = sectionRegex;
+				bool[] moveBlockCopyBack = { true };
+				object[] moveBlockMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(moveBlockRegex, null, "Match", moveBlockMatchArgs, null, null, moveBlockCopyBack);
+				if (moveBlockCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs20[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(moveBlockMatchArgs[0])), typeof(string));
 				}
 
-				var argobj41 = MatchTemp;
-				_MoveafterMoveBlock = Conversions.ToString(NewLateBinding.LateGet(argobj41, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var moveBlockMatch = MatchTemp;
+				_MoveafterMoveBlock = Conversions.ToString(NewLateBinding.LateGet(moveBlockMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace(Convert2 + "\r\n", "");
-				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace("\r\n" + Convert2, "");
-				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace(Convert2 + "\n", "");
-				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace("\n" + Convert2, "");
+				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace(sectionTag + "\r\n", "");
+				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace("\r\n" + sectionTag, "");
+				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace(sectionTag + "\n", "");
+				_MoveafterMoveBlock = _MoveafterMoveBlock.Replace("\n" + sectionTag, "");
 
-				Convert2 = "BeginMoveBlock";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "BeginMoveBlock";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj42 = obj;
-				bool[] CopyBack21 = { true };
-				object[] argArgs21 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj42, null, "Match", argArgs21, null, null, CopyBack21);
-				if (CopyBack21[0])
+				var beginMoveBlockRegex = sectionRegex;
+				bool[] beginMoveBlockCopyBack = { true };
+				object[] beginMoveBlockMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(beginMoveBlockRegex, null, "Match", beginMoveBlockMatchArgs, null, null, beginMoveBlockCopyBack);
+				if (beginMoveBlockCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs21[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(beginMoveBlockMatchArgs[0])), typeof(string));
 				}
 
-				var argobj43 = MatchTemp;
-				_BeginMoveBlock = Conversions.ToString(NewLateBinding.LateGet(argobj43, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var beginMoveBlockMatch = MatchTemp;
+				_BeginMoveBlock = Conversions.ToString(NewLateBinding.LateGet(beginMoveBlockMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_BeginMoveBlock = _BeginMoveBlock.Replace(Convert2 + "\r\n", "");
-				_BeginMoveBlock = _BeginMoveBlock.Replace("\r\n" + Convert2, "");
-				_BeginMoveBlock = _BeginMoveBlock.Replace(Convert2 + "\n", "");
-				_BeginMoveBlock = _BeginMoveBlock.Replace("\n" + Convert2, "");
+				_BeginMoveBlock = _BeginMoveBlock.Replace(sectionTag + "\r\n", "");
+				_BeginMoveBlock = _BeginMoveBlock.Replace("\r\n" + sectionTag, "");
+				_BeginMoveBlock = _BeginMoveBlock.Replace(sectionTag + "\n", "");
+				_BeginMoveBlock = _BeginMoveBlock.Replace("\n" + sectionTag, "");
 
-				Convert2 = "labelTemplate";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "labelTemplate";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj44 = obj;
-				bool[] CopyBack22 = { true };
-				object[] argArgs22 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj44, null, "Match", argArgs22, null, null, CopyBack22);
-				if (CopyBack22[0])
+				var labelTemplateRegex = sectionRegex;
+				bool[] labelTemplateCopyBack = { true };
+				object[] labelTemplateMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(labelTemplateRegex, null, "Match", labelTemplateMatchArgs, null, null, labelTemplateCopyBack);
+				if (labelTemplateCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs22[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(labelTemplateMatchArgs[0])), typeof(string));
 				}
 
-				var argobj45 = MatchTemp;
-				_labelTemplate = Conversions.ToString(NewLateBinding.LateGet(argobj45, null, "value", new object[] { }, null, null, null));
-				Convert2 = "[" + Convert2 + "]";
+				var labelTemplateMatch = MatchTemp;
+				_labelTemplate = Conversions.ToString(NewLateBinding.LateGet(labelTemplateMatch, null, "value", new object[] { }, null, null, null));
+				sectionTag = "[" + sectionTag + "]";
 
-				_labelTemplate = _labelTemplate.Replace(Convert2 + "\r\n", "");
-				_labelTemplate = _labelTemplate.Replace("\r\n" + Convert2, "");
-				_labelTemplate = _labelTemplate.Replace(Convert2 + "\n", "");
-				_labelTemplate = _labelTemplate.Replace("\n" + Convert2, "");
+				_labelTemplate = _labelTemplate.Replace(sectionTag + "\r\n", "");
+				_labelTemplate = _labelTemplate.Replace("\r\n" + sectionTag, "");
+				_labelTemplate = _labelTemplate.Replace(sectionTag + "\n", "");
+				_labelTemplate = _labelTemplate.Replace("\n" + sectionTag, "");
 
 				// The Test section is read into a local only. It never changes any field of this
 				// post.
-				Convert2 = "Test";
-				obj = new System.Text.RegularExpressions.Regex("\\[" + Convert2 + "\\].*?\\[" + Convert2 + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
+				sectionTag = "Test";
+				sectionRegex = new System.Text.RegularExpressions.Regex("\\[" + sectionTag + "\\].*?\\[" + sectionTag + "\\]", System.Text.RegularExpressions.RegexOptions.Singleline);
 
-				var argobj46 = obj;
-				bool[] CopyBack23 = { true };
-				object[] argArgs23 = { Convert };
-				MatchTemp = NewLateBinding.LateGet(argobj46, null, "Match", argArgs23, null, null, CopyBack23);
-				if (CopyBack23[0])
+				var testRegex = sectionRegex;
+				bool[] testCopyBack = { true };
+				object[] testMatchArgs = { postText };
+				MatchTemp = NewLateBinding.LateGet(testRegex, null, "Match", testMatchArgs, null, null, testCopyBack);
+				if (testCopyBack[0])
 				{
-					Convert = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(argArgs23[0])), typeof(string));
+					postText = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(testMatchArgs[0])), typeof(string));
 				}
 
-				var argobj47 = MatchTemp;
-				PostData = Conversions.ToString(NewLateBinding.LateGet(argobj47, null, "value", new object[] { }, null, null, null));
+				var testMatch = MatchTemp;
+				PostData = Conversions.ToString(NewLateBinding.LateGet(testMatch, null, "value", new object[] { }, null, null, null));
 				PostData = PostData.Replace("[Test]\r\n", "");
 				PostData = PostData.Replace("\r\n[Test]", "");
 			}

@@ -223,17 +223,17 @@ public partial class frmPost : Form
 			// The designer assigns each control through its property, and setters like this one
 			// unhook the handler from the old control and hook it to the new one. Replacing the
 			// control keeps exactly one subscription.
-			EventHandler value2 = cboPostName_SelectedIndexChanged;
+			EventHandler handler = cboPostName_SelectedIndexChanged;
 			ComboBox cboPostName = _cboPostName;
 			if (cboPostName != null)
 			{
-				cboPostName.SelectedIndexChanged -= value2;
+				cboPostName.SelectedIndexChanged -= handler;
 			}
 			_cboPostName = value;
 			cboPostName = _cboPostName;
 			if (cboPostName != null)
 			{
-				cboPostName.SelectedIndexChanged += value2;
+				cboPostName.SelectedIndexChanged += handler;
 			}
 		}
 	}
@@ -377,17 +377,17 @@ public partial class frmPost : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler value2 = btnDrillBank_Click;
+			EventHandler handler = btnDrillBank_Click;
 			Button btnDrillBank = _btnDrillBank;
 			if (btnDrillBank != null)
 			{
-				btnDrillBank.Click -= value2;
+				btnDrillBank.Click -= handler;
 			}
 			_btnDrillBank = value;
 			btnDrillBank = _btnDrillBank;
 			if (btnDrillBank != null)
 			{
-				btnDrillBank.Click += value2;
+				btnDrillBank.Click += handler;
 			}
 		}
 	}
@@ -687,17 +687,17 @@ public partial class frmPost : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler value2 = btnSave_Click;
+			EventHandler handler = btnSave_Click;
 			Button btnSave = _btnSave;
 			if (btnSave != null)
 			{
-				btnSave.Click -= value2;
+				btnSave.Click -= handler;
 			}
 			_btnSave = value;
 			btnSave = _btnSave;
 			if (btnSave != null)
 			{
-				btnSave.Click += value2;
+				btnSave.Click += handler;
 			}
 		}
 	}
@@ -750,23 +750,23 @@ public partial class frmPost : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			KeyPressEventHandler value2 = txtPostFolder_KeyPress;
-			MouseEventHandler value3 = txtPostFolder_MouseDown;
-			KeyEventHandler value4 = txtPostFolder_KeyDown;
+			KeyPressEventHandler keyPressHandler = txtPostFolder_KeyPress;
+			MouseEventHandler mouseDownHandler = txtPostFolder_MouseDown;
+			KeyEventHandler keyDownHandler = txtPostFolder_KeyDown;
 			TextBox txtPostFolder = _txtPostFolder;
 			if (txtPostFolder != null)
 			{
-				txtPostFolder.KeyPress -= value2;
-				txtPostFolder.MouseDown -= value3;
-				txtPostFolder.KeyDown -= value4;
+				txtPostFolder.KeyPress -= keyPressHandler;
+				txtPostFolder.MouseDown -= mouseDownHandler;
+				txtPostFolder.KeyDown -= keyDownHandler;
 			}
 			_txtPostFolder = value;
 			txtPostFolder = _txtPostFolder;
 			if (txtPostFolder != null)
 			{
-				txtPostFolder.KeyPress += value2;
-				txtPostFolder.MouseDown += value3;
-				txtPostFolder.KeyDown += value4;
+				txtPostFolder.KeyPress += keyPressHandler;
+				txtPostFolder.MouseDown += mouseDownHandler;
+				txtPostFolder.KeyDown += keyDownHandler;
 			}
 		}
 	}
@@ -845,17 +845,17 @@ public partial class frmPost : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler value2 = btnlblDesigner_Click;
+			EventHandler handler = btnlblDesigner_Click;
 			Button btnlblDesigner = _btnlblDesigner;
 			if (btnlblDesigner != null)
 			{
-				btnlblDesigner.Click -= value2;
+				btnlblDesigner.Click -= handler;
 			}
 			_btnlblDesigner = value;
 			btnlblDesigner = _btnlblDesigner;
 			if (btnlblDesigner != null)
 			{
-				btnlblDesigner.Click += value2;
+				btnlblDesigner.Click += handler;
 			}
 		}
 	}
@@ -965,10 +965,10 @@ public partial class frmPost : Form
 
 	private void cMenu_Click(object sender, EventArgs e)
 	{
-		string text = ((ToolStripMenuItem)sender).Text;
+		string caption = ((ToolStripMenuItem)sender).Text;
 		// Menu items are matched by their caption, so renaming "open Separately" or "[Script]" in
 		// AddtoMenu must be mirrored here.
-		if (Operators.CompareString(text, "open Separately", false) == 0)
+		if (Operators.CompareString(caption, "open Separately", false) == 0)
 		{
 			// Hands the current box's text to frmPostEdit through Transfer.txt in the settings
 			// folder. The edited text is not read back here, so the box keeps its old contents
@@ -981,10 +981,10 @@ public partial class frmPost : Form
 		// with the caret at 5, inserting "[newX]" (6 characters) leaves it at 11. Any selected
 		// text is kept rather than replaced.
 		int selectionStart = TB.SelectionStart;
-		if (Operators.CompareString(text, "[Script]", false) != 0)
+		if (Operators.CompareString(caption, "[Script]", false) != 0)
 		{
-			TB.Text = TB.Text.Insert(selectionStart, text);
-			TB.SelectionStart = checked(selectionStart + text.Length);
+			TB.Text = TB.Text.Insert(selectionStart, caption);
+			TB.SelectionStart = checked(selectionStart + caption.Length);
 		}
 		else
 		{
@@ -1000,17 +1000,17 @@ public partial class frmPost : Form
 	{
 		checked
 		{
-			int num = 10;
-			// Splits the form into two columns. At Width 900, num2 = 450 and num3 = 430.
+			int leftColumnX = 10;
+			// Splits the form into two columns. At Width 900, rightColumnX = 450 and columnWidth = 430.
 			// Left-column controls start at 10 and are 430 wide; right-column controls start at
 			// 450 and are 400 wide.
-			double num2 = (double)Width / 2.0;
-			double num3 = num2 - 20.0;
-			gpPost.Left = num;
-			gpPost.Width = (int)Math.Round(num3);
+			double rightColumnX = (double)Width / 2.0;
+			double columnWidth = rightColumnX - 20.0;
+			gpPost.Left = leftColumnX;
+			gpPost.Width = (int)Math.Round(columnWidth);
 			cboPostName.Width = gpPost.Width - 40;
-			gpFile.Left = (int)Math.Round(num2);
-			gpFile.Width = (int)Math.Round(num3 - 30.0);
+			gpFile.Left = (int)Math.Round(rightColumnX);
+			gpFile.Width = (int)Math.Round(columnWidth - 30.0);
 			txtFileExtension.Width = gpFile.Width - 150;
 			txtBcomment.Width = gpFile.Width - 150;
 			txtEcomment.Width = gpFile.Width - 150;
@@ -1025,15 +1025,15 @@ public partial class frmPost : Form
 				// the tag to land on the left.
 				if (Operators.ConditionalCompareObjectEqual(control.Tag, "right", false))
 				{
-					control.Left = num;
-					control.Left = num;
-					control.Width = (int)Math.Round(num3);
+					control.Left = leftColumnX;
+					control.Left = leftColumnX;
+					control.Width = (int)Math.Round(columnWidth);
 				}
 				else
 				{
-					control.Left = (int)Math.Round(num2);
-					control.Left = (int)Math.Round(num2);
-					control.Width = (int)Math.Round(num3 - 30.0);
+					control.Left = (int)Math.Round(rightColumnX);
+					control.Left = (int)Math.Round(rightColumnX);
+					control.Width = (int)Math.Round(columnWidth - 30.0);
 				}
 			}
 		}
@@ -1050,14 +1050,14 @@ public partial class frmPost : Form
 			return;
 		}
 		string[] files = Directory.GetFiles(Conversions.ToString(Operators.ConcatenateObject(modMyini.PostFolder, "\\LabelTemplates")));
-		foreach (string text in files)
+		foreach (string filePath in files)
 		{
-			string extension = Path.GetExtension(text);
+			string extension = Path.GetExtension(filePath);
 			// CompareString with false is case-sensitive, so ".XML" files are not listed. The same
 			// holds for the other loaders.
 			if (Operators.CompareString(extension, ".xml", false) == 0)
 			{
-				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text);
+				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(filePath);
 				cboLabel.Items.Add(fileNameWithoutExtension);
 			}
 		}
@@ -1074,12 +1074,12 @@ public partial class frmPost : Form
 			return;
 		}
 		string[] files = Directory.GetFiles(Conversions.ToString(Operators.ConcatenateObject(modMyini.PostFolder, "\\post")));
-		foreach (string text in files)
+		foreach (string filePath in files)
 		{
-			string extension = Path.GetExtension(text);
+			string extension = Path.GetExtension(filePath);
 			if (Operators.CompareString(extension, ".xml", false) == 0)
 			{
-				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text);
+				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(filePath);
 				cboDrill.Items.Add(fileNameWithoutExtension);
 			}
 		}
@@ -1092,12 +1092,12 @@ public partial class frmPost : Form
 			return;
 		}
 		string[] files = Directory.GetFiles(Conversions.ToString(Operators.ConcatenateObject(modMyini.PostFolder, "\\post")));
-		foreach (string text in files)
+		foreach (string filePath in files)
 		{
-			string extension = Path.GetExtension(text);
+			string extension = Path.GetExtension(filePath);
 			if (Operators.CompareString(extension, ".csx", false) == 0)
 			{
-				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text);
+				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(filePath);
 				cboScript.Items.Add(fileNameWithoutExtension);
 			}
 		}
@@ -1110,12 +1110,12 @@ public partial class frmPost : Form
 			return;
 		}
 		string[] files = Directory.GetFiles(Conversions.ToString(Operators.ConcatenateObject(modMyini.PostFolder, "\\post")));
-		foreach (string text in files)
+		foreach (string filePath in files)
 		{
-			string extension = Path.GetExtension(text);
+			string extension = Path.GetExtension(filePath);
 			if (Operators.CompareString(extension, ".pos", false) == 0)
 			{
-				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text);
+				string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(filePath);
 				cboPostName.Items.Add(fileNameWithoutExtension);
 			}
 		}
@@ -1127,53 +1127,53 @@ public partial class frmPost : Form
 		{
 			// Clears the three file pickers first, so a post whose saved name is not in a list
 			// leaves that picker blank instead of keeping the previous post's choice.
-			clsPost clsPost = new global::PartNester4.clsPost();
+			clsPost loadedPost = new global::PartNester4.clsPost();
 			cboDrill.Text = "";
 			cboScript.Text = "";
 			cboLabel.Text = "";
-			clsPost.LoadPostData(cboPostName.Text);
-			chkIsMetric.Checked = clsPost.IsMetric;
-			txtFileExtension.Text = clsPost.FileExtinsion;
-			txtBcomment.Text = clsPost.BeginningCommet;
-			txtEcomment.Text = clsPost.EndingComment;
-			txtHeader.Text = clsPost.BeginningCommands;
-			txtBeginningLayer.Text = clsPost.BeginningNewLayer;
-			txtCuttingCommand.Text = clsPost.CuttingCommad;
-			txtRapid.Text = clsPost.RapidCommand;
-			txtCCcircle.Text = clsPost.CircleCommand;
-			txtCWcircle.Text = clsPost.CircleCommandCW;
-			txtFooter.Text = clsPost.EndingCommands;
-			txtEndingLayer.Text = clsPost.EndingNewLayer;
-			txtBeforePlunge.Text = clsPost.MoveBeforePlunge;
-			txtMoveAfter.Text = clsPost.MoveAfterCut;
-			txtToolChange.Text = clsPost.ToolChange;
-			txtAfterMoveBlock.Text = clsPost.AfterMoveBlock;
-			txtBeginMoveBlock.Text = clsPost.BeginMoveBlock;
+			loadedPost.LoadPostData(cboPostName.Text);
+			chkIsMetric.Checked = loadedPost.IsMetric;
+			txtFileExtension.Text = loadedPost.FileExtinsion;
+			txtBcomment.Text = loadedPost.BeginningCommet;
+			txtEcomment.Text = loadedPost.EndingComment;
+			txtHeader.Text = loadedPost.BeginningCommands;
+			txtBeginningLayer.Text = loadedPost.BeginningNewLayer;
+			txtCuttingCommand.Text = loadedPost.CuttingCommad;
+			txtRapid.Text = loadedPost.RapidCommand;
+			txtCCcircle.Text = loadedPost.CircleCommand;
+			txtCWcircle.Text = loadedPost.CircleCommandCW;
+			txtFooter.Text = loadedPost.EndingCommands;
+			txtEndingLayer.Text = loadedPost.EndingNewLayer;
+			txtBeforePlunge.Text = loadedPost.MoveBeforePlunge;
+			txtMoveAfter.Text = loadedPost.MoveAfterCut;
+			txtToolChange.Text = loadedPost.ToolChange;
+			txtAfterMoveBlock.Text = loadedPost.AfterMoveBlock;
+			txtBeginMoveBlock.Text = loadedPost.BeginMoveBlock;
 			// Selects the last item equal to the saved name. The loops keep going after a match,
 			// so with duplicate names the later one wins.
-			int num = cboDrill.Items.Count - 1;
+			int lastDrill = cboDrill.Items.Count - 1;
 			int i = 0;
-			for (; i <= num; i++)
+			for (; i <= lastDrill; i++)
 			{
-				if (Operators.ConditionalCompareObjectEqual(clsPost.DrillFile, cboDrill.Items[i], false))
+				if (Operators.ConditionalCompareObjectEqual(loadedPost.DrillFile, cboDrill.Items[i], false))
 				{
 					cboDrill.SelectedIndex = i;
 				}
 			}
-			int num2 = cboScript.Items.Count - 1;
+			int lastScript = cboScript.Items.Count - 1;
 			int j = 0;
-			for (; j <= num2; j++)
+			for (; j <= lastScript; j++)
 			{
-				if (Operators.ConditionalCompareObjectEqual(clsPost.Script, cboScript.Items[j], false))
+				if (Operators.ConditionalCompareObjectEqual(loadedPost.Script, cboScript.Items[j], false))
 				{
 					cboScript.SelectedIndex = j;
 				}
 			}
-			int num3 = cboLabel.Items.Count - 1;
+			int lastLabel = cboLabel.Items.Count - 1;
 			int k = 0;
-			while (k <= num3)
+			while (k <= lastLabel)
 			{
-				if (Operators.ConditionalCompareObjectEqual(clsPost.labelTemplate, cboLabel.Items[k], false))
+				if (Operators.ConditionalCompareObjectEqual(loadedPost.labelTemplate, cboLabel.Items[k], false))
 				{
 					cboLabel.SelectedIndex = k;
 				}
@@ -1187,32 +1187,32 @@ public partial class frmPost : Form
 		// A fresh clsPost is filled from every field and saved under the name typed or chosen in
 		// cboPostName. Nothing is checked first, so an empty name is passed straight to
 		// SavePostData.
-		clsPost clsPost = new global::PartNester4.clsPost();
-		clsPost.IsMetric = chkIsMetric.Checked;
-		clsPost.FileExtinsion = txtFileExtension.Text;
-		clsPost.BeginningCommet = txtBcomment.Text;
-		clsPost.EndingComment = txtEcomment.Text;
-		clsPost.BeginningCommands = txtHeader.Text;
-		clsPost.BeginningNewLayer = txtBeginningLayer.Text;
-		clsPost.CuttingCommad = txtCuttingCommand.Text;
-		clsPost.RapidCommand = txtRapid.Text;
-		clsPost.CircleCommand = txtCCcircle.Text;
-		clsPost.CircleCommandCW = txtCWcircle.Text;
-		clsPost.EndingCommands = txtFooter.Text;
-		clsPost.EndingNewLayer = txtEndingLayer.Text;
-		clsPost.MoveBeforePlunge = txtBeforePlunge.Text;
-		clsPost.MoveAfterCut = txtMoveAfter.Text;
-		clsPost.ToolChange = txtToolChange.Text;
+		clsPost savedPost = new global::PartNester4.clsPost();
+		savedPost.IsMetric = chkIsMetric.Checked;
+		savedPost.FileExtinsion = txtFileExtension.Text;
+		savedPost.BeginningCommet = txtBcomment.Text;
+		savedPost.EndingComment = txtEcomment.Text;
+		savedPost.BeginningCommands = txtHeader.Text;
+		savedPost.BeginningNewLayer = txtBeginningLayer.Text;
+		savedPost.CuttingCommad = txtCuttingCommand.Text;
+		savedPost.RapidCommand = txtRapid.Text;
+		savedPost.CircleCommand = txtCCcircle.Text;
+		savedPost.CircleCommandCW = txtCWcircle.Text;
+		savedPost.EndingCommands = txtFooter.Text;
+		savedPost.EndingNewLayer = txtEndingLayer.Text;
+		savedPost.MoveBeforePlunge = txtBeforePlunge.Text;
+		savedPost.MoveAfterCut = txtMoveAfter.Text;
+		savedPost.ToolChange = txtToolChange.Text;
 		// Stores the combo text rather than the selected item, so a name typed by hand is saved
 		// even if no such file exists.
-		clsPost.DrillFile = cboDrill.Text;
-		clsPost.Script = cboScript.Text;
-		clsPost.labelTemplate = cboLabel.Text;
+		savedPost.DrillFile = cboDrill.Text;
+		savedPost.Script = cboScript.Text;
+		savedPost.labelTemplate = cboLabel.Text;
 		// The date is converted with the current culture's format.
-		clsPost.ChangeDate = Conversions.ToString(DateTime.Now);
-		clsPost.AfterMoveBlock = txtAfterMoveBlock.Text;
-		clsPost.BeginMoveBlock = txtBeginMoveBlock.Text;
-		clsPost.SavePostData(cboPostName.Text);
+		savedPost.ChangeDate = Conversions.ToString(DateTime.Now);
+		savedPost.AfterMoveBlock = txtAfterMoveBlock.Text;
+		savedPost.BeginMoveBlock = txtBeginMoveBlock.Text;
+		savedPost.SavePostData(cboPostName.Text);
 	}
 
 	private void txtPostFolder_KeyPress(object sender, KeyPressEventArgs e)

@@ -35,13 +35,13 @@ namespace PartNester4
         private void frmPostEdit_Load(object sender, EventArgs e)
         {
             int i;
-            int loopTo;
+            int lastItem;
             ContextMenuStrip1.Items.Clear();
             Console.WriteLine("Count = " + Conversions.ToString(MyProject.Forms.frmPost.ContextMenuStrip1.Items.Count));
-            loopTo = MyProject.Forms.frmPost.ContextMenuStrip1.Items.Count - 1;
+            lastItem = MyProject.Forms.frmPost.ContextMenuStrip1.Items.Count - 1;
             // The loop starts at index 1, so the parent menu's first item is never copied; copied
             // items keep only their text, so new handlers are attached below.
-            for (i = 1; i <= loopTo; i++)
+            for (i = 1; i <= lastItem; i++)
             {
                 Console.WriteLine(MyProject.Forms.frmPost.ContextMenuStrip1.Items[i].Text);
                 ContextMenuStrip1.Items.Add(MyProject.Forms.frmPost.ContextMenuStrip1.Items[i].Text);

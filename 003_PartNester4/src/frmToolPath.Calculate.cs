@@ -18,17 +18,17 @@ public partial class frmToolPath : Form
         modMyini.ErrorSub = "calculateToolPaths";
         wrkCalulateOnly = CalulateOnly;
         List<Holes_XYZ> drillBank = new List<Holes_XYZ>();
-        string text = "";
-        bool flag = false;
-        string inputText2 = modMisc.mySettings.ToolPath.RoundCorners;
+        string outputFile = "";
+        bool layerStarted = false;
+        string cornerType = modMisc.mySettings.ToolPath.RoundCorners;
         try
         {
             modMisc.ShowSplashOnce();
             modMisc.UpdateSplashText("Saving Toolspaths", "");
             LoadSettings();
             PreTool = 0;
-            int num = checked(cboLayers.Items.Count - 1);
-            for (int i = 0; i <= num; i = checked(i + 1))
+            int lastLayer = checked(cboLayers.Items.Count - 1);
+            for (int i = 0; i <= lastLayer; i = checked(i + 1))
             {
                 // Every layer must have a template before anything is written, because LayerTemps
                 // is indexed by layer name below with no further check.
@@ -45,7 +45,7 @@ public partial class frmToolPath : Form
             PartNester4.My.MyProject.Forms.frmMain.Parts.AddRange(PartNester4.My.MyProject.Forms.frmMain.Waste);
             // RoundCorners "False" becomes 2 and anything else becomes 1; the number is passed as
             // the last argument to every offset routine below.
-            inputText2 = ((Operators.CompareString(inputText2, "False", TextCompare: false) == 0) ? Conversions.ToString(2) : Conversions.ToString(1));
+            cornerType = ((Operators.CompareString(cornerType, "False", TextCompare: false) == 0) ? Conversions.ToString(2) : Conversions.ToString(1));
             if (cboLayers.Items.Count == 0)
             {
                 // There are no layers, so the appended waste is taken off before returning. The
@@ -61,8 +61,8 @@ public partial class frmToolPath : Form
             ScriptToRun = post.Script;
             modMisc.CNCScript.lblTemp = post.labelTemplate;
             removeAllToolPaths();
-            int num2 = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1);
-            for (int j = 0; j <= num2; j = checked(j + 1))
+            int lastMaterial = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1);
+            for (int j = 0; j <= lastMaterial; j = checked(j + 1))
             {
                 string key = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Keys.ElementAtOrDefault(j);
                 wrkMaterialKey = key;
@@ -72,8 +72,8 @@ public partial class frmToolPath : Form
                 {
                     continue;
                 }
-                int num3 = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1);
-                for (int k = 0; k <= num3; k = checked(k + 1))
+                int lastSheet = checked(PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1);
+                for (int k = 0; k <= lastSheet; k = checked(k + 1))
                 {
                     // At program levels 0 and 4 only sheet index 0 is processed, and the loop
                     // stops at the second sheet.
@@ -95,32 +95,32 @@ public partial class frmToolPath : Form
                     // Output buffers and the per-tool dictionary are reset for each sheet, so no
                     // program carries code from another sheet.
                     NCfileTC.Clear();
-                    Dictionary<int, string> dictionary = new Dictionary<int, string>();
+                    Dictionary<int, string> codeByTool = new Dictionary<int, string>();
                     drillBank = new List<Holes_XYZ>();
                     wrkSheetno = k;
                     // hasSide2 is true when a part of this sheet has a shape on side 2. In that
                     // case the matching waste part is moved to side 2, and drill-bank holes are
                     // shifted or mirrored per side.
                     hasSide2 = PartNester4.My.MyProject.Forms.frmMain.Parts.Any((clsParts x) => x.Material_Type == key && x.SheetNumber == k + 1 && x.Shapes.Any((lstShape s) => s.Side == 2));
-                    int[] array = new int[2] { 1, 2 };
-                    for (int l = 0; l < array.Length; l = checked(l + 1))
+                    int[] sides = new int[2] { 1, 2 };
+                    for (int l = 0; l < sides.Length; l = checked(l + 1))
                     {
-                        WhatSide = array[l];
+                        WhatSide = sides[l];
                         // Only this sheet's parts with WasteUseable set are cut, in their cut order.
-                        List<clsParts> list = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
+                        List<clsParts> partsOnSheet = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
                             where x.WasteUseable && x.Material_Type == key && x.SheetNumber == k + 1
                             orderby x.CutOrder
                             select x).ToList();
                         if (hasSide2)
                         {
-                            clsParts clsParts = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
+                            clsParts wastePart = (from x in PartNester4.My.MyProject.Forms.frmMain.Parts
                                 where x.Part_Name == "Waste-" + key && x.Sqin > 5.0 && Operators.CompareString(x.CutPx, "True", TextCompare: false) == 0
                                 select x).FirstOrDefault();
-                            if (clsParts?.Shapes != null)
+                            if (wastePart?.Shapes != null)
                             {
                                 checked
                                 {
-                                    foreach (lstShape shape in clsParts.Shapes)
+                                    foreach (lstShape shape in wastePart.Shapes)
                                     {
                                         if (shape != null)
                                         {
@@ -137,8 +137,8 @@ public partial class frmToolPath : Form
                             continue;
                         }
                         NCfile = Header() + "\r\n";
-                        int num4 = checked(cboLayers.Items.Count - 1);
-                        for (int m = 0; m <= num4; m = checked(m + 1))
+                        int lastLayerToCut = checked(cboLayers.Items.Count - 1);
+                        for (int m = 0; m <= lastLayerToCut; m = checked(m + 1))
                         {
                             wrkLayerName = Conversions.ToString(cboLayers.Items[m]);
                             if (LayerTemps[wrkLayerName].CutLayer == 0)
@@ -146,24 +146,24 @@ public partial class frmToolPath : Form
                                 continue;
                             }
                             post.LoadPostData(LayerTemps[wrkLayerName].PostProcessor);
-                            int num5 = 0;
+                            int lastOnionPass = 0;
                             wrkIsOnion = false;
                             // An onion-skin value of -1 or a positive allowance makes the cutting
                             // loop run twice: pass 0 leaves material behind, and pass 1 makes the
                             // final cut.
                             if (LayerTemps[wrkLayerName].OinonSkin == -1.0)
                             {
-                                num5 = 1;
+                                lastOnionPass = 1;
                                 wrkIsOnion = true;
                             }
                             wrkBitAllow = 0.0;
                             if (LayerTemps[wrkLayerName].Allowance > 0.0)
                             {
-                                num5 = 1;
+                                lastOnionPass = 1;
                                 wrkIsOnion = true;
                                 wrkBitAllow = LayerTemps[wrkLayerName].Allowance;
                             }
-                            for (cntOnion = 0; cntOnion <= num5; cntOnion = checked(cntOnion + 1))
+                            for (cntOnion = 0; cntOnion <= lastOnionPass; cntOnion = checked(cntOnion + 1))
                             {
                                 if (cntOnion > 0)
                                 {
@@ -177,59 +177,59 @@ public partial class frmToolPath : Form
                                     continue;
                                 }
                                 ScriptToRun = post.Script;
-                                int num6 = checked(list.Count - 1);
-                                for (int n = 0; n <= num6; n = checked(n + 1))
+                                int lastPart = checked(partsOnSheet.Count - 1);
+                                for (int n = 0; n <= lastPart; n = checked(n + 1))
                                 {
-                                    wrkPart = list[n];
-                                    int num7 = checked(list[n].Shapes.Count - 1);
-                                    for (int num8 = 0; num8 <= num7; num8 = checked(num8 + 1))
+                                    wrkPart = partsOnSheet[n];
+                                    int lastShape = checked(partsOnSheet[n].Shapes.Count - 1);
+                                    for (int shapeIndex = 0; shapeIndex <= lastShape; shapeIndex = checked(shapeIndex + 1))
                                     {
-                                        if (list[n].Shapes[num8].Side != WhatSide)
+                                        if (partsOnSheet[n].Shapes[shapeIndex].Side != WhatSide)
                                         {
                                             continue;
                                         }
-                                        if (!list[n].Shapes[num8].isToolPath && Operators.CompareString(list[n].Shapes[num8].LayerName, wrkLayerName, TextCompare: false) == 0 && list[n].WasteUseable)
+                                        if (!partsOnSheet[n].Shapes[shapeIndex].isToolPath && Operators.CompareString(partsOnSheet[n].Shapes[shapeIndex].LayerName, wrkLayerName, TextCompare: false) == 0 && partsOnSheet[n].WasteUseable)
                                         {
-                                            modMisc.UpdateSplashText("Saving sheet: " + Conversions.ToString(k) + " of  Part: " + list[n].Part_Name, "");
+                                            modMisc.UpdateSplashText("Saving sheet: " + Conversions.ToString(k) + " of  Part: " + partsOnSheet[n].Part_Name, "");
                                             clsLayerTemp.ToolOffsets toolOffset = LayerTemps[wrkLayerName].ToolOffset;
-                                            double num9 = LayerTemps[wrkLayerName].ToolDiameter / 2.0;
-                                            num9 += wrkBitAllow;
-                                            // flag makes sure BeginLayer and the tool change are
+                                            double offsetDistance = LayerTemps[wrkLayerName].ToolDiameter / 2.0;
+                                            offsetDistance += wrkBitAllow;
+                                            // layerStarted makes sure BeginLayer and the tool change are
                                             // written only once per layer pass, and EndLayer
                                             // closes the pass afterwards. Drill-bank layers get no
                                             // tool change line here.
-                                            if (!flag)
+                                            if (!layerStarted)
                                             {
                                                 NCfile = NCfile + BeginLayer() + "\r\n";
                                                 if (toolOffset != clsLayerTemp.ToolOffsets.drillbank)
                                                 {
                                                     NCfile = NCfile + ToolChange() + "\r\n";
                                                 }
-                                                flag = true;
+                                                layerStarted = true;
                                             }
                                             switch (toolOffset)
                                             {
                                                 case clsLayerTemp.ToolOffsets.outside:
                                                     if (LayerTemps[wrkLayerName].VBit == 0.0)
                                                     {
-                                                        toTheOutside(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                        toTheOutside(partsOnSheet, n, shapeIndex, offsetDistance, Conversions.ToDouble(cornerType));
                                                     }
                                                     break;
                                                 case clsLayerTemp.ToolOffsets.inside:
                                                     if (LayerTemps[wrkLayerName].VBit == 0.0)
                                                     {
-                                                        toTheInside(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                        toTheInside(partsOnSheet, n, shapeIndex, offsetDistance, Conversions.ToDouble(cornerType));
                                                     }
                                                     else
                                                     {
-                                                        totheVbit(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                        totheVbit(partsOnSheet, n, shapeIndex, offsetDistance, Conversions.ToDouble(cornerType));
                                                     }
                                                     break;
                                                 case clsLayerTemp.ToolOffsets.online:
-                                                    toTheOnline(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    toTheOnline(partsOnSheet, n, shapeIndex, offsetDistance, Conversions.ToDouble(cornerType));
                                                     break;
                                                 case clsLayerTemp.ToolOffsets.drill:
-                                                    toTheDrill(list, n, num8, num9, Conversions.ToDouble(inputText2));
+                                                    toTheDrill(partsOnSheet, n, shapeIndex, offsetDistance, Conversions.ToDouble(cornerType));
                                                     break;
                                                 case clsLayerTemp.ToolOffsets.drillbank:
                                                     {
@@ -238,22 +238,22 @@ public partial class frmToolPath : Form
                                                         // batch call to the script, and a circle toolpath
                                                         // copy is added to the part so it still shows.
                                                         PreTool = 0;
-                                                        Holes_XYZ item = new Holes_XYZ();
-                                                        item = new Holes_XYZ();
-                                                        item.X = list[n].Shapes[num8].Shape[0].CX;
-                                                        item.Y = list[n].Shapes[num8].Shape[0].CY;
-                                                        item.Z = list[n].Shapes[num8].Shape[0].CZ;
-                                                        item.HoleDia = list[n].Shapes[num8].Shape[0].Radius * 2.0;
-                                                        item.LayerName = list[n].Shapes[num8].Shape[0].LayerName;
-                                                        drillBank.Add(item);
-                                                        lstShape lstShape = new lstShape();
-                                                        lstShape.Shape.Add(new clsXYZ());
-                                                        lstShape.isCircle = true;
-                                                        lstShape.isToolPath = true;
-                                                        lstShape.isDrill = 2;
-                                                        lstShape.Shape[0] = list[n].Shapes[num8].Shape[0].Clone();
-                                                        lstShape.Shape[0].Radius = lstShape.Shape[0].Radius;
-                                                        list[n].Shapes.Add(lstShape);
+                                                        Holes_XYZ hole = new Holes_XYZ();
+                                                        hole = new Holes_XYZ();
+                                                        hole.X = partsOnSheet[n].Shapes[shapeIndex].Shape[0].CX;
+                                                        hole.Y = partsOnSheet[n].Shapes[shapeIndex].Shape[0].CY;
+                                                        hole.Z = partsOnSheet[n].Shapes[shapeIndex].Shape[0].CZ;
+                                                        hole.HoleDia = partsOnSheet[n].Shapes[shapeIndex].Shape[0].Radius * 2.0;
+                                                        hole.LayerName = partsOnSheet[n].Shapes[shapeIndex].Shape[0].LayerName;
+                                                        drillBank.Add(hole);
+                                                        lstShape circleToolpath = new lstShape();
+                                                        circleToolpath.Shape.Add(new clsXYZ());
+                                                        circleToolpath.isCircle = true;
+                                                        circleToolpath.isToolPath = true;
+                                                        circleToolpath.isDrill = 2;
+                                                        circleToolpath.Shape[0] = partsOnSheet[n].Shapes[shapeIndex].Shape[0].Clone();
+                                                        circleToolpath.Shape[0].Radius = circleToolpath.Shape[0].Radius;
+                                                        partsOnSheet[n].Shapes.Add(circleToolpath);
                                                         break;
                                                     }
                                             }
@@ -263,19 +263,19 @@ public partial class frmToolPath : Form
                                             // tool join the same file.
                                             if (Operators.CompareString(NoToolChanger, "False", TextCompare: false) == 0)
                                             {
-                                                double num10 = LayerTemps[wrkLayerName].ToolNumber;
-                                                if (dictionary.ContainsKey(checked((int)Math.Round(num10))))
+                                                double toolNumber = LayerTemps[wrkLayerName].ToolNumber;
+                                                if (codeByTool.ContainsKey(checked((int)Math.Round(toolNumber))))
                                                 {
                                                     NCfile = Conversions.ToString(ReplacePostData(NCfile));
                                                     checked
                                                     {
-                                                        dictionary[(int)Math.Round(num10)] += NCfile;
+                                                        codeByTool[(int)Math.Round(toolNumber)] += NCfile;
                                                     }
                                                 }
                                                 else
                                                 {
                                                     NCfile = Conversions.ToString(ReplacePostData(NCfile));
-                                                    dictionary.Add(checked((int)Math.Round(num10)), NCfile);
+                                                    codeByTool.Add(checked((int)Math.Round(toolNumber)), NCfile);
                                                 }
                                                 NCfile = "";
                                             }
@@ -284,7 +284,7 @@ public partial class frmToolPath : Form
                                 }
                                 if (drillBank.Count > 0)
                                 {
-                                    double z = LayerTemps[wrkLayerName].AddToDepth;
+                                    double addToDepth = LayerTemps[wrkLayerName].AddToDepth;
                                     if (hasSide2)
                                     {
                                         if (WhatSide == 1)
@@ -308,13 +308,13 @@ public partial class frmToolPath : Form
                                             }
                                         }
                                     }
-                                    List<Holes_XYZ> list2 = modDrillBank.drillbank(ref drillBank);
-                                    if (list2 != null)
+                                    List<Holes_XYZ> bankHoles = modDrillBank.drillbank(ref drillBank);
+                                    if (bankHoles != null)
                                     {
                                         checked
                                         {
-                                            int num11 = list2.Count - 1;
-                                            for (int num8 = 0; num8 <= num11; num8++)
+                                            int lastHole = bankHoles.Count - 1;
+                                            for (int holeIndex = 0; holeIndex <= lastHole; holeIndex++)
                                             {
                                                 // When Z zero is on the sheet, hole depths are
                                                 // measured from the sheet thickness of the
@@ -322,116 +322,116 @@ public partial class frmToolPath : Form
                                                 // subtracted in both cases.
                                                 if (_ZZero)
                                                 {
-                                                    double num12 = 0.0;
-                                                    double num13 = list2[num8].Z;
-                                                    num12 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
-                                                    num13 += num12;
-                                                    list2[num8].Z = num13 - z;
+                                                    double sheetZ = 0.0;
+                                                    double holeZ = bankHoles[holeIndex].Z;
+                                                    sheetZ = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
+                                                    holeZ += sheetZ;
+                                                    bankHoles[holeIndex].Z = holeZ - addToDepth;
                                                 }
                                                 else
                                                 {
-                                                    list2[num8].Z -= z;
+                                                    bankHoles[holeIndex].Z -= addToDepth;
                                                 }
                                             }
                                         }
-                                        HolesListWrapper value = new HolesListWrapper(list2);
+                                        HolesListWrapper wrappedHoles = new HolesListWrapper(bankHoles);
                                         List<object> arguments = new List<object>();
                                         arguments = new List<object>();
                                         arguments.Add(k);
                                         arguments.Add(wrkLayerName);
-                                        arguments.Add(value);
+                                        arguments.Add(wrappedHoles);
                                         RunScript("post\\" + post.Script, "DrillBank", arguments);
                                         // The bank is cleared after the script runs, so holes are
                                         // not sent twice on the next layer or pass.
                                         drillBank.Clear();
                                     }
                                 }
-                                if (flag)
+                                if (layerStarted)
                                 {
                                     NCfile = NCfile + EndLayer() + "\r\n";
-                                    flag = false;
+                                    layerStarted = false;
                                 }
                             }
                         }
-                        string text3 = Footer();
-                        NCfile += text3;
+                        string footerCode = Footer();
+                        NCfile += footerCode;
                         // In calculate-only mode with no file name, nothing is written, and the
                         // sheet's toolpaths are still left on the parts.
                         if (CalulateOnly && Operators.CompareString(WhatFile, "", TextCompare: false) == 0)
                         {
                             continue;
                         }
-                        string text4 = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
+                        string toolpathFolder = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
                         string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(WhatFile);
-                        Directory.CreateDirectory(text4 + "\\" + fileNameWithoutExtension + "_Toolpaths");
-                        text4 = text4 + "\\" + fileNameWithoutExtension + "_Toolpaths";
-                        modMisc.CNCScript.dirName = text4;
+                        Directory.CreateDirectory(toolpathFolder + "\\" + fileNameWithoutExtension + "_Toolpaths");
+                        toolpathFolder = toolpathFolder + "\\" + fileNameWithoutExtension + "_Toolpaths";
+                        modMisc.CNCScript.dirName = toolpathFolder;
                         if (!CalulateOnly && Operators.CompareString(WhatFile, "", TextCompare: false) > 0)
                         {
                             string path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key);
-                            text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                            outputFile = toolpathFolder + "\\" + modMisc.MakeSafeFilenameRegex(path);
                             if (Operators.CompareString(NoToolChanger, "False", TextCompare: false) == 0)
                             {
-                                int num14 = checked(dictionary.Count - 1);
-                                for (int num15 = 0; num15 <= num14; num15 = checked(num15 + 1))
+                                int lastTool = checked(codeByTool.Count - 1);
+                                for (int toolIndex = 0; toolIndex <= lastTool; toolIndex = checked(toolIndex + 1))
                                 {
-                                    path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key, dictionary.Keys.ElementAtOrDefault(num15));
-                                    text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                                    path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key, codeByTool.Keys.ElementAtOrDefault(toolIndex));
+                                    outputFile = toolpathFolder + "\\" + modMisc.MakeSafeFilenameRegex(path);
                                     // Every tool file after the first gets the beginning commands
                                     // again, because the header written earlier ends up only in
                                     // the first bucket.
-                                    if (num15 > 0)
+                                    if (toolIndex > 0)
                                     {
-                                        dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(ReplacePostData(post.BeginningCommands), dictionary[dictionary.Keys.ElementAtOrDefault(num15)]), "\r\n"));
+                                        codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)] = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(ReplacePostData(post.BeginningCommands), codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)]), "\r\n"));
                                     }
                                     // Every tool file is closed with the ending commands, and its
                                     // N numbers are rewritten before it is saved.
-                                    dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = Conversions.ToString(Operators.AddObject(dictionary[dictionary.Keys.ElementAtOrDefault(num15)], ReplacePostData(post.EndingCommands)));
-                                    dictionary[dictionary.Keys.ElementAtOrDefault(num15)] = ReplaceLineCount(dictionary[dictionary.Keys.ElementAtOrDefault(num15)]);
-                                    File.WriteAllText(text, dictionary[dictionary.Keys.ElementAtOrDefault(num15)]);
+                                    codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)] = Conversions.ToString(Operators.AddObject(codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)], ReplacePostData(post.EndingCommands)));
+                                    codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)] = ReplaceLineCount(codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)]);
+                                    File.WriteAllText(outputFile, codeByTool[codeByTool.Keys.ElementAtOrDefault(toolIndex)]);
                                 }
                             }
                             else
                             {
                                 path = NewFileName(Conversions.ToString(k), fileNameWithoutExtension, key);
-                                text = text4 + "\\" + modMisc.MakeSafeFilenameRegex(path);
+                                outputFile = toolpathFolder + "\\" + modMisc.MakeSafeFilenameRegex(path);
                                 // The path of a single-program sheet is stored on the sheet so
                                 // other code can find its G-code.
-                                PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[wrkSheetno].GcodeFile = text;
+                                PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[wrkSheetno].GcodeFile = outputFile;
                                 Console.WriteLine(NCfileTC);
                                 NCfile = ReplaceLineCount(NCfile);
-                                File.WriteAllText(text, NCfile);
+                                File.WriteAllText(outputFile, NCfile);
                                 NCfile = "";
                             }
                         }
                     }
                 }
             }
-            string text5 = "";
+            string outputFolder = "";
             if (!CalulateOnly)
             {
-                text5 = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
-                string fileNameWithoutExtension2 = Path.GetFileNameWithoutExtension(WhatFile);
-                Directory.CreateDirectory(text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths");
-                text5 = text5 + "\\" + fileNameWithoutExtension2 + "_Toolpaths";
-                modMisc.CNCScript.dirName = text5;
+                outputFolder = Path.GetDirectoryName(Path.GetFullPath(WhatFile));
+                string jobFileName = Path.GetFileNameWithoutExtension(WhatFile);
+                Directory.CreateDirectory(outputFolder + "\\" + jobFileName + "_Toolpaths");
+                outputFolder = outputFolder + "\\" + jobFileName + "_Toolpaths";
+                modMisc.CNCScript.dirName = outputFolder;
                 if (Directory.Exists(modMisc.CNCScript.dirName))
                 {
-                    List<object> arguments2 = new List<object>();
-                    arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
-                    arguments2.Add(PartNester4.My.MyProject.Forms.frmMain.SawCut);
-                    RunScript("post\\" + post.Script, "All_File", arguments2);
+                    List<object> allFileArguments = new List<object>();
+                    allFileArguments.Add(PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
+                    allFileArguments.Add(PartNester4.My.MyProject.Forms.frmMain.SawCut);
+                    RunScript("post\\" + post.Script, "All_File", allFileArguments);
                 }
                 // The job file is saved beside the toolpaths so the output folder can be reopened
                 // as a project.
-                PartNester4.My.MyProject.Forms.frmMain.SaveProjectToXml(text5 + "\\Job.pnl");
+                PartNester4.My.MyProject.Forms.frmMain.SaveProjectToXml(outputFolder + "\\Job.pnl");
             }
             // The temporary waste entries are removed before images are saved and the viewer is
             // redrawn.
             PartNester4.My.MyProject.Forms.frmMain.Parts.RemoveRange(count, checked(PartNester4.My.MyProject.Forms.frmMain.Parts.Count - count));
             if (!CalulateOnly && Operators.CompareString(modMisc.mySettings.ToolPath.SheetImages, "True", TextCompare: false) == 0)
             {
-                modHTML.SaveHTML(text5);
+                modHTML.SaveHTML(outputFolder);
             }
             PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1.InvalidateQueued();
         }
@@ -455,14 +455,14 @@ public partial class frmToolPath : Form
         int lastLine = post.LineCount;
         StringBuilder stringBuilder = new StringBuilder(inputText.Length);
         using StringReader stringReader = new StringReader(inputText);
-        for (string text = stringReader.ReadLine(); text != null; text = stringReader.ReadLine())
+        for (string line = stringReader.ReadLine(); line != null; line = stringReader.ReadLine())
         {
-            if (text.Contains("N[LineCount]"))
+            if (line.Contains("N[LineCount]"))
             {
-                text = text.Replace("N[LineCount]", "N" + lastLine);
+                line = line.Replace("N[LineCount]", "N" + lastLine);
                 lastLine = checked(lastLine + post.LineCount);
             }
-            stringBuilder.AppendLine(text);
+            stringBuilder.AppendLine(line);
         }
         return stringBuilder.ToString();
     }
@@ -473,15 +473,15 @@ public partial class frmToolPath : Form
     /// </summary>
     public void LegacySave(string Saveto)
     {
-        clsPartsXML value = modLegacyPartsXmlExport.ConvertNewToLegacy(PartNester4.My.MyProject.Forms.frmMain.Parts, PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
+        clsPartsXML legacyParts = modLegacyPartsXmlExport.ConvertNewToLegacy(PartNester4.My.MyProject.Forms.frmMain.Parts, PartNester4.My.MyProject.Forms.frmMain.usedMaterials);
         string path = Saveto;
         XmlAttributeOverrides xmlAttributeOverrides = new XmlAttributeOverrides();
-        XmlAttributes xmlAttributes = new XmlAttributes();
-        xmlAttributes.XmlIgnore = true;
-        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstPolyLines", xmlAttributes);
-        XmlAttributes xmlAttributes2 = new XmlAttributes();
-        xmlAttributes2.XmlIgnore = true;
-        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstCircles", xmlAttributes2);
+        XmlAttributes ignorePolyLines = new XmlAttributes();
+        ignorePolyLines.XmlIgnore = true;
+        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstPolyLines", ignorePolyLines);
+        XmlAttributes ignoreCircles = new XmlAttributes();
+        ignoreCircles.XmlIgnore = true;
+        xmlAttributeOverrides.Add(typeof(clsPartsXMLClsPartXMLPartInfoDXFGoe), "lstCircles", ignoreCircles);
         XmlSerializer serializer = new XmlSerializer(typeof(clsPartsXML), xmlAttributeOverrides);
         XmlWriterSettings settings = new XmlWriterSettings
         {
@@ -491,7 +491,7 @@ public partial class frmToolPath : Form
         };
         using FileStream output = new FileStream(path, FileMode.Create, FileAccess.Write, FileShare.None);
         using XmlWriter writer = XmlWriter.Create(output, settings);
-        serializer.Serialize(writer, value);
+        serializer.Serialize(writer, legacyParts);
     }
 
     /// <summary>
@@ -503,23 +503,23 @@ public partial class frmToolPath : Form
     {
         checked
         {
-            string text = fileMask;
-            double num = LayerTemps[wrkLayerName].ToolNumber;
+            string fileName = fileMask;
+            double toolNo = LayerTemps[wrkLayerName].ToolNumber;
             if (ToolNumber > 0)
             {
-                num = ToolNumber;
+                toolNo = ToolNumber;
             }
             if (!fileMask.Contains("[sheetNo]"))
             {
-                text = Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0) + text;
+                fileName = Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0) + fileName;
             }
-            text = text.Replace("[sheetNo]", Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0));
-            text = text.Replace("[Material]", cncMaterial);
-            text = text.Replace("[FileName]", CNCFileN);
-            text = text.Replace("[ToolNo]", Conversions.ToString(num));
-            text = text.Replace("[Side]", Conversions.ToString(WhatSide));
-            text = text + "." + post.FileExtinsion.Trim();
-            return text;
+            fileName = fileName.Replace("[sheetNo]", Conversions.ToString(Conversions.ToDouble(SheetNo) + 1.0));
+            fileName = fileName.Replace("[Material]", cncMaterial);
+            fileName = fileName.Replace("[FileName]", CNCFileN);
+            fileName = fileName.Replace("[ToolNo]", Conversions.ToString(toolNo));
+            fileName = fileName.Replace("[Side]", Conversions.ToString(WhatSide));
+            fileName = fileName + "." + post.FileExtinsion.Trim();
+            return fileName;
         }
     }
 
@@ -533,16 +533,16 @@ public partial class frmToolPath : Form
     {
         modMyini.ErrorSub = "BuildProfile";
         double addToDepth = LayerTemps[wrkLayerName].AddToDepth;
-        double num = 0.0;
+        double onionOffset = 0.0;
         double sqin = wrkPart.Sqin;
         if (wrkIsOnion && cntOnion == 0)
         {
-            num = OnionThickness;
+            onionOffset = OnionThickness;
         }
         // On the first onion pass the depth is raised by OnionThickness. For example, with ZDepth
         // -18, AddToDepth 0.5 and onion 1, the depth becomes -17.5. AddToDepth always deepens the
         // cut.
-        ZDepth += 0.0 - addToDepth + num;
+        ZDepth += 0.0 - addToDepth + onionOffset;
         if (LayerTemps[wrkLayerName].Allowance > 0.0)
         {
             // When there is an allowance, the area is set to 0 so every part counts as small in
@@ -551,75 +551,75 @@ public partial class frmToolPath : Form
         }
         checked
         {
-            int num2 = shapes.Count - 1;
-            for (int i = 0; i <= num2; i++)
+            int lastShape = shapes.Count - 1;
+            for (int i = 0; i <= lastShape; i++)
             {
                 double rampDistance = LayerTemps[wrkLayerName].RampDistance;
                 double depthPerPass = LayerTemps[wrkLayerName].DepthPerPass;
-                double num3 = LayerTemps[wrkLayerName].LeadIn;
+                double leadIn = LayerTemps[wrkLayerName].LeadIn;
                 // The number of passes is the depth divided by the depth per pass, rounded up. For
                 // example, 17.5 / 6 gives 3 passes.
-                int num4 = (int)Math.Ceiling(Math.Abs(ZDepth) / depthPerPass);
+                int passCount = (int)Math.Ceiling(Math.Abs(ZDepth) / depthPerPass);
                 double sheetZ = 0.0;
-                double num5 = ZDepth;
+                double cutDepth = ZDepth;
                 if (LayerTemps[wrkLayerName].ToolOffset == clsLayerTemp.ToolOffsets.outside)
                 {
                     if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Conventional)
                     {
-                        num3 = Math.Abs(num3);
+                        leadIn = Math.Abs(leadIn);
                     }
                     else
                     {
-                        num3 = -1.0 * Math.Abs(num3);
+                        leadIn = -1.0 * Math.Abs(leadIn);
                     }
                 }
                 if (LayerTemps[wrkLayerName].ToolOffset == clsLayerTemp.ToolOffsets.inside)
                 {
                     if (LayerTemps[wrkLayerName].CutDirection == clsLayerTemp.Direction.Conventional)
                     {
-                        num3 = -1.0 * Math.Abs(num3);
+                        leadIn = -1.0 * Math.Abs(leadIn);
                     }
                     else
                     {
-                        num3 = Math.Abs(num3);
+                        leadIn = Math.Abs(leadIn);
                     }
                     // Inside profiles always end with no lead-in, whatever the direction chosen
                     // above.
-                    num3 = 0.0;
+                    leadIn = 0.0;
                 }
                 // On the final onion pass, parts below OnionSquare are cut in one pass because
                 // only the skin is left.
                 if (wrkIsOnion && cntOnion == 1 && sqin < OnionSquare)
                 {
-                    num4 = 1;
+                    passCount = 1;
                 }
                 if (_ZZero)
                 {
                     sheetZ = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
-                    num5 = sheetZ + num5;
+                    cutDepth = sheetZ + cutDepth;
                 }
                 if (shapes[i].isclosed)
                 {
-                    shapes[i].Shape = modRampProfileHelper.GenerateRampProfile(shapes[i].Shape, sheetZ, num5, num4, rampDistance, num3);
+                    shapes[i].Shape = modRampProfileHelper.GenerateRampProfile(shapes[i].Shape, sheetZ, cutDepth, passCount, rampDistance, leadIn);
                     clsLinesToArc clsLinesToArc = new clsLinesToArc();
                     shapes[i].Shape = clsLinesToArc.ReplaceArcs(shapes[i].Shape);
                 }
                 else
                 {
-                    List<List<clsXYZ>> list = modRampProfileHelper.GenerateRampProfileOpen(shapes[i].Shape, sheetZ, num5, num4, rampDistance);
-                    int num6 = list.Count - 1;
-                    for (int j = 0; j <= num6; j++)
+                    List<List<clsXYZ>> openPaths = modRampProfileHelper.GenerateRampProfileOpen(shapes[i].Shape, sheetZ, cutDepth, passCount, rampDistance);
+                    int lastPath = openPaths.Count - 1;
+                    for (int j = 0; j <= lastPath; j++)
                     {
-                        lstShape lstShape = new lstShape();
-                        lstShape = shapes[i].Clone();
-                        lstShape.Shape = list[j];
+                        lstShape pathShape = new lstShape();
+                        pathShape = shapes[i].Clone();
+                        pathShape.Shape = openPaths[j];
                         if (j == 0)
                         {
-                            shapes[i] = lstShape;
+                            shapes[i] = pathShape;
                         }
                         else
                         {
-                            shapes.Add(lstShape);
+                            shapes.Add(pathShape);
                         }
                     }
                 }

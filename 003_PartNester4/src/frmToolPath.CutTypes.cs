@@ -12,20 +12,20 @@ namespace PartNester4
         {
             PartNester4.modMyini.ErrorSub = "toTheOnline";
 
-            var sh1 = new lstShape();
-            sh1.isToolPath = true;
+            var onlineShape = new lstShape();
+            onlineShape.isToolPath = true;
 
             for (int k = 0; k <= partsOnSheet[P].Shapes[i].Shape.Count - 1; k++)
             {
-                sh1.Shape.Add(new clsXYZ());
-                sh1.Shape[k] = partsOnSheet[P].Shapes[i].Shape[k].Clone();
+                onlineShape.Shape.Add(new clsXYZ());
+                onlineShape.Shape[k] = partsOnSheet[P].Shapes[i].Shape[k].Clone();
             }
 
             var x = new List<lstShape>();
-            x.Add(sh1);
+            x.Add(onlineShape);
             // On-line cutting uses the shape's own points with no offset; the depth comes from the
             // first point.
-            x = BuildProfile(x, sh1.Shape[0].Z1);
+            x = BuildProfile(x, onlineShape.Shape[0].Z1);
 
             if (x.Count > 0)
             {
@@ -82,17 +82,17 @@ namespace PartNester4
             PartNester4.modMyini.ErrorSub = "toTheDrill";
             if (partsOnSheet[P].Shapes[i].isCircle == true)
             {
-                var sh1 = new lstShape();
-                sh1.Shape.Add(new clsXYZ());
-                sh1.isCircle = true;
-                sh1.isToolPath = true;
+                var drillShape = new lstShape();
+                drillShape.Shape.Add(new clsXYZ());
+                drillShape.isCircle = true;
+                drillShape.isToolPath = true;
                 // Only circles are drilled; any other shape produces no toolpath here.
-                sh1.isDrill = 1;
-                sh1.Shape[0] = partsOnSheet[P].Shapes[i].Shape[0].Clone();
+                drillShape.isDrill = 1;
+                drillShape.Shape[0] = partsOnSheet[P].Shapes[i].Shape[0].Clone();
                 // The Radius field is set to the bit diameter, not the hole's radius.
-                sh1.Shape[0].Radius = BitDia;
-                partsOnSheet[P].Shapes.Add(sh1);
-                NCfile = NCfile + Drill(sh1);
+                drillShape.Shape[0].Radius = BitDia;
+                partsOnSheet[P].Shapes.Add(drillShape);
+                NCfile = NCfile + Drill(drillShape);
             }
         }
         private void toTheOutside(List<clsParts> partsOnSheet, int P, int i, double BitDia, double CornerType)
@@ -303,15 +303,15 @@ namespace PartNester4
 
             outShape = wshape.Shape;
 
-            var d1 = 0.0;
+            var approachZ = 0.0;
             // Plunge depth is the circle centre's CZ; with zero-height offsetting the sheet's
-            // SheetZ is added to it, to the retract height and to the approach height d1.
-            var d2 = outShape[0].CZ;
+            // SheetZ is added to it, to the retract height and to the approach height approachZ.
+            var plungeZ = outShape[0].CZ;
             if (_ZZero == true)
             {
-                d1 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
-                d2 = d1 + d2;
-                safeZ = safeZ + d1;
+                approachZ = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[wrkMaterialKey].cv[0].SheetZ;
+                plungeZ = approachZ + plungeZ;
+                safeZ = safeZ + approachZ;
             }
 
             CutCode = CutCode + post.RapidCommand;
@@ -324,21 +324,21 @@ namespace PartNester4
             CutCode = CutCode + post.MoveBeforePlunge;
             CutCode = CutCode.Replace("[newX]", Strings.FormatNumber(outShape[0].CX, rt).Replace(",", ""));
             CutCode = CutCode.Replace("[newY]", Strings.FormatNumber(outShape[0].CY, rt).Replace(",", ""));
-            // The approach move stops at d1, the sheet top, which is 0 unless zero-height
-            // offsetting is on; only the following cutting move feeds down to d2.
-            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(d1, rt).Replace(",", "")) + "\r\n";
+            // The approach move stops at approachZ, the sheet top, which is 0 unless zero-height
+            // offsetting is on; only the following cutting move feeds down to plungeZ.
+            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(approachZ, rt).Replace(",", "")) + "\r\n";
 
             CutCode = CutCode + post.CuttingCommad;
             CutCode = CutCode.Replace("[newX]", Strings.FormatNumber(outShape[0].CX, rt).Replace(",", ""));
             CutCode = CutCode.Replace("[newY]", Strings.FormatNumber(outShape[0].CY, rt).Replace(",", ""));
-            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(d2, rt).Replace(",", "")) + "\r\n";
+            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(plungeZ, rt).Replace(",", "")) + "\r\n";
 
-            // Feeding back up to d1 before the rapid keeps the bit's exit out of the hole at
+            // Feeding back up to approachZ before the rapid keeps the bit's exit out of the hole at
             // cutting speed.
             CutCode = CutCode + post.CuttingCommad;
             CutCode = CutCode.Replace("[newX]", Strings.FormatNumber(outShape[0].CX, rt).Replace(",", ""));
             CutCode = CutCode.Replace("[newY]", Strings.FormatNumber(outShape[0].CY, rt).Replace(",", ""));
-            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(d1, rt).Replace(",", "")) + "\r\n";
+            CutCode = CutCode.Replace("[newZ]", Strings.FormatNumber(approachZ, rt).Replace(",", "")) + "\r\n";
 
             CutCode = CutCode + post.RapidCommand;
             CutCode = CutCode.Replace("[newX]", Strings.FormatNumber(outShape[0].CX, rt).Replace(",", ""));

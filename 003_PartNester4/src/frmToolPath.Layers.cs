@@ -66,8 +66,8 @@ namespace PartNester4
 			usedTools.Clear();
 
 			bool ToolsUsed = default;
-			var loopTo = cboLayers.Items.Count - 1;
-			for(int i = 0; i <= loopTo; i++)
+			var lastLayer = cboLayers.Items.Count - 1;
+			for(int i = 0; i <= lastLayer; i++)
 			{
 				var layer = Conversions.ToString(cboLayers.Items[i]);
 
@@ -113,8 +113,8 @@ namespace PartNester4
 			diamater = Conversions.ToDouble(txtToolDiameter.Text);
 			tool = Conversions.ToInteger(txtToolNumber.Text);
 
-			var loopTo = count;
-			for (layer = 0; layer <= loopTo; layer++)
+			var lastLayer = count;
+			for (layer = 0; layer <= lastLayer; layer++)
 			{
 				if (LayerTemps.ContainsKey(Conversions.ToString(cboLayers.Items[layer])))
 				{
@@ -142,8 +142,8 @@ namespace PartNester4
 			if (CompletenOk)
 			{
 				// This loop runs to Items.Count inclusive, one past the last index.
-				var loopTo1 = cboLayers.Items.Count;
-				for (layer = 0; layer <= loopTo1; layer++)
+				var itemCount = cboLayers.Items.Count;
+				for (layer = 0; layer <= itemCount; layer++)
 				{
 					cboLayers.SetItemColor(layer, Color.Black, false);
 				}
@@ -244,8 +244,8 @@ namespace PartNester4
 						}
 				}
 
-				var loopTo2 = cboPost.Items.Count - 1;
-				for (int i = 0; i <= loopTo2; i++)
+				var lastPost = cboPost.Items.Count - 1;
+				for (int i = 0; i <= lastPost; i++)
 				{
 					if (Operators.ConditionalCompareObjectEqual(cboPost.Items[i], LayerTemps[layername].PostProcessor, false))
 					{
@@ -344,8 +344,8 @@ namespace PartNester4
 			var orgLayer = cboLayers.SelectedIndex;
 			var Newpost = cboPost.SelectedIndex;
 
-			var loopTo = cboLayers.Items.Count - 1;
-			for (x = 0; x <= loopTo; x++)
+			var lastLayer = cboLayers.Items.Count - 1;
+			for (x = 0; x <= lastLayer; x++)
 			{
 
 				// Loads each layer into the form first, then forces the new post, so SaveTemplate

@@ -17,7 +17,7 @@ namespace PartNester4
             string Output = "";
             string parttoolpath = "";
 
-            int i, xx;
+            int i, lastSegment;
             List<clsXYZ> shape = new List<clsXYZ>();
 
             int rPL = post.RoundTo;
@@ -48,7 +48,7 @@ namespace PartNester4
             {
                 return null;
             }
-            for (int xd = 0, loopTo = shapes.Count - 1; xd <= loopTo; xd++)
+            for (int xd = 0, lastShape = shapes.Count - 1; xd <= lastShape; xd++)
             {
                 shape = shapes[xd].Shape;
                 if (shape is null || shape.Count == 0) continue;
@@ -73,7 +73,7 @@ namespace PartNester4
                 parttoolpath = parttoolpath.Replace("[newZ]", Strings.FormatNumber(zHeight, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", "")) + "\r\n";
                 // Each segment is written from its end point only; its start is assumed to be the
                 // end of the previous segment or the rapid position.
-                for (i = 0, xx = shape.Count - 1; i <= xx; i++)
+                for (i = 0, lastSegment = shape.Count - 1; i <= lastSegment; i++)
                 {
                     // if not arc
                     if (shape[i].isArc == 0)
@@ -213,8 +213,8 @@ namespace PartNester4
             }
 
             // The ToolChange hook runs on every call, even when the tool did not change.
-            var args2 = new List<object> { toolN };
-            RunScript("post\\" + post.Script, "ToolChange", args2);
+            var scriptArgs = new List<object> { toolN };
+            RunScript("post\\" + post.Script, "ToolChange", scriptArgs);
 
             // add tool change before shapes
             returnvalue = ToolC;
@@ -235,12 +235,12 @@ namespace PartNester4
 
             OutPut = (string)Conversions.ToString(ReplacePostData(OutPut));
 
-            List<object> args1 = new List<object>();
-            args1.Add(wrkLayerName);
-            args1.Add(wrkMaterialKey);
-            args1.Add(wrkSheetno);
-            args1.Add(MyProject.Forms.frmMain.usedMaterials);
-            RunScript("post\\" + post.Script, "Header", args1);
+            List<object> scriptArgs = new List<object>();
+            scriptArgs.Add(wrkLayerName);
+            scriptArgs.Add(wrkMaterialKey);
+            scriptArgs.Add(wrkSheetno);
+            scriptArgs.Add(MyProject.Forms.frmMain.usedMaterials);
+            RunScript("post\\" + post.Script, "Header", scriptArgs);
 
             // add NC file
             OutPut2 += NCfile;
@@ -258,9 +258,9 @@ namespace PartNester4
 
             OutPut = (string)Conversions.ToString(ReplacePostData(OutPut));
 
-            List<object> args1 = new List<object>();
-            args1.Add(wrkLayerName);
-            RunScript("post\\" + post.Script, "BeginLayer", args1);
+            List<object> scriptArgs = new List<object>();
+            scriptArgs.Add(wrkLayerName);
+            RunScript("post\\" + post.Script, "BeginLayer", scriptArgs);
             returnvalue = OutPut;
             return returnvalue;
         }
@@ -273,9 +273,9 @@ namespace PartNester4
 
             OutPut = (string)Conversions.ToString(ReplacePostData(OutPut));
 
-            List<object> args1 = new List<object>();
-            args1.Add(wrkLayerName);
-            RunScript("post\\" + post.Script, "EndLayer", args1);
+            List<object> scriptArgs = new List<object>();
+            scriptArgs.Add(wrkLayerName);
+            RunScript("post\\" + post.Script, "EndLayer", scriptArgs);
             returnvalue = OutPut;
             return returnvalue;
         }
@@ -288,12 +288,12 @@ namespace PartNester4
 
             OutPut = (string)Conversions.ToString(ReplacePostData(OutPut));
 
-            List<object> args1 = new List<object>();
-            args1.Add(wrkLayerName);
-            args1.Add(wrkMaterialKey);
-            args1.Add(wrkSheetno);
-            args1.Add(MyProject.Forms.frmMain.usedMaterials);
-            RunScript("post\\" + post.Script, "Footer", args1);
+            List<object> scriptArgs = new List<object>();
+            scriptArgs.Add(wrkLayerName);
+            scriptArgs.Add(wrkMaterialKey);
+            scriptArgs.Add(wrkSheetno);
+            scriptArgs.Add(MyProject.Forms.frmMain.usedMaterials);
+            RunScript("post\\" + post.Script, "Footer", scriptArgs);
             returnvalue = OutPut;
             return returnvalue;
         }
@@ -309,7 +309,7 @@ namespace PartNester4
 
             // Read all lines
             var lines = File.ReadAllLines(filePath);
-            for (int i = 0, loopTo = lines.Length - 1; i <= loopTo; i++)
+            for (int i = 0, lastLine = lines.Length - 1; i <= lastLine; i++)
             {
                 if (string.IsNullOrWhiteSpace(lines[i]))
                     continue;
@@ -342,8 +342,8 @@ namespace PartNester4
             if (File.Exists(path))
             {
                 string[] strFile = File.ReadAllLines(path);
-                int loopTo = Information.UBound(strFile, 1);
-                for (i = 0; i <= loopTo; i++)
+                int lastLine = Information.UBound(strFile, 1);
+                for (i = 0; i <= lastLine; i++)
                 {
                     var temp = new clsLayerTemp();
                     temp.FromCSV(strFile[i]);
@@ -577,9 +577,9 @@ namespace PartNester4
             TEMP.PostProcessor = (string)Conversions.ToString(cboPost.SelectedItem);
 
             // check if layer already exist if it do replace if not add
-            int B = LayerTemps.Keys.Count;
+            int layerCount = LayerTemps.Keys.Count;
             // A matching name replaces the existing entry; otherwise a new one is added.
-            for (i = 0; i <= B; i++)
+            for (i = 0; i <= layerCount; i++)
             {
                 if (Operators.CompareString(LayerTemps.Keys.ElementAtOrDefault(i), TEMP.LayerName, false) == 0)
                 {

@@ -12,7 +12,7 @@ namespace PartNester4
             string retval = "";
             var header = "";
             var outstr = "";
-            int i, j, loopTo, loopTo1;
+            int i, j, lastShape, lastCut;
             var thiscuts = new List<clsXYZ>();
             int rt = post.RoundTo;
             double safez;
@@ -75,7 +75,7 @@ namespace PartNester4
                 return null;
             }
 
-            for (j = 0, loopTo = recalcindent.Count - 1; j <= loopTo; j++)
+            for (j = 0, lastShape = recalcindent.Count - 1; j <= lastShape; j++)
             {
                 thiscuts = new List<clsXYZ>();
                 thiscuts = recalcindent[j].Shape;
@@ -108,7 +108,7 @@ namespace PartNester4
                 retval = retval.Replace("[newZ]", Strings.FormatNumber(thiscuts[0].Z1, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", "")) + "\r\n";
 
 
-                for (i = 0, loopTo1 = thiscuts.Count - 1; i <= loopTo1; i++)        // cut the part
+                for (i = 0, lastCut = thiscuts.Count - 1; i <= lastCut; i++)        // cut the part
                 {
                     if (thiscuts[i].isArc == 0)
                     {
