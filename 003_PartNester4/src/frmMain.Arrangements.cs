@@ -172,8 +172,7 @@ public partial class frmMain : Form
 		}
 		// With grain direction 1, every part has Length and Width swapped and its geometry turned
 		// 90 degrees so shapes match the swapped size.
-		bool flag = gDir == 1;
-		if (flag)
+		if (gDir == 1)
 		{
 			int lastPart = checked(Parts.Count - 1);
 			for (int iPart = 0; iPart <= lastPart; iPart = checked(iPart + 1))
@@ -231,7 +230,7 @@ public partial class frmMain : Form
 		Dictionary<string, int> config = JsonSerializer.Deserialize<Dictionary<string, int>>(File.ReadAllText(csvPath));
 		// This holds the CSV's folder, not a file name; DXF paths are resolved relative to it.
 		string fileWithoutExtension = Path.GetDirectoryName(fileName);
-		string[] array = File.ReadAllLines(fileName);
+		string[] csvLines = File.ReadAllLines(fileName);
 		int columnDXFname = config["DXFname"];
 		int columnPartName = config["PartName"];
 		int columnLength = config["Length"];
@@ -246,7 +245,7 @@ public partial class frmMain : Form
 		int columnEdgeBand = config["EdgeBand"];
 		int columnMachine = config["Machine"];
 		int columnUnitNumber = (config.TryGetValue("Unit_Number", out var value) ? value : (-1));
-		string text = "";
+		string partFileName = "";
 		int sheetNumber = 1;
 		clsPartScript objScript = new clsPartScript();
 		NestProgress = 0;
@@ -254,10 +253,10 @@ public partial class frmMain : Form
 		modMisc.UpdateSplashText("Started Nesting ");
 		Parts.Clear();
 		Waste.Clear();
-		int lastLine = checked(array.Length - 1);
+		int lastLine = checked(csvLines.Length - 1);
 		for (int iPart = 0; iPart <= lastLine; iPart = checked(iPart + 1))
 		{
-			string[] split_line = array[iPart].Split(',');
+			string[] split_line = csvLines[iPart].Split(',');
 			// The import type is chosen per row and written back into the map, so each row decides
 			// DXF (1) or script (2) on its own.
 			if (!File.Exists(fileWithoutExtension + "\\" + split_line[columnDXFname]))
@@ -277,22 +276,22 @@ public partial class frmMain : Form
 				switch (importType)
 				{
 				case 1:
-					text = fileWithoutExtension + "\\" + split_line[columnDXFname];
+					partFileName = fileWithoutExtension + "\\" + split_line[columnDXFname];
 					// The DXF loader is expected to append a part to Parts, since the last entry
 					// is taken as this part below.
-					LaodPartDXF(text);
+					LaodPartDXF(partFileName);
 					break;
 				case 2:
 				{
 					clsParts partClass = new clsParts();
 					objScript = new clsPartScript();
-					text = "Script";
+					partFileName = "Script";
 					Parts.Add(partClass);
 					break;
 				}
 				}
 				int partIndex = checked(Parts.Count - 1);
-				Parts[partIndex].File_Name = text;
+				Parts[partIndex].File_Name = partFileName;
 				Parts[partIndex].Part_Name = split_line[columnPartName];
 				// Grain direction 0 keeps CSV length and width as given; any other value swaps
 				// them.

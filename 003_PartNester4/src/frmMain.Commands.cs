@@ -20,7 +20,7 @@ namespace PartNester4
             string mMaterial = modMisc.mySettings.Nesting.MaterialName;
             int Is_rotated = 0;
             int mgrou = 1;
-            int toys = 0;
+            int shapeIndex = 0;
             double tempWidth = 0d;
             double tempLength = 0d;
             bool PerimeterByLayer = false;
@@ -39,21 +39,21 @@ namespace PartNester4
             {
                 layerstoImport = new clsLayerImport();
             }
-            var loopTo = checked(Parts[PartIndex].Shapes.Count - 1);
-            for (toys = 0; toys <= loopTo; toys = checked(toys + 1))
+            var lastShape = checked(Parts[PartIndex].Shapes.Count - 1);
+            for (shapeIndex = 0; shapeIndex <= lastShape; shapeIndex = checked(shapeIndex + 1))
             {
-                var loopTo1 = checked(layerstoImport.lstlayers.Count - 1);
-                for (int loopIndex = 0; loopIndex <= loopTo1; loopIndex = checked(loopIndex + 1))
+                var lastLayer = checked(layerstoImport.lstlayers.Count - 1);
+                for (int loopIndex = 0; loopIndex <= lastLayer; loopIndex = checked(loopIndex + 1))
                 {
-                    bool IsockIsh = string.Equals(layerstoImport.lstlayers[loopIndex].LayerName, Parts[PartIndex].Shapes[toys].LayerName, System.StringComparison.OrdinalIgnoreCase);
-                    if (IsockIsh)
+                    bool layerMatches = string.Equals(layerstoImport.lstlayers[loopIndex].LayerName, Parts[PartIndex].Shapes[shapeIndex].LayerName, System.StringComparison.OrdinalIgnoreCase);
+                    if (layerMatches)
                     {
-                        bool TeampOK = layerstoImport.lstlayers[loopIndex].isPerm;
-                        if (TeampOK)
+                        bool isPerimeterLayer = layerstoImport.lstlayers[loopIndex].isPerm;
+                        if (isPerimeterLayer)
                         {
-                            Parts[PartIndex].Shapes[toys].IsPerimeter = true;
-                            tempWidth = Parts[PartIndex].Shapes[toys].BoundingBoxWidth;
-                            tempLength = Parts[PartIndex].Shapes[toys].BoundingBoxHeight;
+                            Parts[PartIndex].Shapes[shapeIndex].IsPerimeter = true;
+                            tempWidth = Parts[PartIndex].Shapes[shapeIndex].BoundingBoxWidth;
+                            tempLength = Parts[PartIndex].Shapes[shapeIndex].BoundingBoxHeight;
                             PerimeterByLayer = true;
                             break;
                         }
@@ -96,7 +96,7 @@ namespace PartNester4
             Parts[PartIndex].SheetNumber = trkSheet.Value;
             Parts[PartIndex].Start_X = 0d;
             Parts[PartIndex].Start_Y = 0d;
-            toys = checked(toys + 1);
+            shapeIndex = checked(shapeIndex + 1);
             if (!cboMaterial.Items.Contains(mMaterial))
             {
                 cboMaterial.Items.Add(mMaterial);
@@ -150,7 +150,7 @@ namespace PartNester4
             string mMaterial = modMisc.mySettings.Nesting.MaterialName;
             int Is_rotated = 0;
             int mgrou = 1;
-            int toys = 0;
+            int shapeIndex = 0;
             double tempWidth = 0d;
             double tempLength = 0d;
             string layerfile = modMyini.SettingsFolder + @"\importDXFLayers.xml";
@@ -169,21 +169,21 @@ namespace PartNester4
                 layerstoImport = new clsLayerImport();
             }
             {
-                var loopTo = checked(Parts[PartIndex].Shapes.Count - 1);
-                for (toys = 0; toys <= loopTo; toys = checked(toys + 1))
+                var lastShape = checked(Parts[PartIndex].Shapes.Count - 1);
+                for (shapeIndex = 0; shapeIndex <= lastShape; shapeIndex = checked(shapeIndex + 1))
                 {
-                    var loopTo1 = checked(layerstoImport.lstlayers.Count - 1);
-                    for (int loopIndex = 0; loopIndex <= loopTo1; loopIndex = checked(loopIndex + 1))
+                    var lastLayer = checked(layerstoImport.lstlayers.Count - 1);
+                    for (int loopIndex = 0; loopIndex <= lastLayer; loopIndex = checked(loopIndex + 1))
                     {
-                        bool IsockIsh = string.Equals(layerstoImport.lstlayers[loopIndex].LayerName.ToUpper(), Parts[PartIndex].Shapes[toys].LayerName.ToUpper());
-                        if (IsockIsh)
+                        bool layerMatches = string.Equals(layerstoImport.lstlayers[loopIndex].LayerName.ToUpper(), Parts[PartIndex].Shapes[shapeIndex].LayerName.ToUpper());
+                        if (layerMatches)
                         {
-                            bool TeampOK = layerstoImport.lstlayers[loopIndex].isPerm;
-                            if (TeampOK)
+                            bool isPerimeterLayer = layerstoImport.lstlayers[loopIndex].isPerm;
+                            if (isPerimeterLayer)
                             {
-                                Parts[PartIndex].Shapes[toys].IsPerimeter = true;
-                                tempWidth = Parts[PartIndex].Shapes[toys].BoundingBoxWidth;
-                                tempLength = Parts[PartIndex].Shapes[toys].BoundingBoxHeight;
+                                Parts[PartIndex].Shapes[shapeIndex].IsPerimeter = true;
+                                tempWidth = Parts[PartIndex].Shapes[shapeIndex].BoundingBoxWidth;
+                                tempLength = Parts[PartIndex].Shapes[shapeIndex].BoundingBoxHeight;
                                 break;
                             }
                         }
@@ -215,7 +215,7 @@ namespace PartNester4
             Parts[PartIndex].SheetNumber = trkSheet.Value;
             Parts[PartIndex].Start_X = 0d;
             Parts[PartIndex].Start_Y = 0d;
-            toys = checked(toys + 1);
+            shapeIndex = checked(shapeIndex + 1);
             if (!cboMaterial.Items.Contains(mMaterial))
             {
                 cboMaterial.Items.Add(mMaterial);
@@ -263,8 +263,8 @@ namespace PartNester4
             double pX = 0d;
             double pY = 0d;
             {
-                var loopTo = checked(Parts[PartIndex].Shapes.Count - 1);
-                for (shapeIdx = 0; shapeIdx <= loopTo; shapeIdx = checked(shapeIdx + 1))
+                var lastShape = checked(Parts[PartIndex].Shapes.Count - 1);
+                for (shapeIdx = 0; shapeIdx <= lastShape; shapeIdx = checked(shapeIdx + 1))
                 {
                     if (Parts[PartIndex].Shapes[shapeIdx].IsPerimeter)
                     {
@@ -315,7 +315,7 @@ namespace PartNester4
 
         private void UpdateCheck()
         {
-            var bu = new clsRestore();
+            var restorer = new clsRestore();
 
             string DownloadFolderKnownFolderID = PartNester4.modMisc.GetDownloadFolderPath();
             string[] PalsInFolder = System.IO.Directory.GetFiles(DownloadFolderKnownFolderID, "*.pal");
@@ -326,11 +326,11 @@ namespace PartNester4
                 {
                     System.Console.WriteLine("User clicked Yes.");
                     string RestoreToFolder = modMyini.SettingsFolder;
-                    var loopTo = checked(PalsInFolder.Length - 1);
-                    for (int i = 0; i <= loopTo; i = checked(i + 1))
+                    var lastPal = checked(PalsInFolder.Length - 1);
+                    for (int i = 0; i <= lastPal; i = checked(i + 1))
                     {
                         string FName = PalsInFolder[i];
-                        if (bu.Restore(FName, RestoreToFolder))
+                        if (restorer.Restore(FName, RestoreToFolder))
                             System.IO.File.Delete(PalsInFolder[i]);
                     }
                 }
@@ -351,12 +351,12 @@ namespace PartNester4
             }
 
             Waste.Clear();
-            var loopTo = checked(usedMaterials.Sheets.Count - 1);
-            for (int mindex = 0; mindex <= loopTo; mindex = checked(mindex + 1))
+            var lastMaterial = checked(usedMaterials.Sheets.Count - 1);
+            for (int mindex = 0; mindex <= lastMaterial; mindex = checked(mindex + 1))
             {
                 NestingMaterialKey = usedMaterials.Sheets.Keys.ElementAtOrDefault(mindex);
-                var loopTo1 = checked(usedMaterials.Sheets[NestingMaterialKey].cv.Count - 1);
-                for (int sindex = 0; sindex <= loopTo1; sindex = checked(sindex + 1))
+                var lastSheet = checked(usedMaterials.Sheets[NestingMaterialKey].cv.Count - 1);
+                for (int sindex = 0; sindex <= lastSheet; sindex = checked(sindex + 1))
                 {
                     double SheetX = usedMaterials.Sheets[NestingMaterialKey].cv[sindex].SheetX;
                     double SheetY = usedMaterials.Sheets[NestingMaterialKey].cv[sindex].SheetY;
@@ -662,8 +662,8 @@ namespace PartNester4
             int ind;
             List<clsXYZ> tempXYZ = new List<clsXYZ>();
             lstShape temlstshape = new lstShape();
-            int loopTo = checked(tempWaste.Count - 1);
-            for (ind = 0; ind <= loopTo; ind = checked(ind + 1))
+            int lastWaste = checked(tempWaste.Count - 1);
+            for (ind = 0; ind <= lastWaste; ind = checked(ind + 1))
             {
                 start[0] = tempWaste[ind].Start_X;
                 start[1] = tempWaste[ind].Start_Y;
@@ -698,7 +698,7 @@ namespace PartNester4
             }
             if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(modMyini.XMLReadSetting("Nesting", "TrimSheet", "False", ""), "True", false) == 0)
             {
-                var toptp = new clsParts();
+                var trimPart = new clsParts();
                 double trimOffset = modMisc.mySettings.Nesting.Edge_Spacing / 2d;
                 tempXYZ = new List<clsXYZ>();
                 tempXYZ = Rectangle(offsetX + trimOffset, offsetY + trimOffset, offsetX + SheetX - trimOffset, offsetY + SheetY - trimOffset, SheetZ, "Trim");
@@ -708,12 +708,12 @@ namespace PartNester4
                 temlstshape.LayerName = "TrimSheet";
                 temlstshape.isclosed = true;
                 temlstshape.Side = 1;
-                toptp.Shapes.Add(temlstshape);
-                toptp.SheetNumber = SheetNo;
-                toptp.Material_Type = MaterialKey;
-                toptp.Part_Name = "SheetTrim";
-                toptp.WasteUseable = true;
-                Waste.Add(toptp);
+                trimPart.Shapes.Add(temlstshape);
+                trimPart.SheetNumber = SheetNo;
+                trimPart.Material_Type = MaterialKey;
+                trimPart.Part_Name = "SheetTrim";
+                trimPart.WasteUseable = true;
+                Waste.Add(trimPart);
             }
         }
         #endregion

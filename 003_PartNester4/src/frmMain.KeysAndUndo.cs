@@ -166,9 +166,9 @@ namespace PartNester4
             var layers = sel.Select(s => s.LayerName ?? "").Distinct().ToList();
             info.txtShapeZ.Text = depths.Count == 1 ? Conversions.ToString(depths[0]) : depths.Count == 0 ? "0" : "Varies";
             info.cboShapeLayer.Text = layers.Count == 1 ? layers[0] : "";
-            var b = modBounds.GetCombinedBounds(sel);
-            info.txtShapeX.Text = Conversions.ToString(Math.Round(b.MaxX - b.MinX, 4));
-            info.txtShapeY.Text = Conversions.ToString(Math.Round(b.MaxY - b.MinY, 4));
+            var selectionBounds = modBounds.GetCombinedBounds(sel);
+            info.txtShapeX.Text = Conversions.ToString(Math.Round(selectionBounds.MaxX - selectionBounds.MinX, 4));
+            info.txtShapeY.Text = Conversions.ToString(Math.Round(selectionBounds.MaxY - selectionBounds.MinY, 4));
             info.chkIsPerimeter.Checked = sel.Any(s => s.IsPerimeter);
         }
     }

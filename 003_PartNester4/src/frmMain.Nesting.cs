@@ -26,8 +26,8 @@ namespace PartNester4
 		{
 			SheetViewerControl1.CleanSheet = true;
 			SheetViewerControl1.InvalidateQueued();
-			int loopTo = Parts.Count - 1;
-			for (int i = 0; i <= loopTo; i++)
+			int lastPart = Parts.Count - 1;
+			for (int i = 0; i <= lastPart; i++)
 				AdjustXYZStart(i, -1);
 
 			nest();
@@ -63,8 +63,8 @@ namespace PartNester4
 				{
 					case ".dxf":
 						{
-							int loopTo = Information.UBound(fname, 1);
-							for (int idx = 0; idx <= loopTo; idx++)
+							int lastFile = Information.UBound(fname, 1);
+							for (int idx = 0; idx <= lastFile; idx++)
 								OpenDXFpart((string)fname[idx]);
 
 							break;
@@ -105,8 +105,8 @@ namespace PartNester4
 				var fname = dlg.FileNames;
 				dlg = null;
 				string filePath = path;
-				int loopTo = Information.UBound(fname, 1);
-				for (int idx = 0; idx <= loopTo; idx++)
+				int lastFile = Information.UBound(fname, 1);
+				for (int idx = 0; idx <= lastFile; idx++)
 					OpenDXFpart((string)fname[idx]);
 			}
 		}
@@ -148,8 +148,8 @@ namespace PartNester4
 				w,
 				d
 			};
-			var loopTo = dims.Count - 1;
-			for (int i = 0; i <= loopTo; i++)
+			var lastDim = dims.Count - 1;
+			for (int i = 0; i <= lastDim; i++)
 			{
 				if (Math.Abs(dims[i] - thick) <= eps)
 				{
@@ -283,9 +283,9 @@ namespace PartNester4
 				allow_rotate = 1;
 
 			// Set each parts quantity to 1
-			int loopTo = checked(Parts.Count - 1);
+			int lastPart = checked(Parts.Count - 1);
 			// Each part is sent to the optimizer as one demand piece, so quantity is forced to 1.
-			for (int p = 0; p <= loopTo; p++)
+			for (int p = 0; p <= lastPart; p++)
 				Parts[p].Quantity = 1;
 
 			cboMaterial.Items.Clear();
@@ -294,8 +294,8 @@ namespace PartNester4
 			usedMaterials = new clsSheets();
 
 			int i;
-			int loopTo1 = checked(queryMat.Count - 1);
-			for (int qm = 0; qm <= loopTo1; qm++)
+			int lastMaterial = checked(queryMat.Count - 1);
+			for (int qm = 0; qm <= lastMaterial; qm++)
 			{
 				key = queryMat.ElementAtOrDefault(qm).Key;
 
@@ -313,8 +313,8 @@ namespace PartNester4
 				// The count from the grouping is replaced by a recount of nestable parts of this
 				// material, which sets NumberOfDemandPieces.
 				mat_count = 0;
-				int loopTo2 = checked(Parts.Count - 1);
-				for (int p = 0; p <= loopTo2; p++)
+				int lastPartToCount = checked(Parts.Count - 1);
+				for (int p = 0; p <= lastPartToCount; p++)
 				{
 					if (Parts[p].IncludeNest && Operators.CompareString(Parts[p].Material_Type, key, false) == 0)
 					{
@@ -330,8 +330,8 @@ namespace PartNester4
 				{
 					int sheet_count = Materials.Sheets[key].cv.Count;
 					mEdgeTrim = Materials.Sheets[key].EdgeTrm;
-					int loopTo3 = checked(sheet_count - 1);
-					for (int sc = 0; sc <= loopTo3; sc++)
+					int lastStockSheet = checked(sheet_count - 1);
+					for (int sc = 0; sc <= lastStockSheet; sc++)
 					{
 						int sheetqty = checked((int)Math.Round(Materials.Sheets[key].cv[sc].Quantity));
 						// Rotation is allowed if either the material or the global setting allows
@@ -345,8 +345,8 @@ namespace PartNester4
 							Canrotate = 0;
 						}
 
-						int loopTo4 = checked(sheetqty - 1);
-						for (int s = 0; s <= loopTo4; s++)
+						int lastSheetCopy = checked(sheetqty - 1);
+						for (int s = 0; s <= lastSheetCopy; s++)
 						{
 							var priority_on = Materials.Sheets[key].cv[sc].priority;
 							var SheetX = Materials.Sheets[key].cv[sc].SheetX;
@@ -378,15 +378,15 @@ namespace PartNester4
 				var priorityOn = i;
 				// When left blank it is used as a wildcard to use that sheet
 				var j = Optimization2DX1.NumberOfRepositoryPieces;
-				var loopTo5 = j - i + 1;
-				for (j = 1; j <= loopTo5; j++)
+				var remainingSlots = j - i + 1;
+				for (j = 1; j <= remainingSlots; j++)
 					Optimization2DX1.SetRepositoryPiece(j + i - 1, (int)Math.Round(SheetXx * 1000), (int)Math.Round(SheetYy * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), (int)Math.Round(mEdgeTrim * 1000), 1000, priorityOn, 0);
 
 				// Add each part demand
 				j = 0;
 
-				int loopTo6 = checked(Parts.Count - 1);
-				for (int p = 0; p <= loopTo6; p++)
+				int lastDemandPart = checked(Parts.Count - 1);
+				for (int p = 0; p <= lastDemandPart; p++)
 				{
 
 					// New optmization v7.10.5 =================================================
@@ -460,9 +460,9 @@ namespace PartNester4
 						Optimization2DX1.StartMultiStages();
 					}
 				}
-				catch (Exception e79)
+				catch (Exception ex)
 				{
-					ProjectData.SetProjectError(e79);
+					ProjectData.SetProjectError(ex);
 					MessageBox.Show("Please verify that each part contains a perimeter shape and that all part dimensions are valid.", "There was an issue during nesting.");
 					ProjectData.ClearProjectError();
 				}
@@ -475,15 +475,15 @@ namespace PartNester4
 			// Restore positions back to where they started on the sheet
 			Optimization2DX1 = null;
 			int j2;
-			int loopTo7 = checked(Parts.Count - 1);
-			for (j2 = 0; j2 <= loopTo7; j2 = checked(j2 + 1))
+			int lastPartToRestore = checked(Parts.Count - 1);
+			for (j2 = 0; j2 <= lastPartToRestore; j2 = checked(j2 + 1))
 				AdjustXYZStart(j2, 1);
 			SetCutOrder();
 			cboMaterial.Items.Clear();
 
 			// The material list is rebuilt from the sheets actually used.
-			foreach (var key1 in usedMaterials.Sheets.Keys)
-				cboMaterial.Items.Add(key1);
+			foreach (var materialKey in usedMaterials.Sheets.Keys)
+				cboMaterial.Items.Add(materialKey);
 			modMisc.HideSplash();
 		}
 		/// <summary>
@@ -542,8 +542,8 @@ namespace PartNester4
 			Optimization2DX1.BladeWidth = (int)Math.Round(Conversion.Val(j_PartSpacing * 1000));
 			Optimization2DX1.ManualArrangeSetRepositoryPiece((int)Math.Round(SheetX * 1000), (int)Math.Round(SheetY * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), (int)Math.Round(j_EdgeTrim * 1000), 0);
 			Optimization2DX1.ManualArrangeNumberOfDemandPieces = projectedPart.Count;
-			int loopTo = checked(projectedPart.Count - 1);
-			for (j = 0; j <= loopTo; j++)
+			int lastProjected = checked(projectedPart.Count - 1);
+			for (j = 0; j <= lastProjected; j++)
 			{
 				if (Operators.CompareString(projectedPart[j].Material_Type, key, false) == 0)
 				{
@@ -570,8 +570,8 @@ namespace PartNester4
 			// Find waste to nest onto
 			var sheetWaste = Waste.Where(w => w.SheetNumber == Sheetnumber && Operators.CompareString(w.Material_Type, key, false) == 0).ToList();
 			Optimization2DX1.ManualArrangeNumberOfWastes = sheetWaste.Count;
-			int loopTo1 = checked(sheetWaste.Count - 1);
-			for (j = 0; j <= loopTo1; j++)
+			int lastWaste = checked(sheetWaste.Count - 1);
+			for (j = 0; j <= lastWaste; j++)
 			{
 				// Each waste piece is sent to the optimizer as the bounding box of its first
 				// shape.
@@ -655,14 +655,14 @@ namespace PartNester4
 			var query = Parts.Where(a => a.SheetNumber == manualSheetNumber && Operators.CompareString(a.Material_Type, cboMaterial.Text, false) == 0).ToList();
 			SheetViewerControl1.CleanSheet = true;
 			SheetViewerControl1.InvalidateQueued();
-			int loopTo = checked(Parts.Count - 1);
+			int lastPart = checked(Parts.Count - 1);
 			// Positions are shifted the same way as before nesting, and shifted back at the end.
-			for (int i = 0; i <= loopTo; i++)
+			for (int i = 0; i <= lastPart; i++)
 				AdjustXYZStart(i, -1);
 
 			// Update parts to how Sheet arrange changed them.
-			int loopTo1 = checked(query.Count - 1);
-			for (int i = 0; i <= loopTo1; i++)
+			int lastQueried = checked(query.Count - 1);
+			for (int i = 0; i <= lastQueried; i++)
 			{
 				Optimization2DX1.ManualArrangeGetDemandPiece(i, out CurrentX, out CurrentY, out XSize, out YSize, out sheetnum, out Partnum);
 				query[Partnum].Start_X = CurrentX / 1000d;
@@ -671,11 +671,11 @@ namespace PartNester4
 
 			// Update Waste to when Sheet arrange changed them.
 			Waste.RemoveAll(w => w.SheetNumber == manualSheetNumber && Operators.CompareString(w.Material_Type, cboMaterial.Text, false) == 0);
-			int loopTo2 = checked(waste - 1);
-			for (int i = 0; i <= loopTo2; i++)
+			int lastWaste = checked(waste - 1);
+			for (int i = 0; i <= lastWaste; i++)
 			{
 				Optimization2DX1.ManualArrangeGetWaste(i, out CurrentX, out CurrentY, out XSize, out YSize);
-				var list1 = new clsParts();
+				var wastePart = new clsParts();
 				var NewShape = new lstShape();
 				var Outline = new List<clsXYZ>();
 				var line = new clsXYZ();
@@ -687,25 +687,25 @@ namespace PartNester4
 				NewShape.setBounding_box();
 				NewShape.LayerName = "Waste";
 				NewShape.isclosed = true;
-				list1.Shapes.Add(NewShape);
-				list1.SheetNumber = manualSheetNumber;
-				list1.Material_Type = cboMaterial.Text;
-				list1.Part_Name = "Waste";
-				list1.isWaste = true;
+				wastePart.Shapes.Add(NewShape);
+				wastePart.SheetNumber = manualSheetNumber;
+				wastePart.Material_Type = cboMaterial.Text;
+				wastePart.Part_Name = "Waste";
+				wastePart.isWaste = true;
 				if (NewShape.BoundingArea > Scrap_SqIn)
 				{
-					list1.WasteUseable = true;
+					wastePart.WasteUseable = true;
 				}
 				else
 				{
-					list1.WasteUseable = false;
+					wastePart.WasteUseable = false;
 				}
 
-				Waste.Add(list1);
+				Waste.Add(wastePart);
 			}
 
-			int loopTo3 = checked(Parts.Count - 1);
-			for (int i = 0; i <= loopTo3; i++)
+			int lastPartToRestore = checked(Parts.Count - 1);
+			for (int i = 0; i <= lastPartToRestore; i++)
 				AdjustXYZStart(i, 1);
 			SheetViewerControl1.CleanSheet = false;
 			SheetViewerControl1.FitToScreen(20);

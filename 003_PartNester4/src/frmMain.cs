@@ -233,39 +233,39 @@ namespace PartNester4
             set
             {
 
-                SheetViewerControl.MoveCompletedEventHandler obj = SheetViewerControl1_MoveCompleted;
-                KeyEventHandler obj2 = SheetViewerControl1_KeyDown;
-                SheetViewerControl.MouseWorldPositionChangedEventHandler obj3 = SheetViewerControl1_MouseWorldPositionChanged;
-                SheetViewerControl.MouseWorldPositionClickedEventHandler obj4 = SheetViewerControl1_MouseWorldPositionClicked;
-                MouseEventHandler obj5 = SheetViewerControl1_MouseDown;
-                SheetViewerControl.MeasureCompletedEventHandler obj6 = SheetViewerControl1_MeasureCompleted;
-                MouseEventHandler obj7 = SheetViewerControl1_MouseWheel;
-                EventHandler obj8 = SheetViewerControl1_ImeModeChanged;
+                SheetViewerControl.MoveCompletedEventHandler moveCompletedHandler = SheetViewerControl1_MoveCompleted;
+                KeyEventHandler keyDownHandler = SheetViewerControl1_KeyDown;
+                SheetViewerControl.MouseWorldPositionChangedEventHandler mouseWorldPositionChangedHandler = SheetViewerControl1_MouseWorldPositionChanged;
+                SheetViewerControl.MouseWorldPositionClickedEventHandler mouseWorldPositionClickedHandler = SheetViewerControl1_MouseWorldPositionClicked;
+                MouseEventHandler mouseDownHandler = SheetViewerControl1_MouseDown;
+                SheetViewerControl.MeasureCompletedEventHandler measureCompletedHandler = SheetViewerControl1_MeasureCompleted;
+                MouseEventHandler mouseWheelHandler = SheetViewerControl1_MouseWheel;
+                EventHandler imeModeChangedHandler = SheetViewerControl1_ImeModeChanged;
                 SheetViewerControl _SheetViewerControl = _SheetViewerControl1;
                 if (_SheetViewerControl is not null)
                 {
-                    _SheetViewerControl.MoveCompleted -= obj;
-                    _SheetViewerControl.KeyDown -= obj2;
-                    _SheetViewerControl.MouseWorldPositionChanged -= obj3;
-                    _SheetViewerControl.MouseWorldPositionClicked -= obj4;
-                    _SheetViewerControl.MouseDown -= obj5;
-                    _SheetViewerControl.MeasureCompleted -= obj6;
-                    _SheetViewerControl.MouseWheel -= obj7;
-                    _SheetViewerControl.ImeModeChanged -= obj8;
+                    _SheetViewerControl.MoveCompleted -= moveCompletedHandler;
+                    _SheetViewerControl.KeyDown -= keyDownHandler;
+                    _SheetViewerControl.MouseWorldPositionChanged -= mouseWorldPositionChangedHandler;
+                    _SheetViewerControl.MouseWorldPositionClicked -= mouseWorldPositionClickedHandler;
+                    _SheetViewerControl.MouseDown -= mouseDownHandler;
+                    _SheetViewerControl.MeasureCompleted -= measureCompletedHandler;
+                    _SheetViewerControl.MouseWheel -= mouseWheelHandler;
+                    _SheetViewerControl.ImeModeChanged -= imeModeChangedHandler;
                 }
 
                 _SheetViewerControl1 = value;
                 _SheetViewerControl = _SheetViewerControl1;
                 if (_SheetViewerControl is not null)
                 {
-                    _SheetViewerControl.MoveCompleted += obj;
-                    _SheetViewerControl.KeyDown += obj2;
-                    _SheetViewerControl.MouseWorldPositionChanged += obj3;
-                    _SheetViewerControl.MouseWorldPositionClicked += obj4;
-                    _SheetViewerControl.MouseDown += obj5;
-                    _SheetViewerControl.MeasureCompleted += obj6;
-                    _SheetViewerControl.MouseWheel += obj7;
-                    _SheetViewerControl.ImeModeChanged += obj8;
+                    _SheetViewerControl.MoveCompleted += moveCompletedHandler;
+                    _SheetViewerControl.KeyDown += keyDownHandler;
+                    _SheetViewerControl.MouseWorldPositionChanged += mouseWorldPositionChangedHandler;
+                    _SheetViewerControl.MouseWorldPositionClicked += mouseWorldPositionClickedHandler;
+                    _SheetViewerControl.MouseDown += mouseDownHandler;
+                    _SheetViewerControl.MeasureCompleted += measureCompletedHandler;
+                    _SheetViewerControl.MouseWheel += mouseWheelHandler;
+                    _SheetViewerControl.ImeModeChanged += imeModeChangedHandler;
                 }
             }
         }

@@ -14,7 +14,7 @@ namespace PartNester4
 
         private void Optimization2DX1_OnFinish()
         {
-            int n;
+            int usedSheetCount;
             int i = 0;
             int j;
             int tmpPart = 0;
@@ -40,7 +40,7 @@ namespace PartNester4
             string draw_scrap = modMisc.mySettings.Nesting.Draw_Scrap;
             string CollectSaw = modMisc.mySettings.ToolPath.BeamSaw;
 
-            n = (int)Optimization2DX1.TotalNumberOfUtilizedRepositoryPieces;
+            usedSheetCount = (int)Optimization2DX1.TotalNumberOfUtilizedRepositoryPieces;
             // This call runs before the sheet loop only to get k for the first demand piece on the
             // first used sheet. Its Depth becomes Part_Height, which is the thickness given to
             // every sheet built from settings below.
@@ -52,7 +52,7 @@ namespace PartNester4
             var removepart = new List<clsParts>();
 
             i = 0;
-            while (i <= n - 1)
+            while (i <= usedSheetCount - 1)
             {
                 Optimization2DX1.GetUtilizedRepositoryPiece(i, out j, out TheRepositoryPieceKey1);
                 Optimization2DX1.SurfaceCovered(i, out PieceHoleInfo, out DesignTimeFace, out PieceCutInfo);
@@ -253,23 +253,23 @@ namespace PartNester4
                 // converted with Conversions.ToBoolean, so its text must parse as a boolean.
                 if (Conversions.ToBoolean(CollectSaw))
                 {
-                    int piece = 0;
+                    int cutCount = 0;
                     int y = 0;
                     int z = 0;
                     clsSawCuts sc = new clsSawCuts();
                     clsXYZ sawcut = new clsXYZ();
                     // Only the first out value is used, as the number of cuts on sheet i. The
                     // other two are ignored.
-                    Optimization2DX1.NumberOfCuttings(i, out piece, out y, out z);
+                    Optimization2DX1.NumberOfCuttings(i, out cutCount, out y, out z);
 
                     sc = new clsSawCuts();
-                    int PieceNumberOfCuttingPatterns = piece - 1;
-                    int n1 = 0;
-                    for (; n1 <= PieceNumberOfCuttingPatterns; n1++)
+                    int PieceNumberOfCuttingPatterns = cutCount - 1;
+                    int cutIndex = 0;
+                    for (; cutIndex <= PieceNumberOfCuttingPatterns; cutIndex++)
                     {
                         sawcut = new clsXYZ();
                         int CuttingPattern_X1, CuttingPattern_Y1, CuttingPattern_X2, CuttingPattern_Y2;
-                        Optimization2DX1.GetCut(i, n1, out CuttingPattern_X1, out CuttingPattern_Y1, out CuttingPattern_X2, out CuttingPattern_Y2, out CutMatX, out CutMatY, out CutMatZ);
+                        Optimization2DX1.GetCut(i, cutIndex, out CuttingPattern_X1, out CuttingPattern_Y1, out CuttingPattern_X2, out CuttingPattern_Y2, out CutMatX, out CutMatY, out CutMatZ);
                         sawcut.X1 = CuttingPattern_X1;
                         sawcut.Y1 = CuttingPattern_Y1;
                         sawcut.X2 = CuttingPattern_X2;
@@ -458,11 +458,11 @@ namespace PartNester4
                     firsty = 0d;
 
                     // find the bottom left point
-                    var loopTo = importedShapes.Count - 1;
+                    var lastImported = importedShapes.Count - 1;
                     // The search looks for a shape whose bounding minimum corner sits exactly at
                     // the origin. If one is found, firsty becomes that shape's height. If none is
                     // found, firsty keeps the minimum Y of the last shape checked.
-                    for (i = 0; i <= loopTo; i++)
+                    for (i = 0; i <= lastImported; i++)
                     {
                         importedShapes[i].setBounding_box();
                         firstx = importedShapes[i].BoundingMinX;
@@ -598,8 +598,8 @@ namespace PartNester4
                 Parts.Add(newPart);
 
                 // closed up the poly
-                var loopTo1 = newPart.Shapes.Count - 1;
-                for (i = 0; i <= loopTo1; i++)
+                var lastShape = newPart.Shapes.Count - 1;
+                for (i = 0; i <= lastShape; i++)
                 {
                     if (!newPart.Shapes[i].isCircle)
                     {
@@ -615,8 +615,8 @@ namespace PartNester4
                             newPart.Shapes[i].PolyDir = -1;
                         }
 
-                        var loopTo2 = newPart.Shapes[i].Shape.Count - 1;
-                        for (j = 0; j <= loopTo2; j++)
+                        var lastSegment = newPart.Shapes[i].Shape.Count - 1;
+                        for (j = 0; j <= lastSegment; j++)
                         {
                             // A shape is marked closed when any segment starts where the last
                             // segment ends. This check never clears the flag.
@@ -667,11 +667,11 @@ namespace PartNester4
                     firsty = 0d;
 
                     // find first
-                    var loopTo = importedShapes.Count - 1;
+                    var lastImported = importedShapes.Count - 1;
                     // This search works the same way as in the importer above. firsty becomes the
                     // height of the shape whose minimum corner is at the origin, or else the last
                     // minimum Y checked.
-                    for (i = 0; i <= loopTo; i++)
+                    for (i = 0; i <= lastImported; i++)
                     {
                         importedShapes[i].setBounding_box();
                         firstx = importedShapes[i].BoundingMinX;
@@ -697,8 +697,8 @@ namespace PartNester4
                 shapesAreMetric = true;
                 foreach (var tmpShape in importedShapes)
                 {
-                    var loopTo1 = tmpShape.Shape.Count - 1;
-                    for (i = 0; i <= loopTo1; i++)
+                    var lastSegment = tmpShape.Shape.Count - 1;
+                    for (i = 0; i <= lastSegment; i++)
                     {
                         if (Convert.ToDouble(tmpShape.Shape[i].Z1) != 0d || Convert.ToDouble(tmpShape.Shape[i].Z2) != 0d)
                         {
@@ -768,8 +768,8 @@ namespace PartNester4
                 Parts.Add(newPart);
 
                 // closed up the poly
-                var loopTo2 = newPart.Shapes.Count - 1;
-                for (i = 0; i <= loopTo2; i++)
+                var lastShape = newPart.Shapes.Count - 1;
+                for (i = 0; i <= lastShape; i++)
                 {
                     if (!newPart.Shapes[i].isCircle)
                     {
@@ -785,8 +785,8 @@ namespace PartNester4
                             newPart.Shapes[i].PolyDir = -1;
                         }
 
-                        var loopTo3 = newPart.Shapes[i].Shape.Count - 1;
-                        for (j = 0; j <= loopTo3; j++)
+                        var lastSegment = newPart.Shapes[i].Shape.Count - 1;
+                        for (j = 0; j <= lastSegment; j++)
                         {
                             // Any segment starting at the last segment's end point marks the shape
                             // as closed.

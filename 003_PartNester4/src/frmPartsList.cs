@@ -52,11 +52,11 @@ public class frmPartsList : Form
 		{
 			// When the control is replaced, the handlers move with it: they are detached from the
 			// old grid and attached to the new one, so only one grid ever raises these events.
-			DataGridViewCellEventHandler value2 = dgvPartsList_CellValueChanged;
+			DataGridViewCellEventHandler cellValueChangedHandler = dgvPartsList_CellValueChanged;
 			DataGridView dgvPartsList = _dgvPartsList;
 			if (dgvPartsList != null)
 			{
-				dgvPartsList.CellValueChanged -= value2;
+				dgvPartsList.CellValueChanged -= cellValueChangedHandler;
 				dgvPartsList.CurrentCellDirtyStateChanged -= dgvPartsList_CurrentCellDirtyStateChanged;
 			}
 
@@ -64,7 +64,7 @@ public class frmPartsList : Form
 			dgvPartsList = _dgvPartsList;
 			if (dgvPartsList != null)
 			{
-				dgvPartsList.CellValueChanged += value2;
+				dgvPartsList.CellValueChanged += cellValueChangedHandler;
 				dgvPartsList.CurrentCellDirtyStateChanged += dgvPartsList_CurrentCellDirtyStateChanged;
 			}
 		}
@@ -80,18 +80,18 @@ public class frmPartsList : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler value2 = cboMaterial_SelectedIndexChanged_1;
+			EventHandler selectedIndexChangedHandler = cboMaterial_SelectedIndexChanged_1;
 			ComboBox cboMaterial = _cboMaterial;
 			if (cboMaterial != null)
 			{
-				cboMaterial.SelectedIndexChanged -= value2;
+				cboMaterial.SelectedIndexChanged -= selectedIndexChangedHandler;
 			}
 
 			_cboMaterial = value;
 			cboMaterial = _cboMaterial;
 			if (cboMaterial != null)
 			{
-				cboMaterial.SelectedIndexChanged += value2;
+				cboMaterial.SelectedIndexChanged += selectedIndexChangedHandler;
 			}
 		}
 	}
@@ -120,18 +120,18 @@ public class frmPartsList : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler value2 = chkAll_CheckedChanged;
+			EventHandler checkedChangedHandler = chkAll_CheckedChanged;
 			CheckBox chkAll = _chkAll;
 			if (chkAll != null)
 			{
-				chkAll.CheckedChanged -= value2;
+				chkAll.CheckedChanged -= checkedChangedHandler;
 			}
 
 			_chkAll = value;
 			chkAll = _chkAll;
 			if (chkAll != null)
 			{
-				chkAll.CheckedChanged += value2;
+				chkAll.CheckedChanged += checkedChangedHandler;
 			}
 		}
 	}
@@ -207,17 +207,17 @@ public class frmPartsList : Form
 	{
 		checked
 		{
-			int num;
+			int i;
 
 			key = PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Text;
-			int num2 = PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Items.Count - 1;
-			num = 0;
-			while (num <= num2)
+			int lastMaterial = PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Items.Count - 1;
+			i = 0;
+			while (i <= lastMaterial)
 			{
 				// The material choices are copied from the main form's combo box, so both lists
 				// hold the same items in the same order.
-				cboMaterial.Items.Add(RuntimeHelpers.GetObjectValue(PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Items[num]));
-				num++;
+				cboMaterial.Items.Add(RuntimeHelpers.GetObjectValue(PartNester4.My.MyProject.Forms.frmMain.cboMaterial.Items[i]));
+				i++;
 			}
 
 			// The columns are built by hand and bound through DataPropertyName. Column 0 must stay
@@ -227,42 +227,42 @@ public class frmPartsList : Form
 			dgvPartsList.RowTemplate.Height = 20;
 			dgvPartsList.AllowUserToAddRows = false;
 			dgvPartsList.Columns.Clear();
-			DataGridViewCheckBoxColumn dataGridViewCheckBoxColumn = new DataGridViewCheckBoxColumn();
-			dataGridViewCheckBoxColumn.DataPropertyName = "IncludeNest";
-			dataGridViewCheckBoxColumn.HeaderText = "";
-			dataGridViewCheckBoxColumn.Name = "IncludeNest";
-			dgvPartsList.Columns.Add(dataGridViewCheckBoxColumn);
+			DataGridViewCheckBoxColumn includeColumn = new DataGridViewCheckBoxColumn();
+			includeColumn.DataPropertyName = "IncludeNest";
+			includeColumn.HeaderText = "";
+			includeColumn.Name = "IncludeNest";
+			dgvPartsList.Columns.Add(includeColumn);
 			DataGridViewColumnCollection columns = dgvPartsList.Columns;
-			DataGridViewTextBoxColumn dataGridViewTextBoxColumn = new DataGridViewTextBoxColumn();
-			dataGridViewTextBoxColumn.DataPropertyName = "Part_Name";
-			dataGridViewTextBoxColumn.HeaderText = "Part Name";
-			dataGridViewTextBoxColumn.ReadOnly = true;
-			dataGridViewTextBoxColumn.Name = "Partname";
-			columns.Add(dataGridViewTextBoxColumn);
+			DataGridViewTextBoxColumn partNameColumn = new DataGridViewTextBoxColumn();
+			partNameColumn.DataPropertyName = "Part_Name";
+			partNameColumn.HeaderText = "Part Name";
+			partNameColumn.ReadOnly = true;
+			partNameColumn.Name = "Partname";
+			columns.Add(partNameColumn);
 			DataGridViewColumnCollection columns2 = dgvPartsList.Columns;
-			DataGridViewTextBoxColumn dataGridViewTextBoxColumn2 = new DataGridViewTextBoxColumn();
-			dataGridViewTextBoxColumn2.DataPropertyName = "Width";
-			dataGridViewTextBoxColumn2.HeaderText = "Width";
-			dataGridViewTextBoxColumn2.ReadOnly = true;
-			columns2.Add(dataGridViewTextBoxColumn2);
+			DataGridViewTextBoxColumn widthColumn = new DataGridViewTextBoxColumn();
+			widthColumn.DataPropertyName = "Width";
+			widthColumn.HeaderText = "Width";
+			widthColumn.ReadOnly = true;
+			columns2.Add(widthColumn);
 			DataGridViewColumnCollection columns3 = dgvPartsList.Columns;
-			DataGridViewTextBoxColumn dataGridViewTextBoxColumn3 = new DataGridViewTextBoxColumn();
-			dataGridViewTextBoxColumn3.DataPropertyName = "Length";
-			dataGridViewTextBoxColumn3.HeaderText = "Length";
-			dataGridViewTextBoxColumn3.ReadOnly = true;
-			columns3.Add(dataGridViewTextBoxColumn3);
+			DataGridViewTextBoxColumn lengthColumn = new DataGridViewTextBoxColumn();
+			lengthColumn.DataPropertyName = "Length";
+			lengthColumn.HeaderText = "Length";
+			lengthColumn.ReadOnly = true;
+			columns3.Add(lengthColumn);
 			DataGridViewColumnCollection columns4 = dgvPartsList.Columns;
-			DataGridViewTextBoxColumn dataGridViewTextBoxColumn4 = new DataGridViewTextBoxColumn();
-			dataGridViewTextBoxColumn4.DataPropertyName = "Unit_Number";
-			dataGridViewTextBoxColumn4.HeaderText = "Unit_Number";
-			dataGridViewTextBoxColumn4.ReadOnly = true;
-			columns4.Add(dataGridViewTextBoxColumn4);
+			DataGridViewTextBoxColumn unitNumberColumn = new DataGridViewTextBoxColumn();
+			unitNumberColumn.DataPropertyName = "Unit_Number";
+			unitNumberColumn.HeaderText = "Unit_Number";
+			unitNumberColumn.ReadOnly = true;
+			columns4.Add(unitNumberColumn);
 			DataGridViewColumnCollection columns5 = dgvPartsList.Columns;
-			DataGridViewTextBoxColumn dataGridViewTextBoxColumn5 = new DataGridViewTextBoxColumn();
-			dataGridViewTextBoxColumn5.DataPropertyName = "SheetNumber";
-			dataGridViewTextBoxColumn5.HeaderText = "SheetNumber";
-			dataGridViewTextBoxColumn5.ReadOnly = true;
-			columns5.Add(dataGridViewTextBoxColumn5);
+			DataGridViewTextBoxColumn sheetNumberColumn = new DataGridViewTextBoxColumn();
+			sheetNumberColumn.DataPropertyName = "SheetNumber";
+			sheetNumberColumn.HeaderText = "SheetNumber";
+			sheetNumberColumn.ReadOnly = true;
+			columns5.Add(sheetNumberColumn);
 			string materialType = cboMaterial.Text;
 			// Material_Type must match the combo text exactly, using a binary, case-sensitive
 			// comparison.
@@ -401,11 +401,11 @@ public class frmPartsList : Form
 	{
 		checked
 		{
-			List<DataGridViewRow> list = (from r in dgvPartsList.Rows.Cast<DataGridViewRow>()
+			List<DataGridViewRow> dataRows = (from r in dgvPartsList.Rows.Cast<DataGridViewRow>()
 										  where !r.IsNewRow
 										  select r).ToList();
 			// An empty grid always shows the header unchecked.
-			if (list.Count == 0)
+			if (dataRows.Count == 0)
 			{
 				// The flag stops CheckedChanged from pushing this programmatic value back onto
 				// every row.
@@ -417,7 +417,7 @@ public class frmPartsList : Form
 			{
 				// The header counts as checked only when every row is ticked. A null cell counts
 				// as unticked.
-				bool isChecked = list.All(delegate (DataGridViewRow r)
+				bool isChecked = dataRows.All(delegate (DataGridViewRow r)
 				{
 					object value = r.Cells[0].Value;
 					if (value == null)
@@ -438,7 +438,7 @@ public class frmPartsList : Form
 	{
 		checked
 		{
-			int num = 0;
+			int totalColumnWidth = 0;
 			IEnumerator enumerator = null;
 			try
 			{
@@ -446,7 +446,7 @@ public class frmPartsList : Form
 				while (enumerator.MoveNext())
 				{
 					DataGridViewColumn dataGridViewColumn = (DataGridViewColumn)enumerator.Current;
-					num += dataGridViewColumn.Width;
+					totalColumnWidth += dataGridViewColumn.Width;
 				}
 			}
 			finally
@@ -459,7 +459,7 @@ public class frmPartsList : Form
 
 			// The grid is widened to fit every column plus the row headers and 2 pixels of border.
 			// For example, columns totalling 500 with row headers of 82 give a width of 584.
-			dgvPartsList.Width = num + dgvPartsList.RowHeadersWidth + 2;
+			dgvPartsList.Width = totalColumnWidth + dgvPartsList.RowHeadersWidth + 2;
 			dgvPartsList.Height = GroupBox1.Height - 20;
 			GroupBox1.Width = dgvPartsList.Width + 20;
 			// The group box keeps a 20-pixel margin around the grid, and the form adds 40 more.
@@ -480,14 +480,14 @@ public class frmPartsList : Form
 		ListSortDirection direction = ((column.HeaderCell.SortGlyphDirection == SortOrder.Descending) ? ListSortDirection.Ascending : ListSortDirection.Descending);
 		// If DataSource is not a List<clsParts>, the sort falls back to the main form's full parts
 		// list.
-		List<clsParts> list = dgvPartsList.DataSource as List<clsParts>;
-		if (list == null)
+		List<clsParts> sourceParts = dgvPartsList.DataSource as List<clsParts>;
+		if (sourceParts == null)
 		{
-			list = PartNester4.My.MyProject.Forms.frmMain.Parts.ToList();
+			sourceParts = PartNester4.My.MyProject.Forms.frmMain.Parts.ToList();
 		}
 
 		// ListSortDirection.Ascending is 0, so any nonzero value here means descending.
-		List<clsParts> userSource = ((direction != 0) ? list.OrderByDescending((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList() : list.OrderBy((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList());
+		List<clsParts> userSource = ((direction != 0) ? sourceParts.OrderByDescending((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList() : sourceParts.OrderBy((clsParts p) => GetPropertyValue(p, column.DataPropertyName)).ToList());
 		dgvPartsList.DataSource = userSource;
 		column.HeaderCell.SortGlyphDirection = ((direction == ListSortDirection.Ascending) ? SortOrder.Ascending : SortOrder.Descending);
 		UpdateHeaderCheckBoxState();
@@ -525,9 +525,9 @@ public class frmPartsList : Form
 			{
 				// Old highlights are cleared first, so only the latest match set stays yellow.
 				ClearRowHighlights();
-				string text = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[1].Value));
-				string text2 = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[2].Value));
-				string text3 = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[3].Value));
+				string clickedName = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[1].Value));
+				string clickedWidth = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[2].Value));
+				string clickedLength = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[3].Value));
 				IEnumerator enumerator = null;
 				try
 				{
@@ -540,10 +540,10 @@ public class frmPartsList : Form
 							continue;
 						}
 
-						string text4 = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[1].Value));
-						string text5 = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[2].Value));
-						string text6 = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[3].Value));
-						if (string.Equals(text, text4, StringComparison.Ordinal) && string.Equals(text2, text5, StringComparison.Ordinal) && string.Equals(text3, text6, StringComparison.Ordinal))
+						string rowName = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[1].Value));
+						string rowWidth = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[2].Value));
+						string rowLength = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[3].Value));
+						if (string.Equals(clickedName, rowName, StringComparison.Ordinal) && string.Equals(clickedWidth, rowWidth, StringComparison.Ordinal) && string.Equals(clickedLength, rowLength, StringComparison.Ordinal))
 						{
 							row.DefaultCellStyle.BackColor = Color.LightYellow;
 						}
@@ -562,29 +562,29 @@ public class frmPartsList : Form
 				// Clicking column 4 highlights every row with the same sheet number, compared as
 				// ordinal text.
 				ClearRowHighlights();
-				string text7 = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[4].Value));
-				IEnumerator enumerator2 = null;
+				string clickedUnitNumber = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[4].Value));
+				IEnumerator enumerator = null;
 				try
 				{
-					enumerator2 = ((IEnumerable)dgvPartsList.Rows).GetEnumerator();
-					while (enumerator2.MoveNext())
+					enumerator = ((IEnumerable)dgvPartsList.Rows).GetEnumerator();
+					while (enumerator.MoveNext())
 					{
-						DataGridViewRow row2 = (DataGridViewRow)enumerator2.Current;
-						if (!row2.IsNewRow)
+						DataGridViewRow row = (DataGridViewRow)enumerator.Current;
+						if (!row.IsNewRow)
 						{
-							string text8 = Convert.ToString(RuntimeHelpers.GetObjectValue(row2.Cells[4].Value));
-							if (string.Equals(text7, text8, StringComparison.Ordinal))
+							string rowUnitNumber = Convert.ToString(RuntimeHelpers.GetObjectValue(row.Cells[4].Value));
+							if (string.Equals(clickedUnitNumber, rowUnitNumber, StringComparison.Ordinal))
 							{
-								row2.DefaultCellStyle.BackColor = Color.LightYellow;
+								row.DefaultCellStyle.BackColor = Color.LightYellow;
 							}
 						}
 					}
 				}
 				finally
 				{
-					if (enumerator2 is IDisposable)
+					if (enumerator is IDisposable)
 					{
-						(enumerator2 as IDisposable).Dispose();
+						(enumerator as IDisposable).Dispose();
 					}
 				}
 			}

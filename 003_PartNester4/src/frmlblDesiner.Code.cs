@@ -42,8 +42,7 @@ public partial class frmlblDesiner
 		cboFont.Items.Clear();
 		InstalledFontCollection installedFontCollection = new InstalledFontCollection();
 		FontFamily[] families = installedFontCollection.Families;
-		FontFamily[] array = families;
-		foreach (FontFamily fontFamily in array)
+		foreach (FontFamily fontFamily in families)
 		{
 			cboFont.Items.Add(fontFamily.Name);
 		}
@@ -56,23 +55,22 @@ public partial class frmlblDesiner
 
 	public void loadLabels()
 	{
-		string path;
-		string[] array;
-		string text2;
+		string templateName;
+		string[] templateFiles;
+		string extension;
 		// If the folder is missing, the list is left as it was.
 		if (Directory.Exists(Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates")))
 		{
-			array = Directory.GetFiles(Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates"));
+			templateFiles = Directory.GetFiles(Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates"));
 			cboLabels.Items.Clear();
-			string[] array2 = array;
-			foreach (string text in array2)
+			foreach (string templateFile in templateFiles)
 			{
-				text2 = Path.GetExtension(text);
+				extension = Path.GetExtension(templateFile);
 				// A binary compare, so files ending in ".XML" are not listed.
-				if (Operators.CompareString(text2, ".xml", TextCompare: false) == 0)
+				if (Operators.CompareString(extension, ".xml", TextCompare: false) == 0)
 				{
-					path = Path.GetFileNameWithoutExtension(text);
-					cboLabels.Items.Add(path);
+					templateName = Path.GetFileNameWithoutExtension(templateFile);
+					cboLabels.Items.Add(templateName);
 				}
 			}
 		}
@@ -92,14 +90,14 @@ public partial class frmlblDesiner
 
 	private void AddButton()
 	{
-		clsLabelInfoButton clsLabelInfoButton2 = new clsLabelInfoButton();
-		clsLabelInfoButton2.Width = 200;
-		clsLabelInfoButton2.Height = 100;
-		clsLabelInfoButton2.Top = 10;
-		clsLabelInfoButton2.Left = 10;
-		clsLabelInfoButton2.Visible = true;
-		((Label)clsLabelInfoButton2).Text = "Test";
-		lstbtn.Add(clsLabelInfoButton2);
+		clsLabelInfoButton newButton = new clsLabelInfoButton();
+		newButton.Width = 200;
+		newButton.Height = 100;
+		newButton.Top = 10;
+		newButton.Left = 10;
+		newButton.Visible = true;
+		((Label)newButton).Text = "Test";
+		lstbtn.Add(newButton);
 		lstbtn[checked(lstbtn.Count - 1)].MouseMove += btnMove;
 		lstbtn[checked(lstbtn.Count - 1)].MouseDown += btnMouseDown;
 		Panel1.Controls.Add(lstbtn[checked(lstbtn.Count - 1)]);
@@ -107,37 +105,37 @@ public partial class frmlblDesiner
 
 	private void btnMouseDown(object sender, MouseEventArgs e)
 	{
-		int num2 = default(int);
-		clsLabelInfoButton clsLabelInfoButton2 = new clsLabelInfoButton();
-		clsLabelInfoButton2 = (clsLabelInfoButton)sender;
+		int fieldIndex = default(int);
+		clsLabelInfoButton clickedButton = new clsLabelInfoButton();
+		clickedButton = (clsLabelInfoButton)sender;
 		int count = lstbtn.Count;
 		checked
 		{
-			int num;
-			for (num = 0; num <= count - 1; num++)
+			int i;
+			for (i = 0; i <= count - 1; i++)
 			{
-				lstbtn[num].BorderStyle = BorderStyle.FixedSingle;
-				lstbtn[num].BackColor = Color.Gray;
+				lstbtn[i].BorderStyle = BorderStyle.FixedSingle;
+				lstbtn[i].BackColor = Color.Gray;
 			}
-			clsLabelInfoButton2.BorderStyle = BorderStyle.Fixed3D;
-			clsLabelInfoButton2.BackColor = Color.Green;
+			clickedButton.BorderStyle = BorderStyle.Fixed3D;
+			clickedButton.BackColor = Color.Green;
 			int count2 = lstbtn.Count;
-			for (num2 = 0; num2 <= count2 - 1; num2++)
+			for (fieldIndex = 0; fieldIndex <= count2 - 1; fieldIndex++)
 			{
 				// The selected field is marked only by its Fixed3D border. The loop above makes
 				// this field the only one with that border.
-				if (lstbtn[num2].BorderStyle == BorderStyle.Fixed3D)
+				if (lstbtn[fieldIndex].BorderStyle == BorderStyle.Fixed3D)
 				{
-					cboInfo.Text = lstbtn[num2].lbl_Info;
-					cboFont.Text = lstbtn[num2].lbl_FontName;
-					txtFontSize.Text = Conversions.ToString(lstbtn[num2].lbl_FontSize);
-					txtXpos.Text = Conversions.ToString(lstbtn[num2].Left);
-					txtYpos.Text = Conversions.ToString(lstbtn[num2].Top);
-					txtDiscription.Text = lstbtn[num2].lbl_Discription;
-					txtXL.Text = Conversions.ToString(lstbtn[num2].lbl_XL);
-					txtYL.Text = Conversions.ToString(lstbtn[num2].LBL_YL);
+					cboInfo.Text = lstbtn[fieldIndex].lbl_Info;
+					cboFont.Text = lstbtn[fieldIndex].lbl_FontName;
+					txtFontSize.Text = Conversions.ToString(lstbtn[fieldIndex].lbl_FontSize);
+					txtXpos.Text = Conversions.ToString(lstbtn[fieldIndex].Left);
+					txtYpos.Text = Conversions.ToString(lstbtn[fieldIndex].Top);
+					txtDiscription.Text = lstbtn[fieldIndex].lbl_Discription;
+					txtXL.Text = Conversions.ToString(lstbtn[fieldIndex].lbl_XL);
+					txtYL.Text = Conversions.ToString(lstbtn[fieldIndex].LBL_YL);
 					// Both dragging and the Delete menu act on this index.
-					lblIndex = num2;
+					lblIndex = fieldIndex;
 					break;
 				}
 			}
@@ -158,19 +156,19 @@ public partial class frmlblDesiner
 	{
 		checked
 		{
-			int num2;
-			int num = (num2 = Cursor.Position.X - mousepoint.X);
+			int unsnapped;
+			int newLeft = (unsnapped = Cursor.Position.X - mousepoint.X);
 			// Snaps the new left edge up to the next multiple of 10, so fields sit on a 10-pixel
 			// grid. For example, 123 becomes 130, and -7 becomes 0.
-			num = (int)Math.Round(Math.Ceiling((double)num / 10.0) * 10.0);
-			num2 = Cursor.Position.Y - mousepoint.Y;
-			int num3 = (int)Math.Round(Math.Ceiling((double)num2 / 10.0) * 10.0);
+			newLeft = (int)Math.Round(Math.Ceiling((double)newLeft / 10.0) * 10.0);
+			unsnapped = Cursor.Position.Y - mousepoint.Y;
+			int newTop = (int)Math.Round(Math.Ceiling((double)unsnapped / 10.0) * 10.0);
 			Console.WriteLine(Operators.ConcatenateObject("X:" + Conversions.ToString(e.X) + " L:", NewLateBinding.LateGet(sender, null, "width", new object[0], null, null, null)));
 			Cursor = Cursors.SizeAll;
 			if (e.Button == MouseButtons.Left)
 			{
-				lstbtn[lblIndex].Left = num;
-				lstbtn[lblIndex].Top = num3;
+				lstbtn[lblIndex].Left = newLeft;
+				lstbtn[lblIndex].Top = newTop;
 				lstbtn[lblIndex].lbl_FontName = lstbtn[lblIndex].lbl_FontName;
 				// Save reads lbl_X_Pos and lbl_Y_Pos, not Left and Top, so the dragged position
 				// must be copied into them here.
@@ -200,60 +198,60 @@ public partial class frmlblDesiner
 	{
 		checked
 		{
-			clsLabelInfoButton clsLabelInfoButton2 = new clsLabelInfoButton();
-			int num;
+			clsLabelInfoButton newButton = new clsLabelInfoButton();
+			int i;
 			// Only names from the info list are accepted. Any other text returns without adding a
 			// field. This includes names read from a template file.
 			if (!cboInfo.Items.Contains(cboInfo.Text))
 			{
 				return;
 			}
-			((Label)clsLabelInfoButton2).AutoSize = true;
-			clsLabelInfoButton2.lbl_Info = cboInfo.Text;
-			clsLabelInfoButton2.lbl_FontName = cboFont.Text;
+			((Label)newButton).AutoSize = true;
+			newButton.lbl_Info = cboInfo.Text;
+			newButton.lbl_FontName = cboFont.Text;
 			// Non-numeric text in any size or position box makes this conversion throw.
-			clsLabelInfoButton2.lbl_FontSize = Conversions.ToInteger(txtFontSize.Text);
-			clsLabelInfoButton2.lbl_X_Pos = Conversions.ToInteger(txtXpos.Text);
-			clsLabelInfoButton2.lbl_Y_Pos = Conversions.ToInteger(txtYpos.Text);
-			clsLabelInfoButton2.lbl_Discription = txtDiscription.Text;
-			clsLabelInfoButton2.lbl_XL = Conversions.ToInteger(txtXL.Text);
-			clsLabelInfoButton2.LBL_YL = txtYL.Text;
-			((Label)clsLabelInfoButton2).Text = LabelType(cboInfo.Text);
-			clsLabelInfoButton2.Font = new Font(clsLabelInfoButton2.lbl_FontName, clsLabelInfoButton2.lbl_FontSize, FontStyle.Regular);
+			newButton.lbl_FontSize = Conversions.ToInteger(txtFontSize.Text);
+			newButton.lbl_X_Pos = Conversions.ToInteger(txtXpos.Text);
+			newButton.lbl_Y_Pos = Conversions.ToInteger(txtYpos.Text);
+			newButton.lbl_Discription = txtDiscription.Text;
+			newButton.lbl_XL = Conversions.ToInteger(txtXL.Text);
+			newButton.LBL_YL = txtYL.Text;
+			((Label)newButton).Text = LabelType(cboInfo.Text);
+			newButton.Font = new Font(newButton.lbl_FontName, newButton.lbl_FontSize, FontStyle.Regular);
 			// The four drawing areas keep the size set by XL and YL. The other fields autosize to
 			// their preview text.
 			if (Operators.CompareString(cboInfo.Text, "AddPart", TextCompare: false) == 0 | (Operators.CompareString(cboInfo.Text, "AddSheet", TextCompare: false) == 0) | (Operators.CompareString(cboInfo.Text, "AddLogo", TextCompare: false) == 0) | (Operators.CompareString(cboInfo.Text, "AddBarCode", TextCompare: false) == 0))
 			{
-				((Label)clsLabelInfoButton2).AutoSize = false;
+				((Label)newButton).AutoSize = false;
 			}
-			clsLabelInfoButton2.Width = clsLabelInfoButton2.lbl_XL;
-			clsLabelInfoButton2.Height = Conversions.ToInteger(clsLabelInfoButton2.LBL_YL);
-			clsLabelInfoButton2.Top = Conversions.ToInteger(txtYpos.Text);
-			clsLabelInfoButton2.Left = Conversions.ToInteger(txtXpos.Text);
-			clsLabelInfoButton2.Visible = true;
-			clsLabelInfoButton2.BorderStyle = BorderStyle.Fixed3D;
-			clsLabelInfoButton2.BackColor = Color.Green;
-			lstbtn.Add(clsLabelInfoButton2);
+			newButton.Width = newButton.lbl_XL;
+			newButton.Height = Conversions.ToInteger(newButton.LBL_YL);
+			newButton.Top = Conversions.ToInteger(txtYpos.Text);
+			newButton.Left = Conversions.ToInteger(txtXpos.Text);
+			newButton.Visible = true;
+			newButton.BorderStyle = BorderStyle.Fixed3D;
+			newButton.BackColor = Color.Green;
+			lstbtn.Add(newButton);
 			lstbtn[lstbtn.Count - 1].MouseMove += btnMove;
 			lstbtn[lstbtn.Count - 1].MouseDown += btnMouseDown;
 			Panel1.Controls.Add(lstbtn[lstbtn.Count - 1]);
 			lstbtn[lstbtn.Count - 1].BringToFront();
 			// Turns every earlier field gray so the new one is the only one selected. With a
 			// single field, the bound is -1 and the loop is skipped.
-			var num5 = lstbtn.Count - 2;
-			num = 0;
-			while (num <= num5)
+			var lastEarlierIndex = lstbtn.Count - 2;
+			i = 0;
+			while (i <= lastEarlierIndex)
 			{
-				lstbtn[num].BorderStyle = BorderStyle.FixedSingle;
-				lstbtn[num].BackColor = Color.Gray;
-				num++;
+				lstbtn[i].BorderStyle = BorderStyle.FixedSingle;
+				lstbtn[i].BackColor = Color.Gray;
+				i++;
 			}
 		}
 	}
 
 	private void btnUpdate_Click(object sender, EventArgs e)
 	{
-		int num3 = -1;
+		int selectedIndex = -1;
 		if (Operators.CompareString(cboInfo.Text, "", TextCompare: false) == 0)
 		{
 			return;
@@ -266,109 +264,109 @@ public partial class frmlblDesiner
 			{
 				if (lstbtn[i].BorderStyle == BorderStyle.Fixed3D)
 				{
-					num3 = i;
+					selectedIndex = i;
 					break;
 				}
 				lstbtn[i].BackColor = Color.Gray;
 			}
-			if (num3 < 0)
+			if (selectedIndex < 0)
 			{
 				return;
 			}
-			lstbtn[num3].lbl_Info = cboInfo.Text;
-			lstbtn[num3].lbl_FontName = cboFont.Text;
-			lstbtn[num3].lbl_FontSize = Conversions.ToInteger(txtFontSize.Text);
-			lstbtn[num3].lbl_X_Pos = Conversions.ToInteger(txtXpos.Text);
-			lstbtn[num3].lbl_Y_Pos = Conversions.ToInteger(txtYpos.Text);
-			lstbtn[num3].lbl_Discription = txtDiscription.Text;
-			lstbtn[num3].lbl_XL = Conversions.ToInteger(txtXL.Text);
-			lstbtn[num3].LBL_YL = txtYL.Text;
-			lstbtn[num3].BackColor = Color.Green;
-			lstbtn[num3].Text = LabelType(cboInfo.Text);
-			lstbtn[num3].Font = new Font(lstbtn[num3].lbl_FontName, lstbtn[num3].lbl_FontSize, FontStyle.Regular);
-			lstbtn[num3].Width = Conversions.ToInteger(txtXL.Text);
-			lstbtn[num3].Height = Conversions.ToInteger(txtYL.Text);
-			lstbtn[num3].Top = Conversions.ToInteger(txtYpos.Text);
-			lstbtn[num3].Left = Conversions.ToInteger(txtXpos.Text);
-			lstbtn[num3].Visible = true;
-			lstbtn[num3].BringToFront();
+			lstbtn[selectedIndex].lbl_Info = cboInfo.Text;
+			lstbtn[selectedIndex].lbl_FontName = cboFont.Text;
+			lstbtn[selectedIndex].lbl_FontSize = Conversions.ToInteger(txtFontSize.Text);
+			lstbtn[selectedIndex].lbl_X_Pos = Conversions.ToInteger(txtXpos.Text);
+			lstbtn[selectedIndex].lbl_Y_Pos = Conversions.ToInteger(txtYpos.Text);
+			lstbtn[selectedIndex].lbl_Discription = txtDiscription.Text;
+			lstbtn[selectedIndex].lbl_XL = Conversions.ToInteger(txtXL.Text);
+			lstbtn[selectedIndex].LBL_YL = txtYL.Text;
+			lstbtn[selectedIndex].BackColor = Color.Green;
+			lstbtn[selectedIndex].Text = LabelType(cboInfo.Text);
+			lstbtn[selectedIndex].Font = new Font(lstbtn[selectedIndex].lbl_FontName, lstbtn[selectedIndex].lbl_FontSize, FontStyle.Regular);
+			lstbtn[selectedIndex].Width = Conversions.ToInteger(txtXL.Text);
+			lstbtn[selectedIndex].Height = Conversions.ToInteger(txtYL.Text);
+			lstbtn[selectedIndex].Top = Conversions.ToInteger(txtYpos.Text);
+			lstbtn[selectedIndex].Left = Conversions.ToInteger(txtXpos.Text);
+			lstbtn[selectedIndex].Visible = true;
+			lstbtn[selectedIndex].BringToFront();
 		}
 	}
 
 	private string LabelType(object fun)
 	{
-		string text = default(string);
+		string previewText = default(string);
 		// Returns sample text for the on-screen preview. A name not listed returns null.
 		switch (Conversions.ToString(fun))
 		{
 			case "Job_Number":
-				text = "101";
+				previewText = "101";
 				break;
 			case "Part_Name":
-				text = "Left Side";
+				previewText = "Left Side";
 				break;
 			case "SheetNumber":
-				text = "12";
+				previewText = "12";
 				break;
 			case "PartRefEdge":
-				text = "10";
+				previewText = "10";
 				break;
 			case "PartID":
-				text = "01";
+				previewText = "01";
 				break;
 			case "Start_X":
-				text = "24.36";
+				previewText = "24.36";
 				break;
 			case "Start_Y":
-				text = "12.06";
+				previewText = "12.06";
 				break;
 			case "Quantity":
-				text = "2";
+				previewText = "2";
 				break;
 			case "Unit_Number":
-				text = "10";
+				previewText = "10";
 				break;
 			case "Material_Type":
-				text = "Plywood";
+				previewText = "Plywood";
 				break;
 			case "Depth":
-				text = "0.75";
+				previewText = "0.75";
 				break;
 			case "Length":
-				text = "36.25";
+				previewText = "36.25";
 				break;
 			case "Width":
-				text = "12.5";
+				previewText = "12.5";
 				break;
 			case "File_Name":
-				text = "File_Name";
+				previewText = "File_Name";
 				break;
 			case "UserData":
-				text = txtDiscription.Text;
+				previewText = txtDiscription.Text;
 				break;
 			case "UserData_XML_Value":
-				text = txtDiscription.Text;
+				previewText = txtDiscription.Text;
 				break;
 			case "UserData_XML_Caption":
-				text = txtDiscription.Text;
+				previewText = txtDiscription.Text;
 				break;
 			case "AddPart":
-				text = "Drawing of Part";
+				previewText = "Drawing of Part";
 				break;
 			case "AddSheet":
-				text = "Drawing of Sheet";
+				previewText = "Drawing of Sheet";
 				break;
 			case "AddLogo":
-				text = txtDiscription.Text;
+				previewText = txtDiscription.Text;
 				break;
 			case "AddBarCode":
-				text = "Bar Code";
+				previewText = "Bar Code";
 				break;
 			case "Cut_Order":
-				text = "Cut Order";
+				previewText = "Cut Order";
 				break;
 		}
-		return text;
+		return previewText;
 	}
 
 	private void Panel1_Paint(object sender, PaintEventArgs e)
@@ -396,12 +394,12 @@ public partial class frmlblDesiner
 
 	private void Panel1_MouseMove(object sender, MouseEventArgs e)
 	{
-		int num = e.X;
-		int num2 = e.Y;
+		int clickX = e.X;
+		int clickY = e.Y;
 		// The designer wires this handler to MouseDown. A click on the panel fills the position
 		// boxes, so the next new field is placed there.
-		txtXpos.Text = Conversions.ToString(num);
-		txtYpos.Text = Conversions.ToString(num2);
+		txtXpos.Text = Conversions.ToString(clickX);
+		txtYpos.Text = Conversions.ToString(clickY);
 	}
 
 	private void MakeLabel(object labelName)
@@ -412,11 +410,11 @@ public partial class frmlblDesiner
 		XmlSerializer xmlSerializer = new XmlSerializer(typeof(clsLabelSet));
 		// labelName already ends in ".xml".
 		string path = Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates" + "\\" + labelName);
-		clsLabelSet clsLabelSet2;
+		clsLabelSet labelSet;
 		try
 		{
 			using FileStream stream = new FileStream(path, FileMode.Open);
-			clsLabelSet2 = (clsLabelSet)xmlSerializer.Deserialize(stream);
+			labelSet = (clsLabelSet)xmlSerializer.Deserialize(stream);
 		}
 		catch (Exception ex)
 		{
@@ -426,23 +424,23 @@ public partial class frmlblDesiner
 			ProjectData.ClearProjectError();
 			return;
 		}
-		int width = clsLabelSet2.labeSize.X;
-		int height = clsLabelSet2.labeSize.Y;
+		int width = labelSet.labeSize.X;
+		int height = labelSet.labeSize.Y;
 		txtlblWidth.Text = Conversions.ToString(width);
 		txtlblHeight.Text = Conversions.ToString(height);
-		int num2 = checked(clsLabelSet2.lstLabelPos.Count - 1);
-		for (int i = 0; i <= num2; i = checked(i + 1))
+		int lastField = checked(labelSet.lstLabelPos.Count - 1);
+		for (int i = 0; i <= lastField; i = checked(i + 1))
 		{
 			// Each stored field goes through the input boxes and the same add path as a manual
 			// add. The last field loaded ends up selected.
-			cboInfo.Text = clsLabelSet2.lstLabelPos[i]._info;
-			cboFont.Text = clsLabelSet2.lstLabelPos[i]._fontName;
-			txtFontSize.Text = Conversions.ToString(clsLabelSet2.lstLabelPos[i]._fontSize);
-			txtXpos.Text = Conversions.ToString(clsLabelSet2.lstLabelPos[i]._X_pos);
-			txtYpos.Text = Conversions.ToString(clsLabelSet2.lstLabelPos[i]._Y_pos);
-			txtDiscription.Text = clsLabelSet2.lstLabelPos[i]._Discription;
-			txtXL.Text = Conversions.ToString(clsLabelSet2.lstLabelPos[i]._XL);
-			txtYL.Text = Conversions.ToString(clsLabelSet2.lstLabelPos[i]._YL);
+			cboInfo.Text = labelSet.lstLabelPos[i]._info;
+			cboFont.Text = labelSet.lstLabelPos[i]._fontName;
+			txtFontSize.Text = Conversions.ToString(labelSet.lstLabelPos[i]._fontSize);
+			txtXpos.Text = Conversions.ToString(labelSet.lstLabelPos[i]._X_pos);
+			txtYpos.Text = Conversions.ToString(labelSet.lstLabelPos[i]._Y_pos);
+			txtDiscription.Text = labelSet.lstLabelPos[i]._Discription;
+			txtXL.Text = Conversions.ToString(labelSet.lstLabelPos[i]._XL);
+			txtYL.Text = Conversions.ToString(labelSet.lstLabelPos[i]._YL);
 			AddlblControl();
 		}
 		Panel1.Invalidate();
@@ -452,68 +450,68 @@ public partial class frmlblDesiner
 
 	private void btnSave_Click(object sender, EventArgs e)
 	{
-		clsLabelSet clsLabelSet2 = new clsLabelSet();
-		clsLabelPos clsLabelPos2 = new clsLabelPos();
+		clsLabelSet labelSet = new clsLabelSet();
+		clsLabelPos labelPos = new clsLabelPos();
 		if (!Information.IsNumeric(txtlblWidth.Text) || !Information.IsNumeric(txtlblHeight.Text))
 		{
 			MessageBox.Show("Label size must be a number.");
 			return;
 		}
-		clsLabelSet2.labeSize.X = Conversions.ToInteger(txtlblWidth.Text);
-		clsLabelSet2.labeSize.Y = Conversions.ToInteger(txtlblHeight.Text);
+		labelSet.labeSize.X = Conversions.ToInteger(txtlblWidth.Text);
+		labelSet.labeSize.Y = Conversions.ToInteger(txtlblHeight.Text);
 		// Every saved template gets the same LabelType and BandingFH.
-		clsLabelSet2.LabelType = "Bmp";
-		clsLabelSet2.BandingFH = Conversions.ToString(10);
+		labelSet.LabelType = "Bmp";
+		labelSet.BandingFH = Conversions.ToString(10);
 		int count = lstbtn.Count;
 		checked
 		{
 			for (int i = 0; i <= count - 1; i++)
 			{
-				clsLabelPos2 = new clsLabelPos();
-				clsLabelPos2._info = lstbtn[i].lbl_Info;
-				clsLabelPos2._fontName = lstbtn[i].lbl_FontName;
-				clsLabelPos2._fontSize = lstbtn[i].lbl_FontSize;
-				clsLabelPos2._X_pos = lstbtn[i].lbl_X_Pos;
-				clsLabelPos2._Y_pos = lstbtn[i].lbl_Y_Pos;
-				clsLabelPos2._Discription = lstbtn[i].lbl_Discription;
-				clsLabelPos2._XL = lstbtn[i].lbl_XL;
+				labelPos = new clsLabelPos();
+				labelPos._info = lstbtn[i].lbl_Info;
+				labelPos._fontName = lstbtn[i].lbl_FontName;
+				labelPos._fontSize = lstbtn[i].lbl_FontSize;
+				labelPos._X_pos = lstbtn[i].lbl_X_Pos;
+				labelPos._Y_pos = lstbtn[i].lbl_Y_Pos;
+				labelPos._Discription = lstbtn[i].lbl_Discription;
+				labelPos._XL = lstbtn[i].lbl_XL;
 				// The item height is kept on the control as text and stored as a number.
-				clsLabelPos2._YL = Conversions.ToSingle(lstbtn[i].LBL_YL);
-				clsLabelSet2.lstLabelPos.Add(clsLabelPos2);
+				labelPos._YL = Conversions.ToSingle(lstbtn[i].LBL_YL);
+				labelSet.lstLabelPos.Add(labelPos);
 			}
 			XmlSerializer xmlSerializer = new XmlSerializer(typeof(clsLabelSet));
 			StringWriter stringWriter = new StringWriter();
-			string text = "";
+			string xml = "";
 			// The file name is the current text of the template box. A new name creates a new
 			// file, and an existing name is overwritten. The list of templates is not updated.
-			string arg = cboLabels.Text + ".xml";
-			string arg2 = Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates" + "\\" + arg);
-			xmlSerializer.Serialize(stringWriter, clsLabelSet2);
-			text = stringWriter.ToString();
+			string fileName = cboLabels.Text + ".xml";
+			string templatePath = Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates" + "\\" + fileName);
+			xmlSerializer.Serialize(stringWriter, labelSet);
+			xml = stringWriter.ToString();
 			// StringWriter writes a utf-16 declaration, while WriteAllText writes UTF-8. The
 			// declaration is changed to match the bytes in the file.
-			text = text.Replace("utf-16", "utf-8");
-			global::PartNester4.My.MyProject.Computer.FileSystem.WriteAllText(arg2, text, append: false);
+			xml = xml.Replace("utf-16", "utf-8");
+			global::PartNester4.My.MyProject.Computer.FileSystem.WriteAllText(templatePath, xml, append: false);
 			stringWriter.Close();
 		}
 	}
 
 	private void ContextMenuStrip1_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
 	{
-		IEnumerator enumerator2 = default(IEnumerator);
+		IEnumerator enumerator = default(IEnumerator);
 		Console.WriteLine(RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(sender, null, "text", new object[0], null, null, null)));
 		if (Operators.CompareString(e.ClickedItem.Text, "Delete", TextCompare: false) == 0)
 		{
 			try
 			{
-				enumerator2 = Panel1.Controls.GetEnumerator();
-				while (enumerator2.MoveNext())
+				enumerator = Panel1.Controls.GetEnumerator();
+				while (enumerator.MoveNext())
 				{
-					object objectValue = RuntimeHelpers.GetObjectValue(enumerator2.Current);
+					object control = RuntimeHelpers.GetObjectValue(enumerator.Current);
 					// Finds the selected field by its Fixed3D border.
-					if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(objectValue, null, "BorderStyle", new object[0], null, null, null), BorderStyle.Fixed3D, TextCompare: false))
+					if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(control, null, "BorderStyle", new object[0], null, null, null), BorderStyle.Fixed3D, TextCompare: false))
 					{
-						Panel1.Controls.Remove((Control)objectValue);
+						Panel1.Controls.Remove((Control)control);
 						// The break below is needed because the control collection was just
 						// changed during enumeration.
 						lstbtn.RemoveAt(lblIndex);
@@ -523,9 +521,9 @@ public partial class frmlblDesiner
 			}
 			finally
 			{
-				if (enumerator2 is IDisposable)
+				if (enumerator is IDisposable)
 				{
-					(enumerator2 as IDisposable).Dispose();
+					(enumerator as IDisposable).Dispose();
 				}
 			}
 		}
@@ -551,13 +549,13 @@ public partial class frmlblDesiner
 		// The path and name are taken before the template box is cleared, because both are built
 		// from its text.
 		string path = Conversions.ToString(modMyini.PostFolder + "\\LabelTemplates" + "\\" + cboLabels.Text + ".xml");
-		string text = cboLabels.Text;
+		string labelName = cboLabels.Text;
 		cboLabels.Text = "";
 		Panel1.Controls.Clear();
 		lstbtn.Clear();
-		if (cboLabels.Items.Contains(text))
+		if (cboLabels.Items.Contains(labelName))
 		{
-			cboLabels.Items.Remove(text);
+			cboLabels.Items.Remove(labelName);
 		}
 		if (File.Exists(path))
 		{
