@@ -47,19 +47,19 @@ namespace PartNester4
                 return;
             }
 
-            string text = Items[e.Index].ToString();
+            string itemText = Items[e.Index].ToString();
             // Items with no stored colour use the control's ForeColor.
             Color itemColor = itemColors.ContainsKey(e.Index) ? itemColors[e.Index] : this.ForeColor;
 
             // 1. Draw the background and the check box in its current state
             e.DrawBackground();
             bool isChecked = this.GetItemChecked(e.Index);
-            // The box is drawn at the item's top-left corner, and the text rectangle below starts
+            // The box is drawn at the item's top-left corner, and the itemText rectangle below starts
             // 20 px to its right to clear it.
             CheckBoxRenderer.DrawCheckBox(e.Graphics, new Point(e.Bounds.Left, e.Bounds.Top),
                                           !isChecked ? System.Windows.Forms.VisualStyles.CheckBoxState.UncheckedNormal : System.Windows.Forms.VisualStyles.CheckBoxState.CheckedNormal);
 
-            // 2. Now, define where the text should go (to the right of the box)
+            // 2. Now, define where the itemText should go (to the right of the box)
             Rectangle textPos = new Rectangle(e.Bounds.Left + 20, e.Bounds.Top, e.Bounds.Width - 20, e.Bounds.Height);
 
             // 3. Set the font based on the 'isBold' flag
@@ -68,7 +68,7 @@ namespace PartNester4
             {
                 // Use a bold font
                 font = new Font("Arial", 10f, FontStyle.Bold);
-                // In bold mode the stored colour is ignored and the text is always black.
+                // In bold mode the stored colour is ignored and the itemText is always black.
                 itemColor = Color.Black;
             }
             else
@@ -77,14 +77,14 @@ namespace PartNester4
                 font = new Font("Arial", 8.5f, FontStyle.Regular);
             }
 
-            // 4. Draw the text using the specified color and the positioned rectangle
+            // 4. Draw the itemText using the specified color and the positioned rectangle
             using (SolidBrush brush = new SolidBrush(itemColor))
             {
-                e.Graphics.DrawString(text, font, brush, textPos);
+                e.Graphics.DrawString(itemText, font, brush, textPos);
             }
 
             // This draws the focus rectangle only when the item has focus, so it goes last to sit
-            // over the text.
+            // over the itemText.
             e.DrawFocusRectangle();
         }
 

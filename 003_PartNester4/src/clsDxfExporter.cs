@@ -118,12 +118,12 @@ namespace PartNester4
         // Write a DXF POLYLINE with vertices and bulge values so ARCS (as tan(θ/4)) are preserved
         private void WritePolyline(StreamWriter sw, string layer, lstShape shp)
         {
-            List<clsXYZ> list = shp.Shape;
+            List<clsXYZ> segments = shp.Shape;
             bool isClosed = shp.isclosed;
 
             // ---- ASSUMPTION: All geometry is planar at a single Z for DXF export ----
             // The Z of the first vertex is written as the polyline ELEVATION (30).
-            double elev = list[0].Z1;
+            double elev = segments[0].Z1;
 
             WritePair(sw, 0, "POLYLINE");
             WritePair(sw, 8, layer);
@@ -132,19 +132,19 @@ namespace PartNester4
             WritePair(sw, 30, elev);                      // ELEVATION (single Z for whole polyline)
 
             // First vertex
-            WriteVertex(sw, layer, list[0].X1, list[0].Y1, list[0].Z1, BulgeFromSegment(list[0]));
+            WriteVertex(sw, layer, segments[0].X1, segments[0].Y1, segments[0].Z1, BulgeFromSegment(segments[0]));
 
             // Remaining vertices
-            for (int i = 0; i <= list.Count - 1; i++)
+            for (int i = 0; i <= segments.Count - 1; i++)
             {
-                double x = list[i].X2;
-                double y = list[i].Y2;
-                double z = list[i].Z2;
+                double x = segments[i].X2;
+                double y = segments[i].Y2;
+                double z = segments[i].Z2;
                 double bulge = 0.0;
-                if (i < (list.Count - 1))
+                if (i < (segments.Count - 1))
                 {
                     // Use the *next segment's* start-of-arc direction for that vertex
-                    bulge = BulgeFromSegment(list[i + 1]);
+                    bulge = BulgeFromSegment(segments[i + 1]);
                 }
                 else
                 {
@@ -261,10 +261,10 @@ namespace PartNester4
             WritePair(sw, 2, "LAYER");
             // The declared count must equal the number of LAYER records written below.
             WritePair(sw, 70, layers.Count);
-            foreach (string ln in layers)
+            foreach (string layerName in layers)
             {
                 WritePair(sw, 0, "LAYER");
-                WritePair(sw, 2, ln);
+                WritePair(sw, 2, layerName);
                 WritePair(sw, 70, 0);  // flags
                 WritePair(sw, 62, 7);  // color (white)
                 WritePair(sw, 6, "CONTINUOUS"); // linetype

@@ -120,7 +120,7 @@ namespace PartNester4
             // Lines are consumed as (code, value) pairs. A trailing odd line is dropped. A pair
             // whose code line is not an integer is skipped without resyncing, so one bad line
             // misaligns every pair that follows.
-            for (int i = 0, loopTo = lines.Length - 2; i <= loopTo; i += 2)
+            for (int i = 0, lastPairStart = lines.Length - 2; i <= lastPairStart; i += 2)
             {
                 string codeLine = lines[i].Trim();
                 // The value line is kept untrimmed. Callers trim it or compare it, and the entity
@@ -216,16 +216,16 @@ namespace PartNester4
             }
 
             {
-                var withBlock = new clsXYZ();
-                withBlock.X1 = x1;
-                withBlock.Y1 = y1;
-                withBlock.Z1 = z1;
-                withBlock.X2 = x2;
-                withBlock.Y2 = y2;
-                withBlock.Z2 = z2;
-                withBlock.Radius = 0d;
-                withBlock.LayerName = layer;
-                clsXYZ line = withBlock;
+                var segment = new clsXYZ();
+                segment.X1 = x1;
+                segment.Y1 = y1;
+                segment.Z1 = z1;
+                segment.X2 = x2;
+                segment.Y2 = y2;
+                segment.Z2 = z2;
+                segment.Radius = 0d;
+                segment.LayerName = layer;
+                clsXYZ line = segment;
                 // Lines never return null. Zero-length lines and lines with missing coordinates
                 // are kept, with any missing value left at 0.
                 return new lstShape()
@@ -330,7 +330,7 @@ namespace PartNester4
             // The per-vertex Z read by ParseVertex is never used here.
             double zBottom = baseElevation + (extrusion == 0d ? 0d : extrusion);
 
-            for (int i = 0, loopTo = verts.Count - 2; i <= loopTo; i++)
+            for (int i = 0, lastSegmentStart = verts.Count - 2; i <= lastSegmentStart; i++)
             {
                 var v1 = verts[i];
                 var v2 = verts[i + 1];
@@ -603,7 +603,7 @@ namespace PartNester4
             // elevation + thickness. The POLYLINE path instead keeps Z1 at the base elevation.
             zTop = zBottom;
 
-            for (int i = 0, loopTo = verts.Count - 2; i <= loopTo; i++)
+            for (int i = 0, lastSegmentStart = verts.Count - 2; i <= lastSegmentStart; i++)
             {
                 var v1 = verts[i];
                 var v2 = verts[i + 1];
@@ -691,16 +691,16 @@ namespace PartNester4
             }
 
             {
-                var withBlock = arc;
+                var circleArc = arc;
                 // The endpoints are placed at the rightmost and leftmost points of the circle,
                 // (cx+r, cy) and (cx-r, cy). This gives bounding-box code real coordinates to work
                 // with.
-                withBlock.X1 = cx + r;
-                withBlock.Y1 = cy;
-                withBlock.Z1 = cz;
-                withBlock.X2 = cx - r;
-                withBlock.Y2 = cy;
-                withBlock.Z2 = cz;
+                circleArc.X1 = cx + r;
+                circleArc.Y1 = cy;
+                circleArc.Z1 = cz;
+                circleArc.X2 = cx - r;
+                circleArc.Y2 = cy;
+                circleArc.Z2 = cz;
             }
 
             return new lstShape()

@@ -38,17 +38,17 @@ namespace PartNester4
         {
             object returnValue = null;
 
-            var b = new BarcodeEncoder();
+            var encoder = new BarcodeEncoder();
             Dictionary<string, ErrorCorrectionLevel> errorLevels = new Dictionary<string, ErrorCorrectionLevel>();
-            Image i = null;
+            Image barcodeImage = null;
             // errorLevels is never filled, so ElementAtOrDefault(1) yields null here.
             var bCode = errorLevels.Keys.ElementAtOrDefault(1);
 
-            b.CharacterSet = "ISO-8859-1";
-            b.ErrorCorrectionLevel = ErrorCorrectionLevel.L;
-            b.ForeColor = System.Drawing.Color.Black;
-            b.BackColor = System.Drawing.Color.White;
-            b.QuietZone = 4;
+            encoder.CharacterSet = "ISO-8859-1";
+            encoder.ErrorCorrectionLevel = ErrorCorrectionLevel.L;
+            encoder.ForeColor = System.Drawing.Color.Black;
+            encoder.BackColor = System.Drawing.Color.White;
+            encoder.QuietZone = 4;
 
             // An unknown type, including the default -1, matches no case and returns null; callers
             // that cast and draw the result would then fail.
@@ -58,28 +58,28 @@ namespace PartNester4
                 // scales it down when drawing.
                 case 0:
                     // Plain QR
-                    b.Width = 1600;
-                    b.Height = 1600;
-                    i = b.Encode(BarcodeFormat.QRCode, data);
+                    encoder.Width = 1600;
+                    encoder.Height = 1600;
+                    barcodeImage = encoder.Encode(BarcodeFormat.QRCode, data);
                     break;
 
                 case 1:
                     // Code128
-                    b.Width = checked((int)Math.Round(_width * 80.0));
-                    b.Height = checked((int)Math.Round(_height * 50.0));
-                    i = b.Encode(BarcodeFormat.Code128, data);
+                    encoder.Width = checked((int)Math.Round(_width * 80.0));
+                    encoder.Height = checked((int)Math.Round(_height * 50.0));
+                    barcodeImage = encoder.Encode(BarcodeFormat.Code128, data);
                     break;
 
                 case 2:
                     // Data Matrix
-                    b.Width = checked((int)Math.Round(_width * 150.0));
-                    b.Height = checked((int)Math.Round(_height * 150.0));
+                    encoder.Width = checked((int)Math.Round(_width * 150.0));
+                    encoder.Height = checked((int)Math.Round(_height * 150.0));
                     Console.WriteLine(data);
-                    i = b.Encode(BarcodeFormat.DataMatrix, data);
+                    barcodeImage = encoder.Encode(BarcodeFormat.DataMatrix, data);
                     break;
             }
 
-            returnValue = i;
+            returnValue = barcodeImage;
             return returnValue;
         }
 
@@ -92,25 +92,25 @@ namespace PartNester4
         public void createLabels(string WhatFile, string lblTemplate, string barCodeText = "")
         {
             XmlSerializer serializer = new XmlSerializer(typeof(clsLabelSet));
-            string Dir = modMyini.SettingsFolder + @"\LabelTemplates\" + lblTemplate + ".xml";
+            string templatePath = modMyini.SettingsFolder + @"\LabelTemplates\" + lblTemplate + ".xml";
             clsLabelSet lbl = new clsLabelSet();
 
-            using (System.IO.FileStream fs = new System.IO.FileStream(Dir, System.IO.FileMode.Open))
+            using (System.IO.FileStream fs = new System.IO.FileStream(templatePath, System.IO.FileMode.Open))
             {
                 lbl = (clsLabelSet)serializer.Deserialize(fs);
                 fs.Close();
             }
 
-            int j, k, ls_x, ls_y;
-            Image i;
+            int j, k, labelWidth, labelHeight;
+            Image labelImage;
 
-            ls_x = lbl.labeSize.X;
-            ls_y = lbl.labeSize.Y;
+            labelWidth = lbl.labeSize.X;
+            labelHeight = lbl.labeSize.Y;
             // The canvas size comes from the template's labeSize in pixels; a zero or negative
             // size makes the Bitmap constructor throw before any label is drawn.
-            i = new Bitmap(ls_x, ls_y);
+            labelImage = new Bitmap(labelWidth, labelHeight);
 
-            var g = Graphics.FromImage(i);
+            var g = Graphics.FromImage(labelImage);
 
             for (j = 0; j <= My.MyProject.Forms.frmMain.Parts.Count - 1; j++)
             {
@@ -225,8 +225,8 @@ namespace PartNester4
                         case "File_Name":
                             // Only the bare file name is printed; the barcode substitution below
                             // uses the full File_Name with path and extension.
-                            string s_FN = System.IO.Path.GetFileNameWithoutExtension(My.MyProject.Forms.frmMain.Parts[j].File_Name);
-                            g.DrawString(s_FN,
+                            string fileName = System.IO.Path.GetFileNameWithoutExtension(My.MyProject.Forms.frmMain.Parts[j].File_Name);
+                            g.DrawString(fileName,
                                          new Font(lbl.lstLabelPos[k]._fontName, lbl.lstLabelPos[k]._fontSize),
                                          new SolidBrush(Color.Black),
                                          lbl.lstLabelPos[k]._X_pos,
@@ -327,10 +327,10 @@ namespace PartNester4
                 // 2.bmp). A file with the same index is overwritten.
                 // Written through a FileStream: a path handed to GDI+ directly is not mapped by Mono.
                 using (var fs = new System.IO.FileStream(WhatFile + @"\" + j.ToString() + ".bmp", System.IO.FileMode.Create))
-                    i.Save(fs, System.Drawing.Imaging.ImageFormat.Bmp);
+                    labelImage.Save(fs, System.Drawing.Imaging.ImageFormat.Bmp);
                 // One bitmap and one Graphics are reused for every part, so each stored label must
                 // be a separate copy taken before the next pass clears and redraws the canvas.
-                My.MyProject.Forms.frmMain.Parts[j].lblImage = (Image)i.Clone(); // clone so drawing the next label doesn't change this one
+                My.MyProject.Forms.frmMain.Parts[j].lblImage = (Image)labelImage.Clone(); // clone so drawing the next label doesn't change this one
             }
         }
 

@@ -311,12 +311,12 @@ namespace PartNester4
                 {
                     if (g is MultiLineString mls)
                     {
-                        int num5 = mls.NumGeometries - 1;
-                        int num = 0;
-                        while (num <= num5)
+                        int lastGeometry = mls.NumGeometries - 1;
+                        int geometryIndex = 0;
+                        while (geometryIndex <= lastGeometry)
                         {
-                            segs.AddRange(ExtractSegments(mls.GetGeometryN(num)));
-                            num++;
+                            segs.AddRange(ExtractSegments(mls.GetGeometryN(geometryIndex)));
+                            geometryIndex++;
                         }
                     }
                     else
@@ -326,12 +326,12 @@ namespace PartNester4
                         // are left out.
                         if (g is GeometryCollection gc)
                         {
-                            int num7 = gc.NumGeometries - 1;
-                            int num = 0;
-                            while (num <= num7)
+                            int lastGeometry = gc.NumGeometries - 1;
+                            int geometryIndex = 0;
+                            while (geometryIndex <= lastGeometry)
                             {
-                                segs.AddRange(ExtractSegments(gc.GetGeometryN(num)));
-                                num++;
+                                segs.AddRange(ExtractSegments(gc.GetGeometryN(geometryIndex)));
+                                geometryIndex++;
                             }
                         }
                     }
@@ -488,8 +488,8 @@ namespace PartNester4
                 bool far = false;
 
                 int lastIndex = chain.Count - 1;
-                int num = 0;
-                while (num <= lastIndex)
+                int segmentIndex = 0;
+                while (segmentIndex <= lastIndex)
                 {
                     LineSegment seg;
 
@@ -498,16 +498,16 @@ namespace PartNester4
                     // in +u.
                     if (far)
                     {
-                        seg = new LineSegment(chain[num].P1, chain[num].P0);
+                        seg = new LineSegment(chain[segmentIndex].P1, chain[segmentIndex].P0);
                     }
                     else {
-                        seg = chain[num] ;
+                        seg = chain[segmentIndex] ;
                     }
 
                     // A link is added only if the straight move lies inside the region grown by
                     // ConnectorTolerance. Otherwise the polyline has a gap in it, which keeps
                     // links from crossing large holes.
-                    if (num > 0 && CanConnect(prev, seg.P0, region))
+                    if (segmentIndex > 0 && CanConnect(prev, seg.P0, region))
                         sh.Shape.Add(ToXYZ(prev, seg.P0));
 
                     sh.Shape.Add(ToXYZ(seg.P0, seg.P1));
@@ -516,7 +516,7 @@ namespace PartNester4
                     prev = seg.P1;
                     far = !far;
 
-                    num++;
+                    segmentIndex++;
                 }
 
                 result.Add(sh);
@@ -524,22 +524,22 @@ namespace PartNester4
 
             // apply scaling
             int lastShape = result.Count - 1;
-            int num3 = 0;
-            while (num3 <= lastShape)
+            int shapeIndex = 0;
+            while (shapeIndex <= lastShape)
             {
-                int lastElement = result[num3].Shape.Count - 1;
-                int num4 = 0;
-                while (num4 <= lastElement)
+                int lastElement = result[shapeIndex].Shape.Count - 1;
+                int elementIndex = 0;
+                while (elementIndex <= lastElement)
                 {
                     // These lines undo the 1000x scale, so the output is back in the input units.
-                    result[num3].Shape[num4].X1 /= 1000;
-                    result[num3].Shape[num4].Y1 /= 1000;
-                    result[num3].Shape[num4].X2 /= 1000;
-                    result[num3].Shape[num4].Y2 /= 1000;
+                    result[shapeIndex].Shape[elementIndex].X1 /= 1000;
+                    result[shapeIndex].Shape[elementIndex].Y1 /= 1000;
+                    result[shapeIndex].Shape[elementIndex].X2 /= 1000;
+                    result[shapeIndex].Shape[elementIndex].Y2 /= 1000;
 
-                    num4++;
+                    elementIndex++;
                 }
-                num3++;
+                shapeIndex++;
             }
 
             return result;

@@ -48,12 +48,12 @@ namespace PartNester4
             // move part from the side bar
             List<lstShape> movePart2Ret;
             int i, j;
-            var loopTo = checked(Shapes.Count - 1);
-            for (i = 0; i <= loopTo; i++)
+            var lastShape = checked(Shapes.Count - 1);
+            for (i = 0; i <= lastShape; i++)
             {
                 // move the begin and end coords
-                var loopTo1 = checked(Shapes[i].Shape.Count - 1);
-                for (j = 0; j <= loopTo1; j++)
+                var lastSegment = checked(Shapes[i].Shape.Count - 1);
+                for (j = 0; j <= lastSegment; j++)
                 {
                     Shapes[i].Shape[j].X1 += moveX; 
                     Shapes[i].Shape[j].X2 += moveX;
@@ -185,8 +185,8 @@ namespace PartNester4
             int i;
             // The last shape flagged as a perimeter sets Start_X and Start_Y. If no shape is
             // flagged, they keep their old values.
-            var loopTo = checked(p.Shapes.Count - 1);
-            for (i = 0; i <= loopTo; i++)
+            var lastShape = checked(p.Shapes.Count - 1);
+            for (i = 0; i <= lastShape; i++)
             {
                 // Runs for every shape, not just the perimeter, so all bounding fields are
                 // refreshed as a side effect.
@@ -211,34 +211,34 @@ namespace PartNester4
             int i;
 
 
-            clsXYZ temp = new clsXYZ();
+            clsXYZ original = new clsXYZ();
             points.Reverse();
-            var loopTo = checked(points.Count - 1);
-            for (i = 0; i <= loopTo; i++)
+            var lastPoint = checked(points.Count - 1);
+            for (i = 0; i <= lastPoint; i++)
             {
-                temp = new clsXYZ();
-                temp = points[i].Clone();
-                points[i].X1 = temp.X2;
-                points[i].Y1 = temp.Y2;
-                points[i].Z1 = temp.Z2;
-                points[i].X2 = temp.X1;
-                points[i].Y2 = temp.Y1;
-                points[i].Z2 = temp.Z1;
+                original = new clsXYZ();
+                original = points[i].Clone();
+                points[i].X1 = original.X2;
+                points[i].Y1 = original.Y2;
+                points[i].Z1 = original.Z2;
+                points[i].X2 = original.X1;
+                points[i].Y2 = original.Y1;
+                points[i].Z2 = original.Z1;
 
                 if (points[i].isArc != 0)
                 {
                     // Angles are normalised to 0..360 first, then stored back in the -180..180
                     // form used by NormalizeToDXF.
-                    double startAngle = NormalizeTo360(temp.StartAngle);
-                    double endAngle = NormalizeTo360(temp.EndAngle);
-                    double t1 = endAngle;
-                    double t2 = startAngle;
+                    double startAngle = NormalizeTo360(original.StartAngle);
+                    double endAngle = NormalizeTo360(original.EndAngle);
+                    double newStart = endAngle;
+                    double newEnd = startAngle;
                     // Flips the sign of ArcDir, so 1 becomes -1 and 0 stays 0.
-                    int dir = (-1) * temp.ArcDir;
+                    int dir = (-1) * original.ArcDir;
 
                     // swap angles
-                    points[i].StartAngle = NormalizeToDXF(t1);
-                    points[i].EndAngle = NormalizeToDXF(t2);
+                    points[i].StartAngle = NormalizeToDXF(newStart);
+                    points[i].EndAngle = NormalizeToDXF(newEnd);
                     points[i].ArcDir = dir;
                 }
             }

@@ -144,17 +144,17 @@ public class frmBackupRestore : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = btnRestorFromZip_Click;
+			EventHandler handler = btnRestorFromZip_Click;
 			Button btnRestorFromZip = _btnRestorFromZip;
 			if (btnRestorFromZip != null)
 			{
-				btnRestorFromZip.Click -= obj;
+				btnRestorFromZip.Click -= handler;
 			}
 			_btnRestorFromZip = value;
 			btnRestorFromZip = _btnRestorFromZip;
 			if (btnRestorFromZip != null)
 			{
-				btnRestorFromZip.Click += obj;
+				btnRestorFromZip.Click += handler;
 			}
 		}
 	}
@@ -168,17 +168,17 @@ public class frmBackupRestore : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = Button1_Click;
+			EventHandler handler = Button1_Click;
 			Button button = _Button1;
 			if (button != null)
 			{
-				button.Click -= obj;
+				button.Click -= handler;
 			}
 			_Button1 = value;
 			button = _Button1;
 			if (button != null)
 			{
-				button.Click += obj;
+				button.Click += handler;
 			}
 		}
 	}
@@ -192,17 +192,17 @@ public class frmBackupRestore : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = chkDeleteGcodefolder_CheckedChanged;
+			EventHandler handler = chkDeleteGcodefolder_CheckedChanged;
 			CheckBox chkDeleteGcodefolder = _chkDeleteGcodefolder;
 			if (chkDeleteGcodefolder != null)
 			{
-				chkDeleteGcodefolder.CheckedChanged -= obj;
+				chkDeleteGcodefolder.CheckedChanged -= handler;
 			}
 			_chkDeleteGcodefolder = value;
 			chkDeleteGcodefolder = _chkDeleteGcodefolder;
 			if (chkDeleteGcodefolder != null)
 			{
-				chkDeleteGcodefolder.CheckedChanged += obj;
+				chkDeleteGcodefolder.CheckedChanged += handler;
 			}
 		}
 	}
@@ -216,17 +216,17 @@ public class frmBackupRestore : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = chkDeletUserMaterial_CheckedChanged;
+			EventHandler handler = chkDeletUserMaterial_CheckedChanged;
 			CheckBox chkDeletUserMaterial = _chkDeletUserMaterial;
 			if (chkDeletUserMaterial != null)
 			{
-				chkDeletUserMaterial.CheckedChanged -= obj;
+				chkDeletUserMaterial.CheckedChanged -= handler;
 			}
 			_chkDeletUserMaterial = value;
 			chkDeletUserMaterial = _chkDeletUserMaterial;
 			if (chkDeletUserMaterial != null)
 			{
-				chkDeletUserMaterial.CheckedChanged += obj;
+				chkDeletUserMaterial.CheckedChanged += handler;
 			}
 		}
 	}
@@ -279,12 +279,12 @@ public class frmBackupRestore : Form
 	private void frmBackupRestore_Load(object sender, EventArgs e)
 	{
 		// A missing setting reads as 0, so the box starts unchecked. Any nonzero value checks it.
-		int num = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "DeleteToolPathFolder", Conversions.ToString(0)));
-		int num2 = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "RemoveUsedMaterial", "0"));
-		chkDeleteGcodefolder.Checked = num != 0;
+		int deleteToolPathFolder = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "DeleteToolPathFolder", Conversions.ToString(0)));
+		int removeUsedMaterial = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "RemoveUsedMaterial", "0"));
+		chkDeleteGcodefolder.Checked = deleteToolPathFolder != 0;
 		// Unlike the folder setting, only a positive value counts as on here, so a negative value
 		// leaves the box unchecked.
-		if (num2 > 0)
+		if (removeUsedMaterial > 0)
 		{
 			chkDeletUserMaterial.Checked = true;
 			MaterialStatus = chkDeletUserMaterial.Checked;
@@ -298,7 +298,7 @@ public class frmBackupRestore : Form
 
 	private void frmBackupRestore_FormClosing(object sender, FormClosingEventArgs e)
 	{
-		int num = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "RemoveUsedMaterial", "0"));
+		int removeUsedMaterial = Conversions.ToInteger(modMyini.XMLReadSetting("UserInfo", "RemoveUsedMaterial", "0"));
 		// The CheckState cast gives 0 when unchecked and 1 when checked. It is written on every
 		// close, including the title-bar close, so the choice persists without a save button.
 		modMyini.XMLWriteSettings("UserInfo", "DeleteToolPathFolder", Conversions.ToString((int)chkDeleteGcodefolder.CheckState));

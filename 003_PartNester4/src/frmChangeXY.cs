@@ -169,17 +169,17 @@ public class frmChangeXY : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = btnChange_Click;
+			EventHandler handler = btnChange_Click;
 			Button btnChange = _btnChange;
 			if (btnChange != null)
 			{
-				btnChange.Click -= obj;
+				btnChange.Click -= handler;
 			}
 			_btnChange = value;
 			btnChange = _btnChange;
 			if (btnChange != null)
 			{
-				btnChange.Click += obj;
+				btnChange.Click += handler;
 			}
 		}
 	}
@@ -193,17 +193,17 @@ public class frmChangeXY : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = txtX_TextChanged;
+			EventHandler handler = txtX_TextChanged;
 			TextBox txtX = _txtX;
 			if (txtX != null)
 			{
-				txtX.TextChanged -= obj;
+				txtX.TextChanged -= handler;
 			}
 			_txtX = value;
 			txtX = _txtX;
 			if (txtX != null)
 			{
-				txtX.TextChanged += obj;
+				txtX.TextChanged += handler;
 			}
 		}
 	}
@@ -243,17 +243,17 @@ public class frmChangeXY : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = txtY_TextChanged;
+			EventHandler handler = txtY_TextChanged;
 			TextBox txtY = _txtY;
 			if (txtY != null)
 			{
-				txtY.TextChanged -= obj;
+				txtY.TextChanged -= handler;
 			}
 			_txtY = value;
 			txtY = _txtY;
 			if (txtY != null)
 			{
-				txtY.TextChanged += obj;
+				txtY.TextChanged += handler;
 			}
 		}
 	}
@@ -267,17 +267,17 @@ public class frmChangeXY : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = optStart_CheckedChanged;
+			EventHandler handler = optStart_CheckedChanged;
 			RadioButton optStart = _optStart;
 			if (optStart != null)
 			{
-				optStart.CheckedChanged -= obj;
+				optStart.CheckedChanged -= handler;
 			}
 			_optStart = value;
 			optStart = _optStart;
 			if (optStart != null)
 			{
-				optStart.CheckedChanged += obj;
+				optStart.CheckedChanged += handler;
 			}
 		}
 	}
@@ -291,17 +291,17 @@ public class frmChangeXY : Form
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		set
 		{
-			EventHandler obj = optEnd_CheckedChanged;
+			EventHandler handler = optEnd_CheckedChanged;
 			RadioButton optEnd = _optEnd;
 			if (optEnd != null)
 			{
-				optEnd.CheckedChanged -= obj;
+				optEnd.CheckedChanged -= handler;
 			}
 			_optEnd = value;
 			optEnd = _optEnd;
 			if (optEnd != null)
 			{
-				optEnd.CheckedChanged += obj;
+				optEnd.CheckedChanged += handler;
 			}
 		}
 	}
@@ -314,17 +314,17 @@ public class frmChangeXY : Form
 		{
 			return;
 		}
-		Guid selectedsegments = MyProject.Forms.frmMain.SheetViewerControl1._selectedSegments[0].ID;
+		Guid selectedSegmentId = MyProject.Forms.frmMain.SheetViewerControl1._selectedSegments[0].ID;
 		// The snapshot is saved before the geometry changes, so undo returns to the pre-edit
 		// segment.
 		MyProject.Forms.frmMain.SaveUndoSnapshot();
 		if (optEnd.Checked)
 		{
-			_ = modShapeSnapper.SetSegmentEndpointXY(selectedsegments, Conversions.ToDouble(txtX.Text), Conversions.ToDouble(txtY.Text), AnchorMode.KeepStart);
+			_ = modShapeSnapper.SetSegmentEndpointXY(selectedSegmentId, Conversions.ToDouble(txtX.Text), Conversions.ToDouble(txtY.Text), AnchorMode.KeepStart);
 		}
 		else
 		{
-			_ = modShapeSnapper.SetSegmentEndpointXY(selectedsegments, Conversions.ToDouble(txtX.Text), Conversions.ToDouble(txtY.Text), AnchorMode.KeepEnd);
+			_ = modShapeSnapper.SetSegmentEndpointXY(selectedSegmentId, Conversions.ToDouble(txtX.Text), Conversions.ToDouble(txtY.Text), AnchorMode.KeepEnd);
 		}
 		// Queues a redraw so the viewer shows the moved point.
 		MyProject.Forms.frmMain.SheetViewerControl1.InvalidateQueued();

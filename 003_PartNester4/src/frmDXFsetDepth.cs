@@ -221,18 +221,18 @@ namespace PartNester4
                 // The Click handler follows the button held in this property. It is detached from
                 // the old button and attached to the new one, so replacing btnOK never leaves two
                 // handlers live.
-                EventHandler value1 = (EventHandler)btnOK_Click;
-                var withBlock = _btnOK;
-                if (withBlock is not null)
+                EventHandler handler = (EventHandler)btnOK_Click;
+                var button = _btnOK;
+                if (button is not null)
                 {
-                    withBlock.Click -= value1;
+                    button.Click -= handler;
                 }
 
                 _btnOK = value;
-                withBlock = _btnOK;
-                if (withBlock is not null)
+                button = _btnOK;
+                if (button is not null)
                 {
-                    withBlock.Click += value1;
+                    button.Click += handler;
                 }
             }
         }

@@ -1764,13 +1764,13 @@ namespace PartNester4
             // the Explode menu rely on this, and each one rebuilds the same sheet and material
             // filter.
             lstParts.Items.Clear();
-			foreach (var x2 in listOfValidParts)
+			foreach (var validPart in listOfValidParts)
 			{
 				// string.Compare ranks null below "", so both a null name and an empty name are
 				// listed as "No Name".
-				if (string.Compare(x2.Part_Name, "", false) > 0)
+				if (string.Compare(validPart.Part_Name, "", false) > 0)
 				{
-					lstParts.Items.Add(x2.Part_Name);
+					lstParts.Items.Add(validPart.Part_Name);
 				}
 				else
 				{
@@ -1807,10 +1807,10 @@ namespace PartNester4
 			optTR.Tag = AnchorPoint.TopRight;
 			optTL.Tag = AnchorPoint.TopLeft;
 			optC.Tag = AnchorPoint.Center;
-			var XDX = modMyini.XMLReadSetting("CAD", "Opt_Ref", "True", "");
+			var optRefSetting = modMyini.XMLReadSetting("CAD", "Opt_Ref", "True", "");
 			// Only the exact text "False" selects Absolute. A missing setting reads as "True", and
 			// any other value falls back to Relative.
-			if (string.Compare(XDX, "False", false) == 0)
+			if (string.Compare(optRefSetting, "False", false) == 0)
 			{
 				optAbsolute.Checked = true;
 				optRelative.Checked = false;
@@ -1874,8 +1874,7 @@ namespace PartNester4
 				// IndexOf returns -1 for a part outside this sheet's filter, which clears the
 				// selection. Any other failure is ignored.
 				int i = listOfValidParts.IndexOf(p);
-				var withBlock = lstParts;
-				withBlock.SelectedIndex = i;
+				lstParts.SelectedIndex = i;
 			}
 			catch (Exception)
 			{
@@ -1894,10 +1893,10 @@ namespace PartNester4
 
 			if (listOfValidParts.Count != 0 && selectedItem >= 0)
 			{
-				var withBlock2 = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1;
-				var withBlock3 = listOfValidParts[selectedItem];
-				withBlock2.SelectPart(withBlock3);
-				withBlock2.InvalidateQueued();
+				var viewer = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1;
+				var selectedPart = listOfValidParts[selectedItem];
+				viewer.SelectPart(selectedPart);
+				viewer.InvalidateQueued();
 				txtPartName.Text = listOfValidParts[selectedItem].Part_Name;
 				txtSizeX.Text = Conversions.ToString(listOfValidParts[selectedItem].Width);
 				txtSizeY.Text = Conversions.ToString(listOfValidParts[selectedItem].Length);
@@ -1971,18 +1970,18 @@ namespace PartNester4
 				// The bounds of the whole selection are taken once before the loop, so every shape
 				// is scaled against the same group box and anchor rather than its own.
 				var bounds = modBounds.GetCombinedBounds(PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes);
-				int num = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes.Count - 1;
+				int lastSelected = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes.Count - 1;
 				int j = 0;
-				while (j <= num)
+				while (j <= lastSelected)
 				{
 					singleShape = new lstShape();
 					singleShape = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes[j];
 					var part = PartNester4.My.MyProject.Forms.frmMain.Parts
 						.FirstOrDefault(p => p.Shapes.Any(ss => ss.ID == singleShape.ID));
 					PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes[j].LayerName = cboShapeLayer.Text;
-					int num2 = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes[j].Shape.Count - 1;
+					int lastSegment = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes[j].Shape.Count - 1;
 					int k = 0;
-					while (k <= num2)
+					while (k <= lastSegment)
 					{
 						if (string.Compare(txtShapeZ.Text, "Varies", false) != 0)
 						{
@@ -2059,14 +2058,14 @@ namespace PartNester4
 			// Waste is cleared and rebuilt for every sheet of every used material, since changed
 			// shapes can affect any of them. SetWaste takes a 1-based sheet number.
 			PartNester4.My.MyProject.Forms.frmMain.Waste.Clear();
-			int num3 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
+			int lastMaterial = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
 			int i = 0;
-			while (i <= num3)
+			while (i <= lastMaterial)
 			{
 				string key = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Keys.ElementAtOrDefault(i);
-				int num4 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
+				int lastSheet = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
 				int l = 0;
-				while (l <= num4)
+				while (l <= lastSheet)
 				{
 					double sheetX = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[l].SheetX;
 					double sheetY = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[l].SheetY;
@@ -2129,10 +2128,10 @@ namespace PartNester4
 
 
 				int i = 0;
-				int num = selectedShapes.Count - 1;
+				int lastSelected = selectedShapes.Count - 1;
 				checked
 				{
-					while (i <= num)
+					while (i <= lastSelected)
 					{
 						// Only the first perimeter in the selection is noted and cleared. The flag
 						// is later given to the first result shape, so the combined outline stays
@@ -2194,10 +2193,10 @@ namespace PartNester4
 				selectedShapes = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes;
 
 				int i = 0;
-				int num = selectedShapes.Count - 1;
+				int lastSelected = selectedShapes.Count - 1;
 				checked
 				{
-					while (i <= num)
+					while (i <= lastSelected)
 					{
 						if (selectedShapes[i].IsPerimeter == true)
 						{
@@ -2242,10 +2241,10 @@ namespace PartNester4
 				selectedShapes = PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes;
 
 				int i = 0;
-				int num = selectedShapes.Count - 1;
+				int lastSelected = selectedShapes.Count - 1;
 				checked
 				{
-					while (i <= num)
+					while (i <= lastSelected)
 					{
 						if (selectedShapes[i].IsPerimeter == true)
 						{
@@ -2282,19 +2281,19 @@ namespace PartNester4
 		{
 			AnchorPoint selectedAnchor = GetSelectedScaleAnchor();
 			double result = 0.0;
-			string XDX = txtShapLocX.Text;
+			string moveXText = txtShapLocX.Text;
 
 			// Move boxes that do not parse are reset to "0" before use, so their conversion below
 			// cannot fail. The reference boxes are not checked here.
-			if (!double.TryParse(XDX, out result))
+			if (!double.TryParse(moveXText, out result))
 			{
 				txtShapLocX.Text = Conversions.ToString(0);
 			}
 
-			string XDXx = txtShapLocY.Text;
+			string moveYText = txtShapLocY.Text;
 			result = 0.0;
-			bool XDXxx = !double.TryParse(XDXx, out result);
-			if (XDXxx)
+			bool isMoveYInvalid = !double.TryParse(moveYText, out result);
+			if (isMoveYInvalid)
 			{
 				txtShapLocY.Text = Conversions.ToString(0);
 			}
@@ -2315,15 +2314,15 @@ namespace PartNester4
 
 				PartNester4.My.MyProject.Forms.frmMain.Waste.Clear();
 				int i = 0;
-				int num = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
+				int lastMaterial = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
 				checked
 				{
-					while (i <= num)
+					while (i <= lastMaterial)
 					{
 						string key = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Keys.ElementAtOrDefault(i);
-						int num2 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
+						int lastSheet = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
 						int j = 0;
-						while (j <= num2)
+						while (j <= lastSheet)
 						{
 							double sheetX = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[j].SheetX;
 							double sheetY = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[j].SheetY;
@@ -2353,15 +2352,15 @@ namespace PartNester4
 				trig.movePart(PartNester4.My.MyProject.Forms.frmMain.SheetViewerControl1._selectedShapes, MoveX, MoveY);
 				PartNester4.My.MyProject.Forms.frmMain.Waste.Clear();
 				int i = 0;
-				int num = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
+				int lastMaterial = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Count - 1;
 				checked
 				{
-					while (i <= num)
+					while (i <= lastMaterial)
 					{
 						string key = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets.Keys.ElementAtOrDefault(i);
-						int num2 = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
+						int lastSheet = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv.Count - 1;
 						int j = 0;
-						while (j <= num2)
+						while (j <= lastSheet)
 						{
 							double sheetX = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[j].SheetX;
 							double sheetY = PartNester4.My.MyProject.Forms.frmMain.usedMaterials.Sheets[key].cv[j].SheetY;
@@ -2380,8 +2379,8 @@ namespace PartNester4
 
 		private void optRelative_CheckedChanged(object sender, EventArgs e)
 		{
-			bool flag = optRelative.Checked;
-			if (flag)
+			bool isRelative = optRelative.Checked;
+			if (isRelative)
 			{
 			}
 		}
@@ -2426,8 +2425,8 @@ namespace PartNester4
 					AttachNumericHandlers(child);
 				}
 
-				bool flag = child is TextBox && child.Tag != null && string.Compare(child.Tag.ToString(), "IsNumber", false) == 0;
-				if (flag)
+				bool isNumberBox = child is TextBox && child.Tag != null && string.Compare(child.Tag.ToString(), "IsNumber", false) == 0;
+				if (isNumberBox)
 				{
 					((TextBox)child).KeyDown += (s, args) => NumericTextBox_KeyDown();
 				}

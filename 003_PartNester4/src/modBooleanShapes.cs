@@ -358,11 +358,11 @@ namespace PartNester4
             if (coords == null || coords.Length < 4)
                 return;
 
-            var s = new lstShape();
-            s.isclosed = true;
-            s.isCircle = false;
-            s.isDrill = 0;
-            s.PolyDir = 0;
+            var shape = new lstShape();
+            shape.isclosed = true;
+            shape.isCircle = false;
+            shape.isDrill = 0;
+            shape.PolyDir = 0;
 
             // Unscale back to original coordinates
             double unscale = (coordScaleFactor != 0.0) ? 1.0 / coordScaleFactor : 1.0;
@@ -379,20 +379,20 @@ namespace PartNester4
                 double x2 = b.X * unscale;
                 double y2 = b.Y * unscale;
 
-                var ej = new clsXYZ();
-                ej.X1 = x1; ej.Y1 = y1; ej.Z1 = 0;
-                ej.X2 = x2; ej.Y2 = y2; ej.Z2 = 0;
-                ej.isArc = 0;
-                ej.ArcDir = 0;
-                ej.Radius = 0;
-                ej.CX = 0; ej.CY = 0; ej.CZ = 0;
-                ej.Vx = 0; ej.Vy = 0; ej.Vz = 0;
-                ej.StartAngle = 0; ej.EndAngle = 0;
+                var edge = new clsXYZ();
+                edge.X1 = x1; edge.Y1 = y1; edge.Z1 = 0;
+                edge.X2 = x2; edge.Y2 = y2; edge.Z2 = 0;
+                edge.isArc = 0;
+                edge.ArcDir = 0;
+                edge.Radius = 0;
+                edge.CX = 0; edge.CY = 0; edge.CZ = 0;
+                edge.Vx = 0; edge.Vy = 0; edge.Vz = 0;
+                edge.StartAngle = 0; edge.EndAngle = 0;
 
-                s.Shape.Add(ej);
+                shape.Shape.Add(edge);
             }
 
-            @out.Add(s);
+            @out.Add(shape);
 
             int h;
             for (h = 0; h <= p.NumInteriorRings - 1; h++)
@@ -408,11 +408,11 @@ namespace PartNester4
             if (coords == null || coords.Length < 4)
                 return;
 
-            var s = new lstShape();
-            s.isclosed = true;
-            s.isCircle = false;
-            s.isDrill = 0;
-            s.PolyDir = 0;
+            var shape = new lstShape();
+            shape.isclosed = true;
+            shape.isCircle = false;
+            shape.isDrill = 0;
+            shape.PolyDir = 0;
 
             double unscale = (coordScaleFactor != 0.0) ? 1.0 / coordScaleFactor : 1.0;
 
@@ -422,20 +422,20 @@ namespace PartNester4
                 Coordinate a = coords[i];
                 Coordinate b = coords[i + 1];
 
-                var ej = new clsXYZ();
-                ej.X1 = a.X * unscale; ej.Y1 = a.Y * unscale; ej.Z1 = 0;
-                ej.X2 = b.X * unscale; ej.Y2 = b.Y * unscale; ej.Z2 = 0;
-                ej.isArc = 0;
-                ej.ArcDir = 0;
-                ej.Radius = 0;
-                ej.CX = 0; ej.CY = 0; ej.CZ = 0;
-                ej.Vx = 0; ej.Vy = 0; ej.Vz = 0;
-                ej.StartAngle = 0; ej.EndAngle = 0;
+                var edge = new clsXYZ();
+                edge.X1 = a.X * unscale; edge.Y1 = a.Y * unscale; edge.Z1 = 0;
+                edge.X2 = b.X * unscale; edge.Y2 = b.Y * unscale; edge.Z2 = 0;
+                edge.isArc = 0;
+                edge.ArcDir = 0;
+                edge.Radius = 0;
+                edge.CX = 0; edge.CY = 0; edge.CZ = 0;
+                edge.Vx = 0; edge.Vy = 0; edge.Vz = 0;
+                edge.StartAngle = 0; edge.EndAngle = 0;
 
-                s.Shape.Add(ej);
+                shape.Shape.Add(edge);
             }
 
-            @out.Add(s);
+            @out.Add(shape);
         }
 
 
@@ -470,20 +470,20 @@ namespace PartNester4
             a0 = NormalizeRad(a0);
             a1 = NormalizeRad(a1);
 
-            double d;
+            double sweep;
             // Example: start 350°, end 10°, counter-clockwise gives a 20° sweep; clockwise gives
             // -340°.
             if (arcDir == 1) // CCW
             {
-                d = a1 - a0;
-                if (d < 0) d = d + (2 * Math.PI);
-                return d;
+                sweep = a1 - a0;
+                if (sweep < 0) sweep = sweep + (2 * Math.PI);
+                return sweep;
             }
             else // CW
             {
-                d = a1 - a0;
-                if (d > 0) d = d - (2 * Math.PI);
-                return d; // negative sweep
+                sweep = a1 - a0;
+                if (sweep > 0) sweep = sweep - (2 * Math.PI);
+                return sweep; // negative sweep
             }
         }
 

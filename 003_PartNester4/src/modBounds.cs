@@ -22,7 +22,7 @@ namespace PartNester4
             if (shapes == null || shapes.Count == 0)
                 return Bounds2D.Empty;
 
-            var b = Bounds2D.Empty;
+            var bounds = Bounds2D.Empty;
 
             foreach (lstShape s in shapes)
             {
@@ -37,8 +37,8 @@ namespace PartNester4
                     double r = seg0.Radius;
                     if (r > 0)
                     {
-                        b.Include(seg0.CX - r, seg0.CY - r);
-                        b.Include(seg0.CX + r, seg0.CY + r);
+                        bounds.Include(seg0.CX - r, seg0.CY - r);
+                        bounds.Include(seg0.CX + r, seg0.CY + r);
                         continue;
                     }
                 }
@@ -46,16 +46,16 @@ namespace PartNester4
                 foreach (var segment in s.Shape)
                 {
                     // Endpoints
-                    b.Include(segment.X1, segment.Y1);
-                    b.Include(segment.X2, segment.Y2);
+                    bounds.Include(segment.X1, segment.Y1);
+                    bounds.Include(segment.X2, segment.Y2);
 
                     // Include arc vertex
                     if (segment.isArc != 0)
-                        b.Include(segment.Vx, segment.Vy);
+                        bounds.Include(segment.Vx, segment.Vy);
                 }
             }
 
-            return b;
+            return bounds;
         }
 
         /// <summary>
@@ -66,7 +66,7 @@ namespace PartNester4
         {
             if (shapes == null || shapes.Count == 0) return Bounds2D.Empty;
 
-            var b = Bounds2D.Empty;
+            var bounds = Bounds2D.Empty;
 
             foreach (lstShape s in shapes)
             {
@@ -74,16 +74,16 @@ namespace PartNester4
 
                 foreach (var segment in s.Shape)
                 {
-                    b.Include(segment.X1, segment.Y1);
-                    b.Include(segment.X2, segment.Y2);
+                    bounds.Include(segment.X1, segment.Y1);
+                    bounds.Include(segment.X2, segment.Y2);
                     if (segment.isArc != 0)
-                        b.Include(segment.Vx, segment.Vy);
+                        bounds.Include(segment.Vx, segment.Vy);
                 }
             }
 
 
 
-            return b;
+            return bounds;
         }
 
 
@@ -102,11 +102,11 @@ namespace PartNester4
             }
             _inBoundsCalc = true;
 
-            var b = new Bounds2D();
-            b.MinX = double.MaxValue;
-            b.MinY = double.MaxValue;
-            b.MaxX = double.MinValue;
-            b.MaxY = double.MinValue;
+            var bounds = new Bounds2D();
+            bounds.MinX = double.MaxValue;
+            bounds.MinY = double.MaxValue;
+            bounds.MaxX = double.MinValue;
+            bounds.MaxY = double.MinValue;
 
             try
             {
@@ -135,18 +135,18 @@ namespace PartNester4
                         s.CalculateBoundingBox();
                     }
 
-                    b.MinX = Math.Min(b.MinX, s.BoundingMinX);
-                    b.MinY = Math.Min(b.MinY, s.BoundingMinY);
-                    b.MaxX = Math.Max(b.MaxX, s.BoundingMaxX);
-                    b.MaxY = Math.Max(b.MaxY, s.BoundingMaxY);
+                    bounds.MinX = Math.Min(bounds.MinX, s.BoundingMinX);
+                    bounds.MinY = Math.Min(bounds.MinY, s.BoundingMinY);
+                    bounds.MaxX = Math.Max(bounds.MaxX, s.BoundingMaxX);
+                    bounds.MaxY = Math.Max(bounds.MaxY, s.BoundingMaxY);
                 }
 
                 // If nothing valid was included, reset to empty to prevent huge geometry
-                if (b.MinX == double.MaxValue)
+                if (bounds.MinX == double.MaxValue)
                     return Bounds2D.Empty;
 
-                b.HasValue = true;
-                return b;
+                bounds.HasValue = true;
+                return bounds;
             }
             finally
             {

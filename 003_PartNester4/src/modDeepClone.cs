@@ -71,8 +71,8 @@ namespace PartNester4
 				// this array gets the new array rather than recursing without end.
 				visited[RuntimeHelpers.GetObjectValue(source)] = clonedArray;
 
-				int num1 = array.Length - 1;
-				for (int i = 0; i <= num1; i++)
+				int lastIndex = array.Length - 1;
+				for (int i = 0; i <= lastIndex; i++)
 				{
 					clonedArray.SetValue(RuntimeHelpers.GetObjectValue(DeepCloneObject(RuntimeHelpers.GetObjectValue(array.GetValue(i)), visited)), i);
 				}
@@ -147,12 +147,12 @@ namespace PartNester4
 			return Conversions.ToGenericParameter<T>(CloneObject(source, visited));
 		}
 
-		private static object CloneObject(object obj, Dictionary<object, object> visited)
+		private static object CloneObject(object source, Dictionary<object, object> visited)
 		{
-			if (obj is null)
+			if (source is null)
 				return null;
 
-			var type = obj.GetType();
+			var type = source.GetType();
 
 			if (type == typeof(Guid))
 				return Guid.NewGuid();
@@ -163,7 +163,7 @@ namespace PartNester4
 				if (underlying == typeof(Guid))
 				{
 					var hasValue = type.GetProperty("HasValue");
-					bool hv = Conversions.ToBoolean(hasValue.GetValue(RuntimeHelpers.GetObjectValue(obj), null));
+					bool hv = Conversions.ToBoolean(hasValue.GetValue(RuntimeHelpers.GetObjectValue(source), null));
 					if (hv)
 						return Activator.CreateInstance(type, Guid.NewGuid());
 					else
@@ -172,14 +172,14 @@ namespace PartNester4
 			}
 
 			if (type.IsPrimitive || type.IsEnum || type == typeof(string) || type == typeof(decimal) || type == typeof(DateTime) || type == typeof(TimeSpan))
-				return obj;
+				return source;
 
 			// Boxed structs are never put in the visited map, because each box is a distinct
 			// reference and sharing them means nothing.
 			if (!type.IsValueType)
 			{
 				object existing;
-				if (visited.TryGetValue(RuntimeHelpers.GetObjectValue(obj), out existing))
+				if (visited.TryGetValue(RuntimeHelpers.GetObjectValue(source), out existing))
 					return existing;
 			}
 
@@ -189,17 +189,17 @@ namespace PartNester4
 
 			if (type.IsArray)
 			{
-				var arrayObj = (Array)obj;
+				var arrayObj = (Array)source;
 				var elementType = type.GetElementType();
 				var clonedArray = Array.CreateInstance(elementType, arrayObj.Length);
 
 				if (!type.IsValueType)
 				{
-					visited[RuntimeHelpers.GetObjectValue(obj)] = clonedArray;
+					visited[RuntimeHelpers.GetObjectValue(source)] = clonedArray;
 				}
 
-				int num1 = arrayObj.Length - 1;
-				for (int i = 0; i <= num1; i++)
+				int lastIndex = arrayObj.Length - 1;
+				for (int i = 0; i <= lastIndex; i++)
 				{
 					clonedArray.SetValue(RuntimeHelpers.GetObjectValue(CloneObject(RuntimeHelpers.GetObjectValue(arrayObj.GetValue(i)), visited)), i);
 				}
@@ -208,13 +208,13 @@ namespace PartNester4
 
 			if (typeof(System.Collections.IList).IsAssignableFrom(type))
 			{
-				var list = (IList)obj;
+				var list = (IList)source;
 				// The list type needs a parameterless constructor. A fixed-size IList makes Add
 				// throw, and that is not caught here.
 				var clonedList = (IList)Activator.CreateInstance(type);
 				if (!type.IsValueType)
 				{
-					visited[RuntimeHelpers.GetObjectValue(obj)] = clonedList;
+					visited[RuntimeHelpers.GetObjectValue(source)] = clonedList;
 				}
 				foreach (var item in list)
 				{
@@ -226,13 +226,13 @@ namespace PartNester4
 
 			if (typeof(System.Collections.IDictionary).IsAssignableFrom(type))
 			{
-				var dict = (IDictionary)obj;
+				var dict = (IDictionary)source;
 				// Keys are copied too, so a Guid key gets a new value. If two source keys copy to
 				// equal keys, Add throws.
 				var clonedDict = (IDictionary)Activator.CreateInstance(type);
 				if (!type.IsValueType)
 				{
-					visited[RuntimeHelpers.GetObjectValue(obj)] = clonedDict;
+					visited[RuntimeHelpers.GetObjectValue(source)] = clonedDict;
 				}
 				foreach (var key in dict.Keys)
 				{
@@ -248,7 +248,7 @@ namespace PartNester4
 			object instance = RuntimeHelpers.GetObjectValue(Activator.CreateInstance(type));
 			if (!type.IsValueType)
 			{
-				visited[RuntimeHelpers.GetObjectValue(obj)] = RuntimeHelpers.GetObjectValue(instance);
+				visited[RuntimeHelpers.GetObjectValue(source)] = RuntimeHelpers.GetObjectValue(instance);
 			}
 
 			var bindingFlags = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
@@ -271,7 +271,7 @@ namespace PartNester4
 					continue;
 				}
 
-				object fieldValue = RuntimeHelpers.GetObjectValue(fieldInfo.GetValue(RuntimeHelpers.GetObjectValue(obj)));
+				object fieldValue = RuntimeHelpers.GetObjectValue(fieldInfo.GetValue(RuntimeHelpers.GetObjectValue(source)));
 				object clonedFieldValue = RuntimeHelpers.GetObjectValue(CloneObject(RuntimeHelpers.GetObjectValue(fieldValue), visited));
 				try
 				{

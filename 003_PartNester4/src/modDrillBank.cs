@@ -22,8 +22,8 @@ namespace PartNester4
 			int counter = 1;
 			double x1;
 			double y1;
-			bool tt = false;
-			bool ww = false;
+			bool yRowFound = false;
+			bool removeXSeed = false;
 			string path = modMyini.PostFolder + "\\post\\" + My.MyProject.Forms.frmToolPath.post.DrillFile + ".xml";
 			if (!System.IO.File.Exists(path))
 			{
@@ -102,13 +102,13 @@ namespace PartNester4
 						// Setting i to -1 restarts the scan at index 0 after the removal, because
 						// RemoveAt shifts every later index down by one.
 						i = -1;
-						tt = true;
+						yRowFound = true;
 					}
 					i = checked(i + 1);
 				}
 				// The seed hole is removed only when it gathered at least one member; a lone seed
 				// stays in allholes so the X pass can still group it.
-				if (tt)
+				if (yRowFound)
 				{
 					if (jump_to)
 					{
@@ -119,7 +119,7 @@ namespace PartNester4
 						allholes.RemoveAt(sheetslider);
 						sheetslider = 0;
 					}
-					tt = false;
+					yRowFound = false;
 					jump_to = true;
 				}
 				else
@@ -172,7 +172,7 @@ namespace PartNester4
 						drilllist.Add(i);
 						allholes.RemoveAt(i);
 						i = -1;
-						ww = true;
+						removeXSeed = true;
 					}
 					i = checked(i + 1);
 				}
@@ -180,13 +180,13 @@ namespace PartNester4
 				// formed a row, which guarantees this loop ends with allholes empty.
 				if (sheetslider > allholes.Count)
 				{
-					ww = true;
+					removeXSeed = true;
 					sheetslider = 0;
 				}
-				if (ww)
+				if (removeXSeed)
 				{
 					allholes.RemoveAt(0);
-					ww = false;
+					removeXSeed = false;
 				}
 				else
 				{
@@ -205,19 +205,19 @@ namespace PartNester4
 			var NOT_FOUND_LIST = new List<Holes_XYZ>();
 			int drillBits = 0;
 			bool newRow = true;
-			int localUbound3 = checked(X_Holes.Count - 1);
+			int lastXRow = checked(X_Holes.Count - 1);
 			// Each X row is matched against Drills_X in bank order: consecutive drills whose
 			// diameter is within 0.03 of the row are assigned to consecutive holes, and their
 			// Binary values are summed into one drill bit mask.
-			for (int i = 0; i <= localUbound3; i = checked(i + 1))
+			for (int i = 0; i <= lastXRow; i = checked(i + 1))
 			{
 				sheetslider = 0;
 				do
 				{
 					drillBits = 0;
-					int localUbound4 = checked(dBank.Drills_X.Count - 1);
+					int lastXDrill = checked(dBank.Drills_X.Count - 1);
 					int xDrillIndex = 0;
-					while (xDrillIndex <= localUbound4)
+					while (xDrillIndex <= lastXDrill)
 					{
 						diameterDiff = Math.Abs(dBank.Drills_X[xDrillIndex].Diameter - X_Holes[i].HoleDia);
 						if (diameterDiff < 0.03d)
@@ -309,16 +309,16 @@ namespace PartNester4
 					// using the first matching drill's Binary alone.
 					if (sheetslider == 0 && xDrillIndex > 0)
 					{
-						int localUbound5 = checked(dBank.Drills_X.Count - 1);
+						int lastXDrillForSingles = checked(dBank.Drills_X.Count - 1);
 						xDrillIndex = 0;
-						while (xDrillIndex <= localUbound5)
+						while (xDrillIndex <= lastXDrillForSingles)
 						{
 							diameterDiff = Math.Abs(dBank.Drills_X[xDrillIndex].Diameter - X_Holes[i].HoleDia);
 							if (diameterDiff < 0.03d)
 							{
-								int localUbound6 = checked(X_Holes[i].Holes.Count - 1);
+								int lastMember = checked(X_Holes[i].Holes.Count - 1);
 								sheetslider = 0;
-								while (sheetslider <= localUbound6)
+								while (sheetslider <= lastMember)
 								{
 									firstHole.X = X_Holes[i].Holes[sheetslider].X;
 									firstHole.Y = X_Holes[i].Holes[sheetslider].Y;
@@ -355,16 +355,16 @@ namespace PartNester4
 			firstHole = new Holes_XYZ();
 			drillBits = 0;
 			newRow = true;
-			int localUbound7 = checked(Y_Holes.Count - 1);
-			for (int i = 0; i <= localUbound7; i = checked(i + 1))
+			int lastYRow = checked(Y_Holes.Count - 1);
+			for (int i = 0; i <= lastYRow; i = checked(i + 1))
 			{
 				sheetslider = 0;
 				do
 				{
 					drillBits = 0;
-					int localUbound8 = checked(dBank.drills_Y.Count - 1);
+					int lastYDrill = checked(dBank.drills_Y.Count - 1);
 					int yDrillIndex = 0;
-					while (yDrillIndex <= localUbound8)
+					while (yDrillIndex <= lastYDrill)
 					{
 						diameterDiff = Math.Abs(dBank.drills_Y[yDrillIndex].Diameter - Y_Holes[i].HoleDia);
 						if (diameterDiff < 0.03d)
@@ -447,16 +447,16 @@ namespace PartNester4
 					}
 					if (sheetslider == 0 && yDrillIndex > 0)
 					{
-						int localUbound9 = checked(dBank.drills_Y.Count - 1);
+						int lastYDrillForSingles = checked(dBank.drills_Y.Count - 1);
 						yDrillIndex = 0;
-						while (yDrillIndex <= localUbound9)
+						while (yDrillIndex <= lastYDrillForSingles)
 						{
 							diameterDiff = Math.Abs(dBank.drills_Y[yDrillIndex].Diameter - Y_Holes[i].HoleDia);
 							if (diameterDiff < 0.03d)
 							{
-								int localUbound10 = checked(Y_Holes[i].Holes.Count - 1);
+								int lastMember = checked(Y_Holes[i].Holes.Count - 1);
 								sheetslider = 0;
-								while (sheetslider <= localUbound10)
+								while (sheetslider <= lastMember)
 								{
 									firstHole.X = Y_Holes[i].Holes[sheetslider].X;
 									firstHole.Y = Y_Holes[i].Holes[sheetslider].Y;
@@ -492,19 +492,19 @@ namespace PartNester4
 			firstHole = new Holes_XYZ();
 			drillBits = 0;
 			newRow = true;
-			int localUbound11 = checked(NOT_FOUND_LIST.Count - 1);
-			for (int i = 0; i <= localUbound11; i = checked(i + 1))
+			int lastUnmatchedRow = checked(NOT_FOUND_LIST.Count - 1);
+			for (int i = 0; i <= lastUnmatchedRow; i = checked(i + 1))
 			{
 				sheetslider = 0;
-				int localUbound12;
+				int lastDrill;
 				int yDrillIndex;
 				do
 				{
 					drillBits = 0;
 					int rowStart = tempHoles.Count;
-					localUbound12 = checked(dBank.Drills_X.Count - 1);
+					lastDrill = checked(dBank.Drills_X.Count - 1);
 					int xDrillIndex = 0;
-					while (xDrillIndex <= localUbound12)
+					while (xDrillIndex <= lastDrill)
 					{
 						diameterDiff = Math.Abs(dBank.Drills_X[xDrillIndex].Diameter - NOT_FOUND_LIST[i].HoleDia);
 						if (diameterDiff < 0.03d)
@@ -524,9 +524,9 @@ namespace PartNester4
 								tempHoles.Add(firstHole);
 								tempHoles[checked(tempHoles.Count - 1)].Drill_Bits = dBank.Drills_X[xDrillIndex].Binary;
 								firstHole = new Holes_XYZ();
-								int localUbound13 = checked(NOT_FOUND_LIST[i].Holes.Count - 1);
+								int lastMember = checked(NOT_FOUND_LIST[i].Holes.Count - 1);
 								sheetslider = 0;
-								while (sheetslider <= localUbound13)
+								while (sheetslider <= lastMember)
 								{
 									firstHole.X = NOT_FOUND_LIST[i].Holes[sheetslider].X;
 									firstHole.Y = NOT_FOUND_LIST[i].Holes[sheetslider].Y;
@@ -562,9 +562,9 @@ namespace PartNester4
 					{
 						break;
 					}
-					localUbound12 = checked(dBank.drills_Y.Count - 1);
+					lastDrill = checked(dBank.drills_Y.Count - 1);
 					yDrillIndex = 0;
-					while (yDrillIndex <= localUbound12)
+					while (yDrillIndex <= lastDrill)
 					{
 						diameterDiff = Math.Abs(dBank.drills_Y[yDrillIndex].Diameter - NOT_FOUND_LIST[i].HoleDia);
 						if (diameterDiff < 0.03d)
@@ -584,9 +584,9 @@ namespace PartNester4
 								tempHoles.Add(firstHole);
 								tempHoles[checked(tempHoles.Count - 1)].Drill_Bits = dBank.drills_Y[yDrillIndex].Binary;
 								firstHole = new Holes_XYZ();
-								int localUbound14 = checked(NOT_FOUND_LIST[i].Holes.Count - 1);
+								int lastMember = checked(NOT_FOUND_LIST[i].Holes.Count - 1);
 								sheetslider = 0;
-								while (sheetslider <= localUbound14)
+								while (sheetslider <= lastMember)
 								{
 									firstHole.X = NOT_FOUND_LIST[i].Holes[sheetslider].X;
 									firstHole.Y = NOT_FOUND_LIST[i].Holes[sheetslider].Y;
@@ -638,8 +638,8 @@ namespace PartNester4
 		{
 			int sheetslider;
 			var xlist = new System.Windows.Forms.ListBox();
-			string stemp;
-			string[] stemp2;
+			string entry;
+			string[] entryParts;
 			var sortedHoles = new List<Holes_XYZ>();
 			double closesthole = 10000000d;
 			// Both sorts compare the values as strings, and List.Sort is not stable, so the Y
@@ -647,36 +647,36 @@ namespace PartNester4
 			allholes.Sort((Holes_XYZ x, Holes_XYZ y) => string.Compare(Conversions.ToString(x.Y), Conversions.ToString(y.Y)));
 			allholes.Sort((Holes_XYZ x, Holes_XYZ y) => string.Compare(Conversions.ToString(x.X), Conversions.ToString(y.X)));
 			xlist.Sorted = true;
-			int localUbound = checked(allholes.Count - 1);
-			for (sheetslider = 0; sheetslider <= localUbound; sheetslider = checked(sheetslider + 1))
+			int lastHoleForY = checked(allholes.Count - 1);
+			for (sheetslider = 0; sheetslider <= lastHoleForY; sheetslider = checked(sheetslider + 1))
 			{
 				// The original index after the bar maps each sorted ListBox entry back to its
 				// hole.
 				xlist.Items.Add(Conversions.ToString(allholes[sheetslider].Y) + "|" + Conversions.ToString(sheetslider));
 				Console.WriteLine(Conversions.ToString(allholes[sheetslider].X) + "," + Conversions.ToString(allholes[sheetslider].Y));
 			}
-			int localUbound2 = checked(allholes.Count - 1);
-			for (sheetslider = 0; sheetslider <= localUbound2; sheetslider = checked(sheetslider + 1))
+			int lastSortedByY = checked(allholes.Count - 1);
+			for (sheetslider = 0; sheetslider <= lastSortedByY; sheetslider = checked(sheetslider + 1))
 			{
-				stemp = Conversions.ToString(xlist.Items[sheetslider]);
-				stemp2 = stemp.Split('|');
-				sortedHoles.Add(allholes[Conversions.ToInteger(stemp2[1])]);
-				Console.WriteLine(Conversions.ToString(allholes[Conversions.ToInteger(stemp2[1])].X) + "," + Conversions.ToString(allholes[Conversions.ToInteger(stemp2[1])].Y));
+				entry = Conversions.ToString(xlist.Items[sheetslider]);
+				entryParts = entry.Split('|');
+				sortedHoles.Add(allholes[Conversions.ToInteger(entryParts[1])]);
+				Console.WriteLine(Conversions.ToString(allholes[Conversions.ToInteger(entryParts[1])].X) + "," + Conversions.ToString(allholes[Conversions.ToInteger(entryParts[1])].Y));
 			}
 			xlist.Items.Clear();
-			int localUbound3 = checked(allholes.Count - 1);
-			for (sheetslider = 0; sheetslider <= localUbound3; sheetslider = checked(sheetslider + 1))
+			int lastHoleForX = checked(allholes.Count - 1);
+			for (sheetslider = 0; sheetslider <= lastHoleForX; sheetslider = checked(sheetslider + 1))
 			{
 				xlist.Items.Add(Conversions.ToString(allholes[sheetslider].X) + "|" + Conversions.ToString(sheetslider));
 				Console.WriteLine(Conversions.ToString(allholes[sheetslider].X) + "," + Conversions.ToString(allholes[sheetslider].Y));
 			}
-			int localUbound4 = checked(allholes.Count - 1);
-			for (sheetslider = 0; sheetslider <= localUbound4; sheetslider = checked(sheetslider + 1))
+			int lastSortedByX = checked(allholes.Count - 1);
+			for (sheetslider = 0; sheetslider <= lastSortedByX; sheetslider = checked(sheetslider + 1))
 			{
-				stemp = Conversions.ToString(xlist.Items[sheetslider]);
-				stemp2 = stemp.Split('|');
-				sortedHoles.Add(allholes[Conversions.ToInteger(stemp2[1])]);
-				Console.WriteLine(Conversions.ToString(allholes[Conversions.ToInteger(stemp2[1])].X) + "," + Conversions.ToString(allholes[Conversions.ToInteger(stemp2[1])].Y));
+				entry = Conversions.ToString(xlist.Items[sheetslider]);
+				entryParts = entry.Split('|');
+				sortedHoles.Add(allholes[Conversions.ToInteger(entryParts[1])]);
+				Console.WriteLine(Conversions.ToString(allholes[Conversions.ToInteger(entryParts[1])].X) + "," + Conversions.ToString(allholes[Conversions.ToInteger(entryParts[1])].Y));
 			}
 		}
 
@@ -697,12 +697,12 @@ namespace PartNester4
 			db.DrillSpacingY = 1.25d;
 			db.NumDrillsX = 5;
 			db.NumDrillsY = 5;
-			int dy2;
-			int localUbound = checked(db.NumDrillsX - 1);
-			for (dy2 = 0; dy2 <= localUbound; dy2 = checked(dy2 + 1))
+			int drillIndex;
+			int lastXDrill = checked(db.NumDrillsX - 1);
+			for (drillIndex = 0; drillIndex <= lastXDrill; drillIndex = checked(drillIndex + 1))
 			{
 				tempdrill = new Drill_Bank();
-				tempdrill.X = dy2 * db.DrillSpacingX;
+				tempdrill.X = drillIndex * db.DrillSpacingX;
 				tempdrill.Y = 0.0d;
 				// All sample drills use the same Binary, so summing them does not give distinct
 				// bits per drill; a real bank file needs its own values.
@@ -710,12 +710,12 @@ namespace PartNester4
 				tempdrill.Diameter = 0.197d;
 				db.Drills_X.Add(tempdrill);
 			}
-			int localUbound2 = checked(db.NumDrillsY - 1);
-			for (dy2 = 0; dy2 <= localUbound2; dy2 = checked(dy2 + 1))
+			int lastYDrill = checked(db.NumDrillsY - 1);
+			for (drillIndex = 0; drillIndex <= lastYDrill; drillIndex = checked(drillIndex + 1))
 			{
 				tempdrill = new Drill_Bank();
 				tempdrill.X = 0.0d;
-				tempdrill.Y = dy2 * db.DrillSpacingY;
+				tempdrill.Y = drillIndex * db.DrillSpacingY;
 				tempdrill.Binary = 8;
 				tempdrill.Diameter = 0.197d;
 				db.drills_Y.Add(tempdrill);

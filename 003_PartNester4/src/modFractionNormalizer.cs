@@ -32,14 +32,14 @@ namespace PartNester4
                 @"(?<![\w\.])(-?\d+)\s+(\d+)\s*/\s*(\d+)(?![\w\.])",
                 delegate(Match m) {
                     string whole = m.Groups[1].Value;
-                    string num = m.Groups[2].Value;
-                    string den = m.Groups[3].Value;
+                    string numerator = m.Groups[2].Value;
+                    string denominator = m.Groups[3].Value;
 
                     // Add parentheses to protect precedence:
-                    // whole - (num / den) for negative wholes, whole + (num / den) otherwise
+                    // whole - (numerator / denominator) for negative wholes, whole + (numerator / denominator) otherwise
                     if (whole.StartsWith("-"))
-                        return string.Format("({0}m - ({1}m/{2}m))", whole, num, den);
-                    return string.Format("({0}m + ({1}m/{2}m))", whole, num, den);
+                        return string.Format("({0}m - ({1}m/{2}m))", whole, numerator, denominator);
+                    return string.Format("({0}m + ({1}m/{2}m))", whole, numerator, denominator);
                 });
 
             // ------ Handle normal fractions: "1/2", "10/4", "5/2" ------
