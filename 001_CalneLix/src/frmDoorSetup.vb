@@ -19,7 +19,7 @@ Public Class frmDoorSetup
     End Sub
     Sub Load_TextBoxes()
         Dim i As Integer, intCount As Integer, Top As Integer = 10, Left As Integer = 5, Left2 As Integer = 1
-        Dim obj As TextBox, obj2 As TextBox, obj3 As TextBox, obj4 As TextBox
+        Dim txtTopBottom As TextBox, txtRightLeft As TextBox, txtDepth As TextBox, txtLayerName As TextBox
         Panel1.Controls.Clear()
         lstDepth.Clear()
         lstRightLeft.Clear()
@@ -31,27 +31,27 @@ Public Class frmDoorSetup
             MessageBox.Show("Offset count needs to be a number")
         End If
         For i= 0 to intCount - 1
-            obj = New TextBox
-            obj2 = New TextBox
-            obj3 = New TextBox
-            obj4 = New TextBox
+            txtTopBottom = New TextBox
+            txtRightLeft = New TextBox
+            txtDepth = New TextBox
+            txtLayerName = New TextBox
             Left2 = Left2 + 1
-            obj.Width = 60
-            obj2.Width = 60
-            obj3.Width = 60
-            obj.Location = New Point(10, Top)
-            obj2.Location = New Point(obj.Left + obj.Width + 10, Top)
-            obj3.Location = New Point(obj2.Left + obj2.Width + 10, Top)
-            obj4.Location = New Point(obj3.Left + obj3.Width + 10, Top)
-            Top = obj.Top + obj.Height + 5
-            Panel1.Controls.Add(obj)
-            Panel1.Controls.Add(obj2)
-            Panel1.Controls.Add(obj3)
-            Panel1.Controls.Add(obj4)
-            lstTopBottom.Add(obj)
-            lstRightLeft.Add(obj2)
-            lstDepth.Add(obj3)
-            lstLayerName.Add(obj4)
+            txtTopBottom.Width = 60
+            txtRightLeft.Width = 60
+            txtDepth.Width = 60
+            txtTopBottom.Location = New Point(10, Top)
+            txtRightLeft.Location = New Point(txtTopBottom.Left + txtTopBottom.Width + 10, Top)
+            txtDepth.Location = New Point(txtRightLeft.Left + txtRightLeft.Width + 10, Top)
+            txtLayerName.Location = New Point(txtDepth.Left + txtDepth.Width + 10, Top)
+            Top = txtTopBottom.Top + txtTopBottom.Height + 5
+            Panel1.Controls.Add(txtTopBottom)
+            Panel1.Controls.Add(txtRightLeft)
+            Panel1.Controls.Add(txtDepth)
+            Panel1.Controls.Add(txtLayerName)
+            lstTopBottom.Add(txtTopBottom)
+            lstRightLeft.Add(txtRightLeft)
+            lstDepth.Add(txtDepth)
+            lstLayerName.Add(txtLayerName)
             
         Next
     End Sub

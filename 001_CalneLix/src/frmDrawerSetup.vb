@@ -4,7 +4,7 @@ Public Class frmDrawerSetup
     Dim lstFront As New List(Of TextBox)
     Dim lstHole As New List(Of TextBox)
     Dim lstBoxHeight As New List(Of TextBox)
-    Dim per As clsDrawerStyle
+    Dim drawerStyle As clsDrawerStyle
     Private Sub frmDrawerSetup_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Me.Dispose()
     End Sub
@@ -48,10 +48,10 @@ Public Class frmDrawerSetup
     End Sub
 
     Private Sub GetStyles()
-        Dim intfileCount As String()
-        intfileCount = Directory.GetFiles(SettingsFolder & "\Drawers\Styles")
+        Dim drawerFiles As String()
+        drawerFiles = Directory.GetFiles(SettingsFolder & "\Drawers\Styles")
         cboStyles.Items.Clear()
-        For Each file In intfileCount
+        For Each file In drawerFiles
             ' The comparison is case-sensitive, so ".XML" files are skipped.
             If System.IO.Path.GetExtension(file) = ".xml" Then
                 cboStyles.Items.Add(System.IO.Path.GetFileNameWithoutExtension(file))
@@ -59,8 +59,8 @@ Public Class frmDrawerSetup
         Next
         cboBrands.Items.Clear()
 
-        intfileCount = Directory.GetFiles(SettingsFolder & "\Drawers\Brands")
-        For Each file In intfileCount
+        drawerFiles = Directory.GetFiles(SettingsFolder & "\Drawers\Brands")
+        For Each file In drawerFiles
             If System.IO.Path.GetExtension(file) = ".xml" Then
                 cboBrands.Items.Add(System.IO.Path.GetFileNameWithoutExtension(file))
             End If
@@ -68,26 +68,26 @@ Public Class frmDrawerSetup
     End Sub
 
     Private Sub cboStyles_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboStyles.SelectedIndexChanged
-        Dim str As String
-        str = System.IO.File.ReadAllText(SettingsFolder & "\Drawers\Styles\" & cboStyles.Text & ".xml")
+        Dim styleXml As String
+        styleXml = System.IO.File.ReadAllText(SettingsFolder & "\Drawers\Styles\" & cboStyles.Text & ".xml")
         Dim serializer As New XmlSerializer(GetType(clsDrawerStyle))
-        Dim reader As New StringReader(str)
-        Dim obj As Object
-        obj = serializer.Deserialize(reader)
+        Dim reader As New StringReader(styleXml)
+        Dim loadedStyle As Object
+        loadedStyle = serializer.Deserialize(reader)
         ' This replaces the loaded style, so any edits not yet saved are dropped.
-        per = obj
+        drawerStyle = loadedStyle
         Dim i As Integer
         cboDrawerCount.Items.Clear()
-        For i = 0 To per.lstDrawerTypes.Count - 1
+        For i = 0 To drawerStyle.lstDrawerTypes.Count - 1
             cboDrawerCount.Items.Add(i + 1)
         Next
-        ' Setting the index raises cboDrawerCount_SelectedIndexChanged, which reads per, so per
+        ' Setting the index raises cboDrawerCount_SelectedIndexChanged, which reads drawerStyle, so drawerStyle
         ' must be assigned first. A style with no types makes this throw.
         cboDrawerCount.SelectedIndex = 0
 
         ' If no brand matches GlideName, the brand selection is left unchanged.
         For i = 0 To cboBrands.Items.Count - 1
-            If cboBrands.Items(i) = per.GlideName Then
+            If cboBrands.Items(i) = drawerStyle.GlideName Then
                 cboBrands.SelectedIndex = i
                 Exit For
             End If
@@ -103,18 +103,18 @@ Public Class frmDrawerSetup
         Dim i As Integer
 
         For i = 0 To lstFront.Count - 1
-            lstFront(i).Text = per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).FrontHeight
-            lstHole(i).Text = per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).DistanceUpFromBottom
-            lstBoxHeight(i).Text = per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).BoxHeight
+            lstFront(i).Text = drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).FrontHeight
+            lstHole(i).Text = drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).DistanceUpFromBottom
+            lstBoxHeight(i).Text = drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).BoxHeight
             ' This is set once per drawer, so the checkbox ends up showing the last drawer's
             ' AllEqual value.
-            chkAllEqual.Checked = per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).AllEqual
+            chkAllEqual.Checked = drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).AllEqual
         Next
     End Sub
 
     Private Sub btnSaveToStyle_Click(sender As Object, e As EventArgs) Handles btnSaveToStyle.Click
         Dim lstType As clsListType
-        Dim drWert As clsDrawerStyle
+        Dim newStyle As clsDrawerStyle
         Dim drType As clsDrawerType
         Dim i As Integer
         Dim blnFound As Boolean
@@ -129,20 +129,20 @@ Public Class frmDrawerSetup
         Next
         If blnFound Then
             ' Nothing is saved when the selected count has no stored type.
-            If per.lstDrawerTypes.Count < cboDrawerCount.Text Then
+            If drawerStyle.lstDrawerTypes.Count < cboDrawerCount.Text Then
                 Exit Sub
             End If
 
             For i = 0 To lstFront.Count - 1
-                per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).FrontHeight = lstFront(i).Text
-                per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).DistanceUpFromBottom = lstHole(i).Text
-                per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).BoxHeight = lstBoxHeight(i).Text
-                per.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).AllEqual = chkAllEqual.Checked
+                drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).FrontHeight = lstFront(i).Text
+                drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).DistanceUpFromBottom = lstHole(i).Text
+                drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).BoxHeight = lstBoxHeight(i).Text
+                drawerStyle.lstDrawerTypes(cboDrawerCount.Text - 1).lstDrawerType(i).AllEqual = chkAllEqual.Checked
             Next
-            per.GlideName = cboBrands.Text
-            per.Save(per)
+            drawerStyle.GlideName = cboBrands.Text
+            drawerStyle.Save(drawerStyle)
         Else
-            drWert = New clsDrawerStyle
+            newStyle = New clsDrawerStyle
             lstType = New clsListType
             drType = New clsDrawerType
             drType.BoxHeight = 4
@@ -152,40 +152,40 @@ Public Class frmDrawerSetup
             drType.FrontHeight = 6.1875
             drType.DistanceUpFromBottom = 3
             lstType.addType(drType)
-            drWert.addType(lstType, 1)
+            newStyle.addType(lstType, 1)
             lstType = New clsListType
-            drWert.StyleName = cboStyles.Text
-            drWert.GlideName = cboBrands.Text
-            drWert.Save(drWert)
+            newStyle.StyleName = cboStyles.Text
+            newStyle.GlideName = cboBrands.Text
+            newStyle.Save(newStyle)
         End If
     End Sub
 
     Private Sub AddType()
         Dim lsttype As New clsListType
-        Dim dr As New clsDrawerType
+        Dim drawerType As New clsDrawerType
         ' The boxes are built before the loop because it writes into lstFront, lstHole and
         ' lstBoxHeight by index. Running 0 To Count fills Count+1 rows.
         AddTxtBoxes(cboDrawerCount.Items.Count + 1)
         Dim i As Integer
         For i = 0 To cboDrawerCount.Items.Count
-            dr = New clsDrawerType()
-            dr.BoxHeight = 4
-            dr.DrawerCount = cboDrawerCount.Items.Count + 1
-            dr.DrawerPostion = i + 1
-            dr.TypeName = (cboDrawerCount.Items.Count + 1) & "DB"
-            dr.FrontHeight = 6.1875
-            dr.DistanceUpFromBottom = 3
-            dr.AllEqual = False
-            lsttype.addType(dr)
+            drawerType = New clsDrawerType()
+            drawerType.BoxHeight = 4
+            drawerType.DrawerCount = cboDrawerCount.Items.Count + 1
+            drawerType.DrawerPostion = i + 1
+            drawerType.TypeName = (cboDrawerCount.Items.Count + 1) & "DB"
+            drawerType.FrontHeight = 6.1875
+            drawerType.DistanceUpFromBottom = 3
+            drawerType.AllEqual = False
+            lsttype.addType(drawerType)
 
-            lstFront(i).Text = dr.FrontHeight
-            lstHole(i).Text = dr.DistanceUpFromBottom
-            lstBoxHeight(i).Text = dr.BoxHeight
+            lstFront(i).Text = drawerType.FrontHeight
+            lstHole(i).Text = drawerType.DistanceUpFromBottom
+            lstBoxHeight(i).Text = drawerType.BoxHeight
         Next
 
-        ' Count+1 is read before the new item is added. per must hold the type before the
+        ' Count+1 is read before the new item is added. drawerStyle must hold the type before the
         ' selection change below reloads the rows from it.
-        per.addType(lsttype, cboDrawerCount.Items.Count + 1)
+        drawerStyle.addType(lsttype, cboDrawerCount.Items.Count + 1)
         cboDrawerCount.Items.Add(cboDrawerCount.Items.Count + 1)
         cboDrawerCount.SelectedIndex = cboDrawerCount.Items.Count - 1
         lsttype = New clsListType
