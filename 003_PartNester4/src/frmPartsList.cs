@@ -559,7 +559,7 @@ public class frmPartsList : Form
 			}
 			else if (columnIndex == 4)
 			{
-				// Clicking column 4 highlights every row with the same sheet number, compared as
+				// Clicking column 4 highlights every row with the same unit number, compared as
 				// ordinal text.
 				ClearRowHighlights();
 				string clickedUnitNumber = Convert.ToString(RuntimeHelpers.GetObjectValue(dgvPartsList.Rows[rowIndex].Cells[4].Value));
