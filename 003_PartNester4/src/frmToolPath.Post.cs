@@ -118,7 +118,7 @@ namespace PartNester4
                                 shape[i + 1].Z1 = shape[i].Z2;
                             }
 
-                            if (shape[i].ArcDir == 1)
+                            if (shape[i].ArcDir == -1)
                             {
                                 parttoolpath += post.CircleCommandCW;
                                 parttoolpath = parttoolpath.Replace("[newX]", Strings.FormatNumber(snappedX2, rPL, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));

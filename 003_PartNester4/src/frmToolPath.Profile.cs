@@ -136,7 +136,7 @@ namespace PartNester4
                         cirX = thiscuts[i].CX - thiscuts[i].X1;
                         cirY = thiscuts[i].CY - thiscuts[i].Y1;
                         SnapEndToCircle(thiscuts[i].CX, thiscuts[i].CY, thiscuts[i].Radius, thiscuts[i].X2, thiscuts[i].Y2, out endX, out endY);
-                        if (thiscuts[i].ArcDir == 1)     // clockwise, 0 is counter clockwise
+                        if (thiscuts[i].ArcDir == -1)     // clockwise; 1 is counter-clockwise
                         {
                             retval = retval + post.CircleCommandCW;
                             retval = retval.Replace("[newX]", Strings.FormatNumber(endX, rt, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault).Replace(",", ""));

@@ -177,6 +177,34 @@ namespace PartNester4.Tests
         }
 
         [Fact]
+        public void ArcsOfAnOutlineAreCutInTheirOwnDirection()
+        {
+            // A 10 x 6 outline whose top edge is an arc about (15, 20) in 24 chords: the outside path rounds it clockwise.
+            var pts = new List<clsXYZ> { new clsXYZ { X1 = 10, Y1 = 16, X2 = 20, Y2 = 16 }, new clsXYZ { X1 = 20, Y1 = 16, X2 = 20, Y2 = 22 } };
+            double r = Math.Sqrt(29), a0 = Math.Atan2(2, 5), step = (Math.PI - 2 * a0) / 24;
+            for (int i = 0; i < 24; i++)
+                pts.Add(new clsXYZ { X1 = 15 + r * Math.Cos(a0 + i * step), Y1 = 20 + r * Math.Sin(a0 + i * step), X2 = 15 + r * Math.Cos(a0 + (i + 1) * step), Y2 = 20 + r * Math.Sin(a0 + (i + 1) * step) });
+            pts.Add(new clsXYZ { X1 = 10, Y1 = 22, X2 = 10, Y2 = 16 });
+            pts.ForEach(p => { p.Z1 = p.Z2 = -0.75; p.LayerName = "Outline"; });
+            NewJob(Part("Arch", 1, 10, 16, 10, 10, Closed(pts, "Outline")));
+
+            string gcode = File.ReadAllText(Path.Combine(CreateToolPaths().Dir, "job_Toolpaths", "Sheet_1_job_Plywood.nc"));
+
+            // G2 turns clockwise and G3 counter-clockwise about the centre I, J from the move's start.
+            var moves = Regex.Matches(gcode, @"^G(\d) X(\S+) Y(\S+)(?: Z\S+)?(?: I(\S+) J(\S+))?", RegexOptions.Multiline).Cast<Match>().ToList();
+            double V(Match m, int g) => double.Parse(m.Groups[g].Value, System.Globalization.CultureInfo.InvariantCulture);
+            var arcs = moves.Select((m, k) => (m, k)).Where(t => t.m.Groups[1].Value == "2" || t.m.Groups[1].Value == "3").ToList();
+            Assert.NotEmpty(arcs);
+            Assert.All(arcs, t =>
+            {
+                Match from = moves[t.k - 1], m = t.m;
+                double sx = V(from, 2), sy = V(from, 3), cx = sx + V(m, 4), cy = sy + V(m, 5);
+                double turn = (sx - cx) * (V(m, 3) - cy) - (sy - cy) * (V(m, 2) - cx);
+                Assert.Equal(m.Groups[1].Value == "3", turn > 0);
+            });
+        }
+
+        [Fact]
         public void FreeLevelWritesOnlyTheFirstSheetAndSaysSo()
         {
             Assert.Equal(0, modMisc.ProgramLevel);
