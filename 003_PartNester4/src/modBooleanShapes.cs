@@ -353,46 +353,7 @@ namespace PartNester4
 
             // The exterior ring becomes this shape; interior rings (holes from Difference or
             // Union) are added after it as separate closed shapes.
-            LineString ring = p.ExteriorRing;
-            var coords = ring.Coordinates;
-            if (coords == null || coords.Length < 4)
-                return;
-
-            var shape = new lstShape();
-            shape.isclosed = true;
-            shape.isCircle = false;
-            shape.isDrill = 0;
-            shape.PolyDir = 0;
-
-            // Unscale back to original coordinates
-            double unscale = (coordScaleFactor != 0.0) ? 1.0 / coordScaleFactor : 1.0;
-
-            int i;
-            // NTS rings repeat the first point at the end, so n coordinates give n - 1 segments.
-            for (i = 0; i <= coords.Length - 2; i++)
-            {
-                Coordinate a = coords[i];
-                Coordinate b = coords[i + 1];
-
-                double x1 = a.X * unscale;
-                double y1 = a.Y * unscale;
-                double x2 = b.X * unscale;
-                double y2 = b.Y * unscale;
-
-                var edge = new clsXYZ();
-                edge.X1 = x1; edge.Y1 = y1; edge.Z1 = 0;
-                edge.X2 = x2; edge.Y2 = y2; edge.Z2 = 0;
-                edge.isArc = 0;
-                edge.ArcDir = 0;
-                edge.Radius = 0;
-                edge.CX = 0; edge.CY = 0; edge.CZ = 0;
-                edge.Vx = 0; edge.Vy = 0; edge.Vz = 0;
-                edge.StartAngle = 0; edge.EndAngle = 0;
-
-                shape.Shape.Add(edge);
-            }
-
-            @out.Add(shape);
+            AddRingAsShape(@out, p.ExteriorRing, coordScaleFactor);
 
             int h;
             for (h = 0; h <= p.NumInteriorRings - 1; h++)
@@ -414,9 +375,11 @@ namespace PartNester4
             shape.isDrill = 0;
             shape.PolyDir = 0;
 
+            // Unscale back to original coordinates
             double unscale = (coordScaleFactor != 0.0) ? 1.0 / coordScaleFactor : 1.0;
 
             int i;
+            // NTS rings repeat the first point at the end, so n coordinates give n - 1 segments.
             for (i = 0; i <= coords.Length - 2; i++)
             {
                 Coordinate a = coords[i];
