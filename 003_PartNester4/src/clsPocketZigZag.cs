@@ -134,7 +134,7 @@ namespace PartNester4
             }
 
             // Ensure closed
-            if (!outList[0].Equals2D(outList[outList.Count - 1]))
+            if (outList.Count > 0 && !outList[0].Equals2D(outList[outList.Count - 1]))
             {
                 outList.Add(new Coordinate(outList[0].X, outList[0].Y));
             }
