@@ -69,7 +69,7 @@ Public Class ClosetCam
     ''' </summary>
     Public Property LayerName As String
         Get
-            lblName = "Peg Layername"
+            lblName = "Cam Layername"
             Return _LayerName
         End Get
         Set(value As String)
