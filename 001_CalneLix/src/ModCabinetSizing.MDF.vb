@@ -46,7 +46,7 @@ Partial Module ModCabinetSizing
             partHeader = "Fixed Shelves"
             DXF.WriteDXF(SettingsFolder & "\DXF\" & partHeader & "_" & Number & ".dxf")
             CSV = CSV & partHeader & "_" & Number & ".dxf," & partHeader & "," & cb.Parts(partHeader).Y & "," & cb.Parts(partHeader).X & "," & cb.Parts(partHeader).MaterialThickness _
-                     & "," & cb.Parts(partHeader).MaterialThickness & " " & cb.Parts(partHeader).MaterialName & ",2," & cb.Parts(partHeader).Qty & ", 0, 0, F," & cb.Parts(partHeader).EdgeBanding & vbCrLf
+                     & "," & cb.Parts(partHeader).MaterialThickness & " " & cb.Parts(partHeader).MaterialName & ",2," & cb.Parts(partHeader).Qty * cb.Qty & ", 0, 0, F," & cb.Parts(partHeader).EdgeBanding & vbCrLf
         End If
 
 
@@ -183,8 +183,11 @@ Partial Module ModCabinetSizing
 
         strMDF = SettingsFolder & "\Doors\" & cb.MDFDrawer & ".bin"
         s = New FileStream(strMDF, FileMode.Open)
-        lb = SerializableObjects.Deserialize(s)
-        s.Close()
+        Try
+            lb = SerializableObjects.Deserialize(s)
+        Finally
+            s.Close()
+        End Try
         For i = 0 To lb.lstDoorOffsets.Count - 1
 
             p1.X = lb.lstDoorOffsets(i).RightLeft
@@ -211,8 +214,11 @@ Partial Module ModCabinetSizing
 
         strMDF = SettingsFolder & "\Doors\" & cb.MDFDoor & ".bin"
         s = New FileStream(strMDF, FileMode.Open)
-        lb = SerializableObjects.Deserialize(s)
-        s.Close()
+        Try
+            lb = SerializableObjects.Deserialize(s)
+        Finally
+            s.Close()
+        End Try
         For i = 0 To lb.lstDoorOffsets.Count - 1
             p1.X = lb.lstDoorOffsets(i).TopBottom
             p1.Y = lb.lstDoorOffsets(i).RightLeft
