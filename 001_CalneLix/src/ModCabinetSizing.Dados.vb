@@ -33,7 +33,7 @@ Partial Module ModCabinetSizing
 
         ' A rebate is only cut while some material would be removed; a width equal to or above the
         ' thickness gives no cut.
-        If bd.Width < cb.Parts("Back").MaterialThickness Then
+        If bd.Width < cb.Parts("Back2").MaterialThickness Then
             If cb.constructionType = 0 Or cb.constructionType = 1 Or cb.constructionType = 2 Then
                 ' The rectangle overshoots each open edge by BitAllowance so the bit runs clear
                 ' out of the part.
@@ -212,7 +212,7 @@ Partial Module ModCabinetSizing
         Dim bd As BackDado = cb.FetureList("BackDado")
         If Fixed.Cut = False Then Exit Sub
 
-        Dim fs As New FixedShelf
+        Dim fs As FixedShelf = Fixed
 
         If fs.UseScript = True Then
             RunScript(fs.ScriptName, cb, PartName)
@@ -559,8 +559,10 @@ Partial Module ModCabinetSizing
 
         If bd.Cut = False Then Exit Sub
 
-        ' Only types 1 and 5 are cut here.
-        If cb.constructionType = 1 Or cb.constructionType = 5 Then
+        Bd_Allowance = bd.Allowance
+
+        ' Only types 1 and 4 are cut here.
+        If cb.constructionType = 1 Or cb.constructionType = 4 Then
             p1.X = -1 * BitAllowance
             p1.Y = cb.Parts("Bottom").Y - bd.Inset + Bd_Allowance
             p1.Z = -1 * (bd.Depth + Bd_Allowance)
@@ -643,6 +645,8 @@ Partial Module ModCabinetSizing
         End If
 
         If bd.Cut = False Then Exit Sub
+
+        Bd_Allowance = bd.Allowance
 
         If cb.constructionType = 1 Or cb.constructionType = 3 Or cb.constructionType = 4 Then
             p1.X = -1 * BitAllowance
