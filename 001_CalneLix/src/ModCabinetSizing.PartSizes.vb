@@ -93,7 +93,7 @@ Partial Module ModCabinetSizing
                 If Corner.IsCorner = True Then
                     Part = New XYZ
                     Part.X = cb.Parts("Bottom").X - cb.Parts("Right Side").Y
-                    Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y
+                    Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y
                     Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                     lstXYZ.Add(Part)
                 End If
@@ -116,13 +116,13 @@ Partial Module ModCabinetSizing
 
                 Part = New XYZ
                 Part.X = BDado.Depth
-                Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y
+                Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y
                 Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                 lstXYZ.Add(Part)
 
                 Part = New XYZ
                 Part.X = BDado.Depth
-                Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y + BDado.Blind
+                Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y + BDado.Blind
                 Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                 lstXYZ.Add(Part)
 
@@ -156,7 +156,7 @@ Partial Module ModCabinetSizing
                 Part = New XYZ
                 Part.X = 0
                 Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y + SideDado + BDado.Blind
-                Part.Z = -1 * cb.Parts("Top").MaterialThickness
+                Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                 lstXYZ.Add(Part)
 
             Else
@@ -210,7 +210,7 @@ Partial Module ModCabinetSizing
                 If Corner.IsCorner = True Then
                     Part = New XYZ
                     Part.X = cb.Parts("Bottom").X - cb.Parts("Right Side").Y + SideDado
-                    Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y + SideDado
+                    Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y + SideDado
                     Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                     lstXYZ.Add(Part)
                 End If
@@ -236,13 +236,13 @@ Partial Module ModCabinetSizing
 
                 Part = New XYZ
                 Part.X = BDado.Depth
-                Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y + SideDado
+                Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y + SideDado
                 Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                 lstXYZ.Add(Part)
 
                 Part = New XYZ
                 Part.X = BDado.Depth
-                Part.Y = cb.Parts("Bottom").X - cb.Parts("Left Side").Y + SideDado + BDado.Blind
+                Part.Y = cb.Parts("Bottom").Y - cb.Parts("Left Side").Y + SideDado + BDado.Blind
                 Part.Z = -1 * cb.Parts("Bottom").MaterialThickness
                 lstXYZ.Add(Part)
 
@@ -432,14 +432,14 @@ Partial Module ModCabinetSizing
             height += TK.height
         End If
         If ADD.AddDados = True Then
-            height += ADD.Depth * 2
+            height -= ADD.Depth * 2
         End If
         Dim DepthOffset As Double
         DepthOffset = ADA.Inset + ADA.Width
         ' With drawer holes, the partition stops under the top drawer front, less one dado depth.
         If DH.Cut = True Then
             Dim count As Integer = cb.DrawerStyle.DrawerCount
-            height += cb.DrawerStyle.lstDrawerTypes(count - 1).lstDrawerType(0).FrontHeight - ADD.Depth
+            height += cb.DrawerStyle.lstDrawerTypes(count - 1).lstDrawerType(0).FrontHeight + ADD.Depth
         End If
 
         cb.Parts("Partition").X = cb.Height - cb.Parts("Bottom").MaterialThickness - cb.Parts("Top").MaterialThickness _
@@ -473,67 +473,67 @@ Partial Module ModCabinetSizing
             XYZT = New XYZ
             XYZT.X = 0
             XYZT.Y = ADD.Blind
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
             XYZT = New XYZ
             XYZT.X = ADD.Depth
             XYZT.Y = ADD.Blind
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
             XYZT = New XYZ
             XYZT.X = ADD.Depth
             XYZT.Y = 0
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
             If TS.Cut = True Then
                 XYZT = New XYZ
                 XYZT.X = cb.Parts("Partition").X
                 XYZT.Y = 0
-                XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+                XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
                 lstXYZ.Add(XYZT)
             Else
 
                 XYZT = New XYZ
                 XYZT.X = cb.Parts("Partition").X - ADD.Depth
                 XYZT.Y = 0
-                XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+                XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
                 lstXYZ.Add(XYZT)
 
                 XYZT = New XYZ
                 XYZT.X = cb.Parts("Partition").X - ADD.Depth
                 XYZT.Y = ADD.Blind
-                XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+                XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
                 lstXYZ.Add(XYZT)
 
                 XYZT = New XYZ
                 XYZT.X = cb.Parts("Partition").X
                 XYZT.Y = ADD.Blind
-                XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+                XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
                 lstXYZ.Add(XYZT)
             End If
 
             XYZT = New XYZ
             XYZT.X = cb.Parts("Partition").X
             XYZT.Y = cb.Parts("Partition").Y
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
             XYZT = New XYZ
             XYZT.X = 0
             XYZT.Y = cb.Parts("Partition").Y
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
             XYZT = New XYZ
             XYZT.X = 0
             XYZT.Y = ADD.Blind
-            XYZT.Z = -1 * cb.Parts("Bottom").MaterialThickness
+            XYZT.Z = -1 * cb.Parts("Partition").MaterialThickness
             lstXYZ.Add(XYZT)
 
-            Dim sTh As String = cb.Parts("Bottom").MaterialThickness.ToString.Replace(".", "_")
+            Dim sTh As String = cb.Parts("Partition").MaterialThickness.ToString.Replace(".", "_")
             DXF.WritePolyLine(lstXYZ, CutLayer & sTh)
         Else
             XYZS.X = 0
@@ -544,7 +544,7 @@ Partial Module ModCabinetSizing
             XYZE.Y = cb.Parts("Partition").Y
             XYZE.Z = -1 * cb.Parts("Partition").MaterialThickness
 
-            Dim sTh As String = cb.Parts("Bottom").MaterialThickness.ToString.Replace(".", "_")
+            Dim sTh As String = cb.Parts("Partition").MaterialThickness.ToString.Replace(".", "_")
             DXF.WriteRectangle(XYZS, XYZE, CutLayer & sTh)
 
         End If
@@ -724,7 +724,7 @@ Partial Module ModCabinetSizing
         If ADA1.Cut = True Then OffsetWidth = ADA1.Inset + ADA1.Width
         If cb.constructionType = 0 Or cb.constructionType = 1 Or cb.constructionType = 2 Then
             cb.Parts("Shelf").X = cb.Width - cb.Parts("Left Side").MaterialThickness - OffsetWidth - Cs.SideClear
-            cb.Parts("Shelf").Y = cb.Width - cb.Parts("Left Side").MaterialThickness - OffsetWidth - Cs.SideClear
+            cb.Parts("Shelf").Y = cb.Width - cb.Parts("Right Side").MaterialThickness - OffsetWidth - Cs.SideClear
         End If
 
         Return cb
