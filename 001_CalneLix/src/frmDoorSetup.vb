@@ -61,10 +61,13 @@ Public Class frmDoorSetup
         path = SettingsFolder & "\Doors\" & cboStyleName.Text & ".bin"
 
         filestream = New FileStream(path, FileMode.Open)
-        dwbStyle = CType(
-                bFormatter.Deserialize(filestream),
-                clsDoorStyle)
-        filestream.Close()
+        Try
+            dwbStyle = CType(
+                    bFormatter.Deserialize(filestream),
+                    clsDoorStyle)
+        Finally
+            filestream.Close()
+        End Try
         txtOffsetCount.Text = dwbStyle.lstDoorOffsets.Count
         Load_TextBoxes() 
         For i = 0 to dwbStyle.lstDoorOffsets.Count - 1
@@ -88,6 +91,10 @@ Public Class frmDoorSetup
             MessageBox.Show("Offset count needs to be a number")
         End If
         For i = 0 To intCount - 1
+            If Not (IsNumeric(lstTopBottom(i).Text) AndAlso IsNumeric(lstRightLeft(i).Text) AndAlso IsNumeric(lstDepth(i).Text)) Then
+                MessageBox.Show("Offsets need to be numbers")
+                Exit Sub
+            End If
             lstOffset = New DoorOffsets
             lstOffset.TopBottom = CDbl(lstTopBottom(i).Text)
             lstOffset.RightLeft = CDbl(lstRightLeft(i).Text)
@@ -97,7 +104,7 @@ Public Class frmDoorSetup
         Next
         lstDoors.DoorName = cboStyleName.Text
 
-        Dim fileStream As New FileStream(path, FileMode.OpenOrCreate)
+        Dim fileStream As New FileStream(path, FileMode.Create)
         Dim bFormatter As New BinaryFormatter
 
         bFormatter.Serialize(fileStream, lstDoors)
