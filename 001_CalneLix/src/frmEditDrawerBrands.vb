@@ -23,12 +23,12 @@ Public Class frmEditDrawerBrands
                 cboBrands.Items.Add(Path.GetFileNameWithoutExtension(file))
             End If
         Next
-        ' Selecting index 0 loads the first brand's file and builds its rows. At least one .xml
-        ' brand file must exist, or this assignment throws.
-        cboBrands.SelectedIndex = 0
-        ' The count combo holds 0 to 12, so its index equals a row count, and a brand must have no
-        ' more than 12 slides.
-        cboBrandcnt.SelectedIndex = per.lstGlide.Count
+        ' Selecting index 0 loads the first brand's file and builds its rows. It is skipped when no
+        ' .xml brand file exists.
+        If cboBrands.Items.Count > 0 Then cboBrands.SelectedIndex = 0
+        ' The count combo lists 0 to 12; its text is set directly so that a brand with more slides
+        ' still shows its count.
+        cboBrandcnt.Text = per.lstGlide.Count.ToString()
     End Sub
     Private Sub AddTxtBoxes(cnt As Integer)
         Dim i As Integer
@@ -39,6 +39,11 @@ Public Class frmEditDrawerBrands
         ' The three lists are cleared together so that index i still refers to the same row in
         ' each column.
         GroupBox3.Controls.Clear()
+        For Each lst As List(Of TextBox) In {lstFront, lstRearHole, lstLength}
+            For Each t As TextBox In lst
+                t.Dispose()
+            Next
+        Next
         lstFront.Clear()
         lstRearHole.Clear()
         lstLength.Clear()
@@ -77,7 +82,8 @@ Public Class frmEditDrawerBrands
     End Sub
     Private Sub btnEditBrand_Click(sender As Object, e As EventArgs) Handles btnEditBrand.Click
 
-        AddTxtBoxes(cboBrandcnt.Text)
+        Dim cnt As Integer
+        If Integer.TryParse(cboBrandcnt.Text, cnt) Then AddTxtBoxes(cnt)
 
     End Sub
 
@@ -118,7 +124,7 @@ Public Class frmEditDrawerBrands
             lstRearHole(i).Text = per.lstGlide(i).RearHole
             lstLength(i).Text = per.lstGlide(i).Length
         Next
-        cboBrandcnt.SelectedIndex = per.lstGlide.Count
+        cboBrandcnt.Text = per.lstGlide.Count.ToString()
     End Sub
     ''' <summary>
     ''' Top of the next row inside GroupBox3. It is shared so that Add Length continues below the
