@@ -82,7 +82,7 @@ Partial Module ModCabinetSizing
                 cb.Parts("Back").X = cb.Height - cb.Parts("Top").MaterialThickness - toe - topR + bkDado.Depth
                 cb.Parts("Back").Y = cb.Width - cb.Parts("Right Side").MaterialThickness - cb.Parts("Left Side").MaterialThickness + backD
                 If cb.FetureList("NoTop").Cut = True Then
-                    cb.Parts("Back").X = cb.Parts("Back").X + cb.Parts("Bottom").MaterialThickness - backD / 2
+                    cb.Parts("Back").X = cb.Parts("Back").X + cb.Parts("Top").MaterialThickness - backD / 2
                 End If
 
             Case 5 ' euro pro manufacturing direct to wall without touching side
@@ -164,7 +164,7 @@ Partial Module ModCabinetSizing
             Case 4 'Back sits from top to bottom with dados cuts
                 cb.Parts("Back").X = cb.Height - cb.Parts("Top").MaterialThickness - toe - topR + backD
                 cb.Parts("Back").Y = cb.Width - cb.Parts("Right Side").MaterialThickness - cb.Parts("Left Side").MaterialThickness + backD - bkDado.Inset
-                cb.Parts("Back").X = cb.Height - cb.Parts("Bottom").MaterialThickness - toe - topR + backD
+                cb.Parts("Back2").X = cb.Height - cb.Parts("Top").MaterialThickness - toe - topR + backD
                 cb.Parts("Back2").Y = cb.Width - cb.Parts("Right Side").MaterialThickness - cb.Parts("Back").MaterialThickness - backS + backD
 
         End Select
@@ -213,9 +213,8 @@ Partial Module ModCabinetSizing
                 If drh.Cut = True And drh.Stretcher = 1 Then cb.Parts("Top").Qty = 3
             End If
 
-            ' This runs whenever stretchers are cut, even if they did not fit and Qty was left as
-            ' it was.
-            If tpstr.FrontBack = True Then cb.Parts("Top").Qty -= 1
+            ' This runs only when the stretchers fit, so a solid top keeps its Qty.
+            If tpstr.FrontBack = True And haveStretcher = True Then cb.Parts("Top").Qty -= 1
 
         End If
 
@@ -357,8 +356,8 @@ Partial Module ModCabinetSizing
     End Function
 
     Private Function SideSize(ByVal cb As clsCabinet)
-        ' Construction type 4 and any other value leave the sides untouched.
-        If cb.constructionType = 0 Or cb.constructionType = 1 Or cb.constructionType = 2 Or cb.constructionType = 3 Then
+        ' Any other value leaves the sides untouched.
+        If cb.constructionType = 0 Or cb.constructionType = 1 Or cb.constructionType = 2 Or cb.constructionType = 3 Or cb.constructionType = 4 Then
             cb.Parts("Right Side").Qty = 1
             cb.Parts("Right Side").X = cb.Height
             cb.Parts("Right Side").Y = cb.Depth
