@@ -55,6 +55,7 @@ Module modMyini
             xmlDoc.Load(filename)
         Else
             MakeNewFile(MainHeading, SettingName, SettingValue, filename)
+            xmlDoc.Load(filename)
         End If
 
         'Following code enables us to load the existing values. 

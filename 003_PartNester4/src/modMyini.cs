@@ -92,6 +92,7 @@ namespace PartNester4
                 else
                 {
                     MakeNewFile(MainHeading, SettingName, SettingValue, myFile);
+                    xDoc.Load(myFile);
                 }
 
                 // Unlike the read, this path is anchored at a root named ProductName. A file whose
@@ -105,9 +106,6 @@ namespace PartNester4
                 }
                 else
                 {
-                    // Reloaded from disk because when the file is new, xDoc was never loaded.
-                    // MakeNewFile has already written this setting, so the lookup above finds it
-                    // only if the root name matches.
                     xDoc.Load(myFile);
                     XmlElement root = xDoc.DocumentElement;
                     XmlElement ProdAppName = xDoc.DocumentElement;
