@@ -85,6 +85,7 @@ Module modMyini
             xmlDoc.Load(strFileName)
         Else
             MakeNewFile(MainHeading, SettingName, SettingValue, strFileName)
+            xmlDoc.Load(strFileName)
         End If
 
 
