@@ -110,6 +110,33 @@ Public Class CabinetModelTests
     End Sub
 
     <Fact>
+    Public Sub PartsAreSizedForTheConstructionTypeAndTheFeaturesChosen()
+        Dim rowsOf = Function(cb As clsCabinet) CStr(makeDXF(cb, 8)).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).
+            Select(Function(r) r.Split(","c)).ToDictionary(Function(r) r(1))
+
+        ' Option 5 (backs inset in the sides and top, overlay bottom) sizes the sides as the other options do.
+        Dim typeFive = NewCabinet("Base", 30, 34.5, 24)
+        typeFive.constructionType = 4
+        ' Without a blind dado, so the flip warning does not stop the run.
+        CType(typeFive.FetureList("BlindDado"), BlindDado).Cut = False
+        Assert.Equal({"24", "34.5"}, {rowsOf(typeFive)("Left Side")(2), rowsOf(typeFive)("Left Side")(3)})
+
+        ' A partition in dados reaches into the top's and the bottom's dado.
+        Dim plain = NewCabinet("Base", 30, 34.5, 24)
+        Dim dadoed = NewCabinet("Base", 30, 34.5, 24)
+        Dim add As AddPartition = dadoed.FetureList("AddPartition")
+        add.AddDados = True
+        Assert.Equal(CDbl(rowsOf(plain)("Partition")(3)) + 2 * add.Depth, CDbl(rowsOf(dadoed)("Partition")(3)), 6)
+
+        ' Stretchers too wide for two to fit leave the solid top in the cut list.
+        Dim wide = NewCabinet("Base", 30, 34.5, 24)
+        Dim stretcher As TopStrecher = wide.FetureList("TopStrecher")
+        stretcher.Cut = True : stretcher.FrontBack = True : stretcher.Width = 13
+        Dim top = rowsOf(wide)("Top")
+        Assert.Equal({"24", "1"}, {top(2), top(7)})
+    End Sub
+
+    <Fact>
     Public Sub DrawerStyleSavedByDrawerSetupLoadsBack()
         Using f As New frmDrawerSetup
             f.Show()
