@@ -81,7 +81,7 @@ Public Class CabinetJobTests
     End Sub
 
     ''' <summary>Runs an action that shows a MessageBox, closes the box when it shows and returns its text.</summary>
-    Private Function CloseMessageBoxDuring(action As Action) As String
+    Friend Shared Function CloseMessageBoxDuring(action As Action) As String
         Dim text As String = Nothing
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()

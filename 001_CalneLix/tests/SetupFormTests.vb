@@ -42,6 +42,14 @@ Public Class SetupFormTests
             Assert.Equal("Bead", d.Panel1.Controls(7).Text)
             Assert.Equal("0.125", d.Panel1.Controls(6).Text)
         End Using
+        ' Offsets left empty stop the save with a message, and no style is written.
+        Using d As New CalneLix.frmDoorSetup
+            d.Show()
+            d.txtOffsetCount.Text = "1"
+            d.cboStyleName.Text = "Unfilled"
+            Assert.Equal("Offsets need to be numbers", CabinetJobTests.CloseMessageBoxDuring(Sub() d.btnSave.PerformClick()))
+        End Using
+        Assert.False(File.Exists(folder & "/Doors/Unfilled.bin"))
     End Sub
 
     <Fact>
