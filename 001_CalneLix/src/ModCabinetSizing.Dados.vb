@@ -212,11 +212,9 @@ Partial Module ModCabinetSizing
         Dim bd As BackDado = cb.FetureList("BackDado")
         If Fixed.Cut = False Then Exit Sub
 
-        Dim fs As FixedShelf = Fixed
-
-        If fs.UseScript = True Then
-            RunScript(fs.ScriptName, cb, PartName)
-            If fs.useDefault = False Then Exit Sub
+        If Fixed.UseScript = True Then
+            RunScript(Fixed.ScriptName, cb, PartName)
+            If Fixed.useDefault = False Then Exit Sub
         End If
 
         ' A zero dado depth means the shelves are not dadoed.
