@@ -51,12 +51,8 @@ Module modMyini
         Dim s As IO.FileStream
 
         Dim xmlDoc As New XmlDocument
-        If File.Exists(filename) Then
-            xmlDoc.Load(filename)
-        Else
-            MakeNewFile(MainHeading, SettingName, SettingValue, filename)
-            xmlDoc.Load(filename)
-        End If
+        If Not File.Exists(filename) Then MakeNewFile(MainHeading, SettingName, SettingValue, filename)
+        xmlDoc.Load(filename)
 
         'Following code enables us to load the existing values. 
         Dim xn As XmlNode
@@ -71,8 +67,6 @@ Module modMyini
             Dim Node3 As XmlNode
             Dim iNode As XmlNode
 
-            ' PART 1B:  Load the document with new node
-            xmlDoc.Load(filename)
             root = xmlDoc.DocumentElement
             elem = xmlDoc.DocumentElement
 

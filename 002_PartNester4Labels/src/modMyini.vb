@@ -81,12 +81,8 @@ Module modMyini
 
         ' Check to see if file exists. 
         ' If not, create new xml file. 
-        If File.Exists(strFileName) Then
-            xmlDoc.Load(strFileName)
-        Else
-            MakeNewFile(MainHeading, SettingName, SettingValue, strFileName)
-            xmlDoc.Load(strFileName)
-        End If
+        If Not File.Exists(strFileName) Then MakeNewFile(MainHeading, SettingName, SettingValue, strFileName)
+        xmlDoc.Load(strFileName)
 
 
         ' The Application Product Name is the root.
@@ -112,7 +108,6 @@ Module modMyini
         Else
             ' set the value if it exist but are empty otherwise 
             ' create it.
-            xmlDoc.Load(strFileName)
 
             'Get the document root element  
             Dim xmlRoot As XmlElement = xmlDoc.DocumentElement

@@ -85,15 +85,11 @@ namespace PartNester4
                     myFile = xmlFile;
                 }
 
-                if (File.Exists(myFile))
-                {
-                    xDoc.Load(myFile);
-                }
-                else
+                if (!File.Exists(myFile))
                 {
                     MakeNewFile(MainHeading, SettingName, SettingValue, myFile);
-                    xDoc.Load(myFile);
                 }
+                xDoc.Load(myFile);
 
                 // Unlike the read, this path is anchored at a root named ProductName. A file whose
                 // root has another name always takes the append branch.
@@ -106,7 +102,6 @@ namespace PartNester4
                 }
                 else
                 {
-                    xDoc.Load(myFile);
                     XmlElement root = xDoc.DocumentElement;
                     XmlElement ProdAppName = xDoc.DocumentElement;
                     var mainOpts = xDoc.SelectSingleNode("/" + Application.ProductName + "/" + MainHeading);
