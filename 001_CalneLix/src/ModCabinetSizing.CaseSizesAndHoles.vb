@@ -211,10 +211,8 @@ Partial Module ModCabinetSizing
                 cb.Parts("Top").Qty = 2
                 haveStretcher = True
                 If drh.Cut = True And drh.Stretcher = 1 Then cb.Parts("Top").Qty = 3
+                If tpstr.FrontBack = True Then cb.Parts("Top").Qty -= 1
             End If
-
-            ' This runs only when the stretchers fit, so a solid top keeps its Qty.
-            If tpstr.FrontBack = True And haveStretcher = True Then cb.Parts("Top").Qty -= 1
 
         End If
 
