@@ -119,7 +119,8 @@ Public Class CabinetModelTests
         typeFive.constructionType = 4
         ' Without a blind dado, so the flip warning does not stop the run.
         CType(typeFive.FetureList("BlindDado"), BlindDado).Cut = False
-        Assert.Equal({"24", "34.5"}, {rowsOf(typeFive)("Left Side")(2), rowsOf(typeFive)("Left Side")(3)})
+        Dim side = rowsOf(typeFive)("Left Side")
+        Assert.Equal({"24", "34.5"}, {side(2), side(3)})
 
         ' A partition in dados reaches into the top's and the bottom's dado.
         Dim plain = NewCabinet("Base", 30, 34.5, 24)
