@@ -551,7 +551,7 @@ Partial Module ModCabinetSizing
             If C.IsCorner = True Then
                 p1 = New XYZ
                 p1.X = cb.Parts("Fixed Shelves").X - cb.Parts("Right Side").Y + Dado
-                p1.Y = cb.Parts("Fixed Shelves").X - cb.Parts("Left Side").Y + Dado
+                p1.Y = cb.Parts("Fixed Shelves").Y - cb.Parts("Left Side").Y + Dado
                 p1.Z = -1 * cb.Parts("Fixed Shelves").MaterialThickness
                 Path.Add(p1)
             End If
@@ -574,13 +574,13 @@ Partial Module ModCabinetSizing
 
             p1 = New XYZ
             p1.X = F.DadoDepth
-            p1.Y = cb.Parts("Fixed Shelves").X - cb.Parts("Left Side").Y + Dado - F.DadoDepth
+            p1.Y = cb.Parts("Fixed Shelves").Y - cb.Parts("Left Side").Y + Dado - F.DadoDepth
             p1.Z = -1 * cb.Parts("Fixed Shelves").MaterialThickness
             Path.Add(p1)
 
             p1 = New XYZ
             p1.X = F.DadoDepth
-            p1.Y = cb.Parts("Fixed Shelves").X - cb.Parts("Left Side").Y + Dado + F.BlindStop - F.DadoDepth
+            p1.Y = cb.Parts("Fixed Shelves").Y - cb.Parts("Left Side").Y + Dado + F.BlindStop - F.DadoDepth
             p1.Z = -1 * cb.Parts("Fixed Shelves").MaterialThickness
             Path.Add(p1)
 

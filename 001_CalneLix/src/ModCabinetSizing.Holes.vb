@@ -39,7 +39,7 @@ Partial Module ModCabinetSizing
         ' edge instead of away from it. For example, Y 24, InsetBack 1 and a dado of inset 0.5
         ' plus width 0.25 put the back hole at 22.25 normally and at 23.75 on fixed shelves.
         If partname = "Fixed Shelves" Then
-            BackOff = -1.0 * (bd.Inset + bd.Width)
+            BackOff = -1.0 * BackOff
         End If
 
         ' Four holes, one near each corner: Inset from each X end, at the shelf-hole back inset
@@ -636,19 +636,19 @@ Partial Module ModCabinetSizing
             Dim DrawCount As Integer = cb.DrawerStyle.DrawerCount
             Dim DrawFrontHeight As Double = cb.DrawerStyle.lstDrawerTypes(DrawCount - 1).lstDrawerType(0).FrontHeight
             If PilotTB.Inset * 2 > Top.Width Then
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = cb.Parts.Item(partname).Y - Top.Width / 2.0
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = Top.Width / 2.0
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
 
                 If DrawerHoles.Cut = True And DrawerHoles.Stretcher = 1 Then
-                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                     If partname = "Right Side" Then
                         pt.Y = cb.Parts.Item(partname).Y - Top.Width / 2.0
                     Else
@@ -660,29 +660,29 @@ Partial Module ModCabinetSizing
 
                 End If
             Else
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = PilotTB.Inset
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = (Top.Width - PilotTB.Inset)
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
 
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = cb.Parts.Item(partname).Y - PilotTB.Inset
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
-                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                pt.X = cb.Parts.Item(partname).X - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                 pt.Y = (cb.Parts.Item(partname).Y - Top.Width + PilotTB.Inset)
                 pt.Z = d
                 pt.Radius = PilotTB.Diameter / 2.0
                 DXF.WriteCircle(pt, PilotTB.LayerName, "T")
                 If DrawerHoles.Cut = True And DrawerHoles.Stretcher = 1 Then
-                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                     If partname = "Right Side" Then
                         pt.Y = cb.Parts.Item(partname).Y - PilotTB.Inset
                     Else
@@ -691,7 +691,7 @@ Partial Module ModCabinetSizing
                     pt.Z = d
                     pt.Radius = PilotTB.Diameter / 2.0
                     DXF.WriteCircle(pt, PilotTB.LayerName, "T")
-                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) + TKOFF
+                    pt.X = cb.Parts.Item(partname).X - DrawFrontHeight - CDbl(cb.Parts.Item("Bottom").MaterialThickness / 2.0) - TKOFF
                     If partname = "Right Side" Then
                         pt.Y = (cb.Parts.Item(partname).Y - Top.Width + PilotTB.Inset)
                     Else

@@ -288,7 +288,7 @@ Partial Module ModCabinetSizing
         If corner.IsCorner = True Then
           vertex = New XYZ 'last corner if there is one
           vertex.X = cb.Parts("Top").X - cb.Parts("Right Side").Y
-          vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y
+          vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y
           vertex.Z = -1 * cb.Parts("Top").MaterialThickness
           outline.Add(vertex)
         End If
@@ -313,13 +313,13 @@ Partial Module ModCabinetSizing
       If oBD.Cut = True Then
         vertex = New XYZ 'Next inisid corner
         vertex.X = oBD.Depth
-        vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y
+        vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y
         vertex.Z = -1 * cb.Parts("Top").MaterialThickness
         outline.Add(vertex)
 
         vertex = New XYZ 'Next inisid corner
         vertex.X = oBD.Depth
-        vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y + oBD.Blind
+        vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y + oBD.Blind
         vertex.Z = -1 * cb.Parts("Top").MaterialThickness
         outline.Add(vertex)
 
@@ -399,7 +399,7 @@ Partial Module ModCabinetSizing
         If corner.IsCorner = True Then
           vertex = New XYZ 'last corner if there is one
           vertex.X = cb.Parts("Top").X - cb.Parts("Right Side").Y + dPanelOff
-          vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y + dPanelOff
+          vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y + dPanelOff
           vertex.Z = -1 * cb.Parts("Top").MaterialThickness
           outline.Add(vertex)
         End If
@@ -424,13 +424,13 @@ Partial Module ModCabinetSizing
       If oBD.Cut = True Then
         vertex = New XYZ 'Next inisid corner
         vertex.X = oBD.Depth
-        vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y + dPanelOff
+        vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y + dPanelOff
         vertex.Z = -1 * cb.Parts("Top").MaterialThickness
         outline.Add(vertex)
 
         vertex = New XYZ 'Next inisid corner
         vertex.X = oBD.Depth
-        vertex.Y = cb.Parts("Top").X - cb.Parts("Left Side").Y + dPanelOff + oBD.Blind
+        vertex.Y = cb.Parts("Top").Y - cb.Parts("Left Side").Y + dPanelOff + oBD.Blind
         vertex.Z = -1 * cb.Parts("Top").MaterialThickness
         outline.Add(vertex)
 

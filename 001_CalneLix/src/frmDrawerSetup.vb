@@ -4,7 +4,7 @@ Public Class frmDrawerSetup
     Dim lstFront As New List(Of TextBox)
     Dim lstHole As New List(Of TextBox)
     Dim lstBoxHeight As New List(Of TextBox)
-    Dim drawerStyle As clsDrawerStyle
+    Dim drawerStyle As New clsDrawerStyle
     Private Sub frmDrawerSetup_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Me.Dispose()
     End Sub
@@ -157,6 +157,8 @@ Public Class frmDrawerSetup
             newStyle.StyleName = cboStyles.Text
             newStyle.GlideName = cboBrands.Text
             newStyle.Save(newStyle)
+            ' The new style is listed and loaded, so the next save writes the edits into it.
+            cboStyles.SelectedIndex = cboStyles.Items.Add(newStyle.StyleName)
         End If
     End Sub
 

@@ -338,7 +338,7 @@ Public Class frmFeatureSettings
         lindbergoakmat = ImageMat(Layers.LindbergWoodLayer, woodbmap)
 
 
-        AddLayerMat(Layers.PlasticLayer, Color.FromArgb(168, 147, 142), lindbergoakmat)
+        AddLayerMat(Layers.LindbergWoodLayer, Color.FromArgb(168, 147, 142), lindbergoakmat)
         plasticmat = New devDept.Eyeshot.Material("Plastic", Color.White) With {
                 .Density = 0.0000006,
                 .Environment = 0.02F,

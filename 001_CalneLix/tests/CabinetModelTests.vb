@@ -138,12 +138,59 @@ Public Class CabinetModelTests
     End Sub
 
     <Fact>
+    Public Sub HolesAndNotchesAreMachinedWhereThePartsFeaturesPutThem()
+        ' A corner fixed shelf is X by Y; with a thinner left side its X is the longer, and its inner corner and left
+        ' notch are measured from its Y.
+        Dim corner = NewCabinet("Base", 36, 34.5, 24)
+        corner.FetureList("IsCornor").Cut = True : corner.FetureList("IsCornor").IsCorner = True
+        Dim fixedShelf As FixedShelf = corner.FetureList("FixedShelves")
+        fixedShelf.Cut = True
+        corner.Parts("Left Side").MaterialThickness = 0.5
+        CType(corner.FetureList("BlindDado"), BlindDado).Cut = True
+        makeDXF(corner, 9)
+        ' So is the top's inner corner, notched for the blind dado.
+        Dim top = corner.Parts("Top")
+        Assert.Contains(ReadPoints(folder & "\DXF\Top_9.dxf", "Cut0_75", "POLYLINE").Single(), Function(p) Math.Abs(p(0) - (top.X - corner.Parts("Right Side").Y)) < 0.000001 And Math.Abs(p(1) - (top.Y - corner.Parts("Left Side").Y)) < 0.000001)
+        Dim shelf = corner.Parts("Fixed Shelves")
+        Dim dado = CType(corner.FetureList("BackDado"), BackDado).Inset + CType(corner.FetureList("BlindDado"), BlindDado).Width
+        Dim innerY = shelf.Y - corner.Parts("Left Side").Y + dado
+        Dim outline = ReadPoints(folder & "\DXF\Fixed Shelves_9.dxf", "Cut0_75", "POLYLINE").Single()
+        Assert.Contains(outline, Function(p) Math.Abs(p(0) - (shelf.X - corner.Parts("Right Side").Y + dado)) < 0.000001 And Math.Abs(p(1) - innerY) < 0.000001)
+        Assert.Contains(outline, Function(p) Math.Abs(p(0) - fixedShelf.DadoDepth) < 0.000001 And Math.Abs(p(1) - (innerY - fixedShelf.DadoDepth)) < 0.000001)
+
+        ' The top-end pilot holes of a side sit in the middle of the top, which the recess lowers under a stretcher too.
+        Dim recessed = NewCabinet("Base", 30, 34.5, 24)
+        recessed.FetureList("PilotTopsBottom").Cut = True
+        recessed.FetureList("TopStrecher").Cut = True
+        Dim recess As RecessTopBottom = recessed.FetureList("RecessTopBottom")
+        recess.Cut = True : recess.TopDis = 2
+        makeDXF(recessed, 10)
+        Dim pilots = ReadPoints(folder & "\DXF\Left Side_10.dxf", "1Pilot", "CIRCLE")
+        Assert.Equal(34.5 - 0.75 / 2 - 2, pilots.Max(Function(c) c(0)(0)), 6)
+
+        ' Without a back dado, the back cam holes of a fixed shelf are as far from its back edge as the shelf holes.
+        Dim noDado = NewCabinet("Base", 30, 34.5, 24)
+        CType(noDado.FetureList("FixedShelves"), FixedShelf).Cut = True
+        CType(noDado.FetureList("BackDado"), BackDado).Cut = False
+        Dim cam As ClosetCam = noDado.FetureList("ClosetCam")
+        cam.Cut = True
+        makeDXF(noDado, 11)
+        Dim cams = ReadPoints(folder & "\DXF\Fixed Shelves_11.dxf", cam.LayerName, "CIRCLE")
+        Assert.Equal(noDado.Parts("Fixed Shelves").Y - CType(noDado.FetureList("ShelfHoles"), ShelfHoles).InsetBack, cams.Max(Function(c) c(0)(1)), 6)
+    End Sub
+
+    <Fact>
     Public Sub DrawerStyleSavedByDrawerSetupLoadsBack()
         Using f As New frmDrawerSetup
             f.Show()
+            ' Add Type works before any style is chosen.
+            f.btnAddType.PerformClick()
             ' A name that is not listed makes a new one-drawer style with the chosen brand.
             f.cboStyles.Text = "Shop"
             f.cboBrands.SelectedIndex = f.cboBrands.Items.IndexOf("Standard")
+            f.btnSaveToStyle.PerformClick()
+            ' The new style is then the one shown, and a second save keeps its edits.
+            f.GroupBox3.Controls(2).Text = "5"
             f.btnSaveToStyle.PerformClick()
         End Using
         Using f As New frmDrawerSetup
@@ -158,7 +205,7 @@ Public Class CabinetModelTests
         Dim ds As clsDrawerStyle = getDrawerStyleControl("Shop")
         Assert.Equal("Standard", ds.GlideName)
         Assert.Equal(2, ds.lstDrawerTypes.Count)
-        Assert.Equal(6.1875, ds.lstDrawerTypes(0).lstDrawerType(0).FrontHeight)
+        Assert.Equal({6.1875, 5}, {ds.lstDrawerTypes(0).lstDrawerType(0).FrontHeight, ds.lstDrawerTypes(0).lstDrawerType(0).BoxHeight})
         Assert.Equal(2, ds.lstDrawerTypes(1).lstDrawerType.Count)
         Assert.Equal(9.5, ds.lstDrawerTypes(1).lstDrawerType(1).FrontHeight)
         Assert.Equal(4, ds.lstDrawerTypes(1).lstDrawerType(1).BoxHeight)
@@ -194,24 +241,29 @@ Public Class CabinetModelTests
         Assert.Equal(door.Y - 5, profile(0)(1), 6)
     End Sub
 
-    ''' <summary>Width and height of each POLYLINE on a layer, read from the DXF's group code pairs.</summary>
+    ''' <summary>Width and height of each POLYLINE on a layer.</summary>
     Private Function ReadOutlines(file As String, layer As String) As List(Of Double())
+        Return ReadPoints(file, layer, "POLYLINE").Select(Function(pts) {pts.Max(Function(p) p(0)) - pts.Min(Function(p) p(0)), pts.Max(Function(p) p(1)) - pts.Min(Function(p) p(1))}).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The points of each entity of a kind on a layer, read from the DXF's group code pairs: a POLYLINE's vertices, a
+    ''' CIRCLE's centre.
+    ''' </summary>
+    Private Function ReadPoints(file As String, layer As String, kind As String) As List(Of List(Of Double()))
         Dim l = System.IO.File.ReadAllLines(file)
-        Dim found As New List(Of Double())
-        Dim xs As List(Of Double) = Nothing, ys As List(Of Double) = Nothing
-        Dim onLayer As Boolean, inVertex As Boolean
+        Dim found As New List(Of List(Of Double()))
+        Dim pts As List(Of Double()) = Nothing
+        Dim current As String = "", inVertex As Boolean
         For i = 0 To l.Length - 2 Step 2
             Dim code As String = l(i).Trim(), value As String = l(i + 1)
             If code = "0" Then
-                If value = "POLYLINE" Then xs = New List(Of Double) : ys = New List(Of Double) : onLayer = False
-                If value = "SEQEND" And onLayer Then found.Add({xs.Max - xs.Min, ys.Max - ys.Min})
                 inVertex = value = "VERTEX"
-            ElseIf code = "8" And value = layer And xs IsNot Nothing And Not inVertex Then
-                onLayer = True
-            ElseIf code = "10" And inVertex Then
-                xs.Add(Val(value))
-            ElseIf code = "20" And inVertex Then
-                ys.Add(Val(value))
+                If Not inVertex Then current = value : pts = Nothing
+            ElseIf code = "8" And current = kind And value = layer And pts Is Nothing Then
+                pts = New List(Of Double()) : found.Add(pts)
+            ElseIf (code = "10" Or code = "20") And pts IsNot Nothing And (inVertex Or kind <> "POLYLINE") Then
+                If code = "10" Then pts.Add({Val(value), 0}) Else pts(pts.Count - 1)(1) = Val(value)
             End If
         Next
         Return found

@@ -16,6 +16,8 @@ Public Class FeatureFormAndScriptTests
             frm.Show()
             frm.txtBox.First(Function(c) CStr(c.Tag) = "EdgeInset").Text = "0.9"
             frm.btnSave.PerformClick()
+            ' The preview's wood and plastic layers each carry their own material.
+            Assert.Equal({"LindbergWood", "Plastic"}, {frm.Design1.Layers(CalneLix.Layers.LindbergWoodLayer).MaterialName, frm.Design1.Layers(CalneLix.Layers.PlasticLayer).MaterialName})
         End Using
         settings.Hide()
 
