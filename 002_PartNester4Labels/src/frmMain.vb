@@ -677,8 +677,9 @@ Public Class frmMain
     End Sub
 
     Private Sub cboMaterial_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMaterial.SelectedIndexChanged
-        ' Sheet 1 is drawn before Maximum is set. If the new material has fewer sheets, lowering
-        ' Maximum pulls Value down, and ValueChanged redraws that sheet.
+        ' A new material starts on its sheet 1: the counter goes back to 1 and sheet 1 is drawn before
+        ' Maximum is set to the new material's sheet count.
+        upSheetcnt.Value = 1
         DrawParts(1)
         upSheetcnt.Maximum = usedMaterials.Sheets(cboMaterial.Text).k.Count
     End Sub

@@ -54,6 +54,14 @@ Public Class LoadProjectTests
             Assert.True(DarkPixels(form.picSheet.Image) > 100)
             form.cboMaterial.SelectedIndex = 1
             Assert.Equal(1D, form.upSheetcnt.Maximum)
+            ' From Birch's second sheet, a switch to Oak, given a second sheet too, shows and counts Oak's first, and a
+            ' click there selects an Oak part.
+            form.usedMaterials.Sheets("Oak").k.Add(form.usedMaterials.Sheets("Oak").k(0))
+            form.cboMaterial.SelectedIndex = 0
+            form.upSheetcnt.Value = 2
+            form.cboMaterial.SelectedIndex = 1
+            ClickAt(form, 10, 10)
+            Assert.Equal("Door", form.Text)
         End Using
     End Sub
 
