@@ -166,6 +166,9 @@ namespace PartNester4
                     continue;
                 }
 
+                // Each line is rewritten for one variable only, so a name set in two blocks fills
+                // each block from its own field, in file order.
+                var taken = new HashSet<int>();
                 foreach (var v in vars)
                 {
                     string varName = v.Name;
@@ -173,11 +176,13 @@ namespace PartNester4
                     // in txtVariable. The panel must have been built from these same lists before
                     // saving, or the index points at a different field.
                     string newVal = txtVariable[v.txtIndex].Text.Trim();
-                    // Text that parses as a double or a bool is written bare, so "8", "2.5" or
-                    // "true" stay literals. Anything else becomes a quoted string with inner
-                    // quotes backslash-escaped, e.g. ab"c is written as "ab\"c".
-                    bool isNumeric = double.TryParse(newVal, out double _) || bool.TryParse(newVal, out bool _);
-                    string newRhs = isNumeric ? newVal : "\"" + newVal.Replace("\"", "\\\"") + "\"";
+                    // A value that is a string in the script stays a quoted string, with backslashes
+                    // and quotes escaped: C:\Jobs is written as "C:\\Jobs". Any other value is written
+                    // bare, a number in the script's own form (2,5 typed in a comma culture is 2.5) and
+                    // a bool in lower case.
+                    bool isNumeric = double.TryParse(newVal, out double number);
+                    string newRhs = isNumeric ? number.ToString(System.Globalization.CultureInfo.InvariantCulture) : bool.TryParse(newVal, out bool flag) ? (flag ? "true" : "false") : newVal;
+                    string newString = "\"" + newVal.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\"";
 
                     // Match assignment statements (with or without a type declaration) such as:
                     //   double marginX = 8;
@@ -186,9 +191,8 @@ namespace PartNester4
                     // We capture the indentation, optional type/modifier prefix ("lhs"), rhs and trailing comment/whitespace (tail).
                     var rx = new Regex(@"^(?<indent>\s*)(?<lhs>(?:[A-Za-z_][A-Za-z0-9_<>]*\s+)?" + Regex.Escape(varName) + @"\s*=\s*)(?<rhs>.*?)(?<tail>\s*;?\s*(?://.*)?)$", RegexOptions.IgnoreCase);
 
-                    // Matching ignores case, so marginX and MARGINX are the same variable. Only
-                    // the first matching line across all blocks is replaced, even if the name is
-                    // assigned again later.
+                    // Matching ignores case, so marginX and MARGINX are the same variable. The
+                    // first matching line across all blocks that no earlier variable took is replaced.
                     bool replaced = false;
                     foreach (var b in blocks)
                     {
@@ -198,8 +202,14 @@ namespace PartNester4
                         {
                             string ln = lines[k];
                             var m = rx.Match(ln);
-                            if (!m.Success)
+                            if (!m.Success || !taken.Add(k))
                                 continue;
+                            // A variable without a label has no field, so its line keeps its value.
+                            if (v.label == "")
+                            {
+                                replaced = true;
+                                break;
+                            }
 
                             string indent = m.Groups["indent"].Value;
                             string lhs = m.Groups["lhs"].Value;
@@ -216,7 +226,8 @@ namespace PartNester4
                             }
 
                             // Preserve any type prefix in the lhs by keeping it as the original (the regex didn't touch it except capturing it).
-                            lines[k] = indent + lhs + newRhs + ";" + comment;
+                            bool isString = m.Groups["rhs"].Value.StartsWith("\"") || m.Groups["rhs"].Value.StartsWith("@\"");
+                            lines[k] = indent + lhs + (isString ? newString : newRhs) + ";" + comment;
                             replaced = true;
                             break;
                         }
@@ -687,8 +698,10 @@ namespace PartNester4
                                     if (rhs.EndsWith(";"))
                                         rhs = rhs.Substring(0, rhs.Length - 1).Trim();
 
-                                    // remove surrounding quotes
-                                    string val = rhs.Trim().Trim('"');
+                                    // A string literal shows its value: the quotes go and its escapes
+                                    // are read, so "C:\\Jobs" and @"C:\Jobs" both show C:\Jobs.
+                                    var literal = Regex.Match(rhs, "^(@?)\"(.*)\"$");
+                                    string val = !literal.Success ? rhs : literal.Groups[1].Value == "@" ? literal.Groups[2].Value.Replace("\"\"", "\"") : Regex.Unescape(literal.Groups[2].Value);
 
                                     // add to collection
                                     var varToAdd = new clsvariable { Name = name, value = val, label = pendingLabel ?? "", FileName = fpath, SubName = currentFunction };

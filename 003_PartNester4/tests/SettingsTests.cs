@@ -428,7 +428,8 @@ namespace PartNester4.Tests
             Keeping(main, () =>
             {
                 File.WriteAllText(main, "#load \"SettingsTestShelf.csx\"\n//****************************\n// Outline layer\nstring OutlineLayer = \"Outline\";\n//****************************\nvoid Main(string PartName, object[] Args) { }\n");
-                File.WriteAllText(shelf, "//****************************\n// Pin hole depth\ndouble PinDepth = 0.5; // inch\n//****************************\n");
+                // Two functions each set a PinDepth; Hidden has no label line, so no field.
+                File.WriteAllText(shelf, "void Shelf()\n{\n//****************************\n// Pin hole depth\ndouble PinDepth = 0.5; // inch\nint Hidden = 3;\n// Part code\nstring Code = \"12\";\n// Drill it\nbool Drill = false;\n// Export folder\nstring Folder = \"C:\\\\Jobs\";\n//****************************\n}\nvoid Door()\n{\n//****************************\n// Pin hole depth\ndouble PinDepth = 0.25;\n//****************************\n}\n");
                 try
                 {
                     frmMain program = MyProject.Forms.frmMain;
@@ -440,17 +441,22 @@ namespace PartNester4.Tests
                         shown = form.txtVariable.Where(t => t.Visible).Select(t => t.Text).ToArray();
                         form.txtVariable.First(t => t.Text == "Outline").Text = "Cut";
                         form.txtVariable.First(t => t.Text == "0.5").Text = "0.625";
+                        form.txtVariable.First(t => t.Text == "0.25").Text = "0.375";
+                        form.txtVariable.First(t => t.Text == "false").Text = "True";
+                        form.txtVariable.First(t => t.Text.EndsWith("Jobs")).Text = @"D:\Work";
                         Find<Button>(form, b => b.Text == "Save").PerformClick();
                     };
                     using (new DialogAnswers(edit))
                         program.ScriptSettingsToolStripMenuItem.PerformClick();
 
                     // Save closed the dialog and gave the main window back.
-                    Assert.Equal(new[] { "Outline", "0.5" }, shown);
+                    Assert.Equal(new[] { "Outline", "0.5", "12", "false", @"C:\Jobs", "0.25" }, shown);
                     object window = Type.GetType("System.Windows.Forms.Hwnd, System.Windows.Forms").GetMethod("ObjectFromHandle").Invoke(null, new object[] { program.Handle });
                     Assert.True((bool)window.GetType().GetProperty("Enabled").GetValue(window));
                     Assert.Contains("string OutlineLayer = \"Cut\";", File.ReadAllLines(main));
-                    Assert.Contains("double PinDepth = 0.625; // inch", File.ReadAllLines(shelf));
+                    // Each value keeps its type and each block its own field; the unlabelled value stays.
+                    Assert.Equal(new[] { "double PinDepth = 0.625; // inch", "int Hidden = 3;", "string Code = \"12\";", "bool Drill = true;", @"string Folder = ""D:\\Work"";", "double PinDepth = 0.375;" },
+                                 File.ReadAllLines(shelf).Where(l => l.Contains(" = ")));
                 }
                 finally
                 {
