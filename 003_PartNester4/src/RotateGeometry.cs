@@ -96,6 +96,8 @@ namespace PartNester4
                     }
                     copiedShape.Shape.Add(newSeg);
                 }
+                // The bounding box copied above is the unrotated one, so it is measured again.
+                copiedShape.setBounding_box();
                 result.Add(copiedShape);
             }
             return result;

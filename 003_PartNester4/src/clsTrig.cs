@@ -40,8 +40,8 @@ namespace PartNester4
         }
 
         /// <summary>
-        /// Changes the segments in place and returns the same list. CX and CY move only when they
-        /// are nonzero, so a centre lying exactly on an axis stays where it is.
+        /// Changes the segments in place and returns the same list. CX and CY move only for arcs
+        /// and circles, wherever their centre lies.
         /// </summary>
         public List<lstShape> movePart2(List<lstShape> Shapes, double moveX, double MoveY)
         {
@@ -61,11 +61,11 @@ namespace PartNester4
                     Shapes[i].Shape[j].Y2 += MoveY;
                     Shapes[i].Shape[j].Vx += moveX;
                     Shapes[i].Shape[j].Vy += MoveY;
-                    if (Shapes[i].Shape[j].CX != 0)
+                    if (Shapes[i].Shape[j].isArc != 0 || Shapes[i].isCircle)
                     {
                         Shapes[i].Shape[j].CX += moveX;
                     }
-                    if (Shapes[i].Shape[j].CY != 0)
+                    if (Shapes[i].Shape[j].isArc != 0 || Shapes[i].isCircle)
                     {
                         Shapes[i].Shape[j].CY += MoveY;
                     }

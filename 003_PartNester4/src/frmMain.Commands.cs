@@ -291,8 +291,10 @@ namespace PartNester4
                 }
                 else
                 {
-                    Parts[PartIndex].Shapes = RotateGeometry.RotatePart(Parts[PartIndex].Shapes, 90d, pX, pY);
-                    Parts[PartIndex].Shapes = trig.movePart(Parts[PartIndex].Shapes, Parts[PartIndex].Width, 0d);
+                    // Turned back by -90 about the lower left corner, the part hangs below it by its
+                    // turned X size, Length, and is moved up by that.
+                    Parts[PartIndex].Shapes = RotateGeometry.RotatePart(Parts[PartIndex].Shapes, -90d, pX, pY);
+                    Parts[PartIndex].Shapes = trig.movePart(Parts[PartIndex].Shapes, 0d, Parts[PartIndex].Length);
                     Parts[PartIndex].wasrotated = 0d;
                     Parts[PartIndex].Is_rotated = 0;
                 }

@@ -278,7 +278,8 @@ namespace PartNester4
 			string fname;
 			var _with3 = openFileDialog1;
 			_with3.Filter = "CSV and Text Files (*.csv;*.txt)|*.csv;*.txt";
-			_with3.Multiselect = true;
+			// One list is one job: the import clears the parts, so one file is chosen.
+			_with3.Multiselect = false;
 			_with3.ShowDialog();
 			if (Strings.Len(openFileDialog1.FileName) == 0)
 			{

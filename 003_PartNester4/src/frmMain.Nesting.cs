@@ -115,7 +115,8 @@ namespace PartNester4
 		{
 			var dlg = new OpenFileDialog();
 			dlg.Filter = "ClosetPro (*.xml)|*.xml";
-			dlg.Multiselect = true;
+			// One project is one job: the import clears the parts, so one file is chosen.
+			dlg.Multiselect = false;
 			dlg.ShowDialog();
 			string path;
 			if (Strings.Len(dlg.FileName) == 0)

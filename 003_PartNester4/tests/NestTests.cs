@@ -66,6 +66,8 @@ namespace PartNester4.Tests
             // 31.7 x 15.7 fits 3 x 3 on 95.5 x 47.5 without a kerf but only 2 x 2 with it: 20 parts need 5 sheets.
             // The 40 x 90 part fits only turned, on a sheet of its own.
             var parts = Enumerable.Range(1, 20).Select(i => Part("P" + i, 31.7, 15.7)).Append(Part("Long", 40, 90, 1)).ToArray();
+            clsParts turned = parts.Last();
+            turned.Shapes.Add(new lstShape { LayerName = "Mark", Shape = { new clsXYZ { X1 = 1, Y1 = 1, X2 = 2, Y2 = 1 } } });
             frmMain main = NestParts(style, parts);
 
             List<clsSheet> sheets = main.usedMaterials.Sheets["Plywood"].cv;
@@ -101,6 +103,13 @@ namespace PartNester4.Tests
                             ? (a[2] <= c.X1 + Eps && c.X1 <= b[0] + Eps || b[2] <= c.X1 + Eps && c.X1 <= a[0] + Eps) && Math.Min(c.Y1, c.Y2) <= Math.Min(a[1], b[1]) + Eps && Math.Max(c.Y1, c.Y2) >= Math.Max(a[3], b[3]) - Eps
                             : (a[3] <= c.Y1 + Eps && c.Y1 <= b[1] + Eps || b[3] <= c.Y1 + Eps && c.Y1 <= a[1] + Eps) && Math.Min(c.X1, c.X2) <= Math.Min(a[0], b[0]) + Eps && Math.Max(c.X1, c.X2) >= Math.Max(a[2], b[2]) - Eps);
             }
+
+            // Nesting again first turns the part back, so it is turned the same way again.
+            Func<double[]> mark = () => new[] { turned.Shapes[1].Shape[0].X1 - turned.Start_X, turned.Shapes[1].Shape[0].Y1 - turned.Start_Y }.Select(v => Math.Round(v, 6)).ToArray();
+            double[] first = mark();
+            NestParts(style, parts);
+            Assert.Equal(1, turned.Is_rotated);
+            Assert.Equal(first, mark());
         }
 
         [Fact]
