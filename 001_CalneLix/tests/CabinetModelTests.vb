@@ -146,17 +146,19 @@ Public Class CabinetModelTests
         Dim fixedShelf As FixedShelf = corner.FetureList("FixedShelves")
         fixedShelf.Cut = True
         corner.Parts("Left Side").MaterialThickness = 0.5
-        CType(corner.FetureList("BlindDado"), BlindDado).Cut = True
+        Dim blind As BlindDado = corner.FetureList("BlindDado")
+        blind.Cut = True
         makeDXF(corner, 9)
+        Dim at = Function(x As Double, y As Double) New Predicate(Of Double())(Function(p) Math.Abs(p(0) - x) < 0.000001 And Math.Abs(p(1) - y) < 0.000001)
         ' So is the top's inner corner, notched for the blind dado.
         Dim top = corner.Parts("Top")
-        Assert.Contains(ReadPoints(folder & "\DXF\Top_9.dxf", "Cut0_75", "POLYLINE").Single(), Function(p) Math.Abs(p(0) - (top.X - corner.Parts("Right Side").Y)) < 0.000001 And Math.Abs(p(1) - (top.Y - corner.Parts("Left Side").Y)) < 0.000001)
+        Assert.Contains(ReadPoints(folder & "\DXF\Top_9.dxf", "Cut0_75", "POLYLINE").Single(), at(top.X - corner.Parts("Right Side").Y, top.Y - corner.Parts("Left Side").Y))
         Dim shelf = corner.Parts("Fixed Shelves")
-        Dim dado = CType(corner.FetureList("BackDado"), BackDado).Inset + CType(corner.FetureList("BlindDado"), BlindDado).Width
+        Dim dado = CType(corner.FetureList("BackDado"), BackDado).Inset + blind.Width
         Dim innerY = shelf.Y - corner.Parts("Left Side").Y + dado
         Dim outline = ReadPoints(folder & "\DXF\Fixed Shelves_9.dxf", "Cut0_75", "POLYLINE").Single()
-        Assert.Contains(outline, Function(p) Math.Abs(p(0) - (shelf.X - corner.Parts("Right Side").Y + dado)) < 0.000001 And Math.Abs(p(1) - innerY) < 0.000001)
-        Assert.Contains(outline, Function(p) Math.Abs(p(0) - fixedShelf.DadoDepth) < 0.000001 And Math.Abs(p(1) - (innerY - fixedShelf.DadoDepth)) < 0.000001)
+        Assert.Contains(outline, at(shelf.X - corner.Parts("Right Side").Y + dado, innerY))
+        Assert.Contains(outline, at(fixedShelf.DadoDepth, innerY - fixedShelf.DadoDepth))
 
         ' The top-end pilot holes of a side sit in the middle of the top, which the recess lowers under a stretcher too.
         Dim recessed = NewCabinet("Base", 30, 34.5, 24)

@@ -24,12 +24,7 @@ namespace PartNester4
                     isToolPath = s.isToolPath,
                     Side = s.Side,
                     ID = s.ID,
-                    IsPerimeter = s.IsPerimeter,
-                    BoundingArea = s.BoundingArea,
-                    BoundingMaxX = s.BoundingMaxX,
-                    BoundingMaxY = s.BoundingMaxY,
-                    BoundingMinX = s.BoundingMinX,
-                    BoundingMinY = s.BoundingMinY
+                    IsPerimeter = s.IsPerimeter
                 };
 
                 // Clone segments
@@ -96,7 +91,7 @@ namespace PartNester4
                     }
                     copiedShape.Shape.Add(newSeg);
                 }
-                // The bounding box copied above is the unrotated one, so it is measured again.
+                // The bounding box is measured from the rotated segments.
                 copiedShape.setBounding_box();
                 result.Add(copiedShape);
             }
