@@ -502,7 +502,7 @@ Partial Module ModCabinetSizing
             Next
 
             pt.Z = -1.0 * PilotTB.EdgeDepth
-            pt.X = -1.0 * (cb.Parts.Item("Right Side").Y - PilotTB.Inset)
+            pt.X = -1.0 * (cb.Parts.Item(partname).Y - PilotTB.Inset)
             pt.Y = d
             pt.Radius = PilotTB.Diameter / 2.0
             DXF.WriteCircle(pt, "--Left--" & PilotTB.EdgeLayerName, "L")

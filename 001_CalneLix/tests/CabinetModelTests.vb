@@ -179,6 +179,15 @@ Public Class CabinetModelTests
         makeDXF(noDado, 11)
         Dim cams = ReadPoints(folder & "\DXF\Fixed Shelves_11.dxf", cam.LayerName, "CIRCLE")
         Assert.Equal(noDado.Parts("Fixed Shelves").Y - CType(noDado.FetureList("ShelfHoles"), ShelfHoles).InsetBack, cams.Max(Function(c) c(0)(1)), 6)
+
+        ' A euro bottom is shallower than the sides; its last left-face edge hole still mirrors the right-face one.
+        Dim euro = NewCabinet("Base", 30, 34.5, 24)
+        euro.constructionType = 2
+        Dim edge As PilotTopsBottom = euro.FetureList("PilotTopsBottom")
+        edge.Cut = True : edge.UseEdgeHoles = True
+        makeDXF(euro, 12)
+        Dim edgeX = Function(face As String) ReadPoints(folder & "\DXF\Bottom_12.dxf", face & edge.EdgeLayerName, "CIRCLE").Select(Function(c) c(0)(0))
+        Assert.Equal(edgeX("--Right--").Max(), -edgeX("--Left--").Min(), 6)
     End Sub
 
     <Fact>
